@@ -1,0 +1,40 @@
+''' <summary>
+''' Reader that does nothing: ReadChart leaves the graph untouched, every getter returns Nothing,
+''' and assigned values are discarded.
+''' </summary>
+Friend Class Ii2ChartReader
+	Implements _Ii2ChartReader
+	
+	Public Property Chart() As Interop.cyriRo.LNChart
+		Set(ByVal Value As Interop.cyriRo.LNChart)
+		End Set
+		Get
+			
+		End Get
+	End Property
+	
+	Public ReadOnly Property ChartInfo() As i2ChartInfo
+		Get
+			
+		End Get
+	End Property
+	
+	Public Property Graph() As i2GLGraph
+		Set(ByVal Value As i2GLGraph)
+		End Set
+		Get
+			
+		End Get
+	End Property
+	
+	Public Property Options() As Interop.i2PropertyBags.LNPropertyBag
+		Set(ByVal Value As Interop.i2PropertyBags.LNPropertyBag)
+		End Set
+		Get
+			
+		End Get
+	End Property
+	
+	Public Sub ReadChart() Implements _Ii2ChartReader.ReadChart
+	End Sub
+End Class

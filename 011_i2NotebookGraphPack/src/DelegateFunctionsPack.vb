@@ -1,0 +1,5 @@
+Option Strict Off
+Option Explicit On
+
+'DO NOT CHANGE THIS DECLARATARION
+Delegate Function CustomCompare(ByVal varPointA As Object, ByVal varPointB As Object) As Integer
