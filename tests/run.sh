@@ -1,0 +1,11 @@
+#!/usr/bin/env bash
+# Builds the whole solution, then runs every test assembly with xunit's console runner under Mono,
+# windows on a virtual X display.
+set -euo pipefail
+cd "$(dirname "$0")/.."
+export MONO_IOMAP=all
+dotnet build Parts.slnx -nologo -v q
+mapfile -t assemblies < <(find tests -path '*/bin/Release/net48/*.Tests.dll' | sort)
+if [ ${#assemblies[@]} -eq 0 ]; then echo "no test assemblies"; exit 0; fi
+runner="${NUGET_PACKAGES:-$HOME/.nuget/packages}/xunit.runner.console/2.9.3/tools/net472/xunit.console.exe"
+xvfb-run -a mono "$runner" "${assemblies[@]}" -noshadow -parallel none
