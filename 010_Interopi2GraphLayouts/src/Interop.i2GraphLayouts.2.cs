@@ -12,6 +12,8 @@ namespace Interop.i2GraphLayouts
     [ComImport]
     public class i2LinkPeacockLayoutClass : _DPeacockLayout, i2LinkPeacockLayout, _DPeacockLayoutEvents_Event
     {
+        public virtual extern event _DPeacockLayoutEvents_CommandStateChangeAfterEventHandler CommandStateChangeAfter;
+
         /// <summary>
         /// PreserveSig stops failing COM result codes from being raised as exceptions, so a failed
         /// call returns silently.

@@ -124,7 +124,7 @@ namespace Interop.i2GraphLayouts
 
         public void Dispose()
         {
-            this.Finalize();
+            this.Release();
             GC.SuppressFinalize(this);
         }
 
@@ -232,7 +232,7 @@ namespace Interop.i2GraphLayouts
 
         public void Dispose()
         {
-            this.Finalize();
+            this.Release();
             GC.SuppressFinalize(this);
         }
 
@@ -246,6 +246,18 @@ namespace Interop.i2GraphLayouts
     [ComSourceInterfaces("Interop.i2GraphLayouts._DCircleLayoutEvents\0\0")]
     public class i2LinkCircleLayoutClass : _DCircleLayout, i2LinkCircleLayout, _DCircleLayoutEvents_Event
     {
+        public virtual extern double MajorAxis { [MethodImpl(MethodImplOptions.InternalCall)] get; [MethodImpl(MethodImplOptions.InternalCall)] set; }
+
+        public virtual extern string LinkWeightAttribute { [MethodImpl(MethodImplOptions.InternalCall)] get; [MethodImpl(MethodImplOptions.InternalCall)] set; }
+
+        public virtual extern LinkWeightType LinkWeightOption { [MethodImpl(MethodImplOptions.InternalCall)] get; [MethodImpl(MethodImplOptions.InternalCall)] set; }
+
+        public virtual extern string TopLevelOptionsKey { [MethodImpl(MethodImplOptions.InternalCall)] get; [MethodImpl(MethodImplOptions.InternalCall)] set; }
+
+        public virtual extern object Chart { [MethodImpl(MethodImplOptions.InternalCall)] get; [MethodImpl(MethodImplOptions.InternalCall)] set; }
+
+        public virtual extern event _DCircleLayoutEvents_CommandStateChangeEventHandler CommandStateChange;
+
         /// <summary>
         /// Calls are dispatched by DispId, so these numbers must match the ones declared on
         /// _DCircleLayout.
@@ -366,7 +378,7 @@ namespace Interop.i2GraphLayouts
 
         public void Dispose()
         {
-            this.Finalize();
+            this.Release();
             GC.SuppressFinalize(this);
         }
 
@@ -380,6 +392,41 @@ namespace Interop.i2GraphLayouts
     [ComSourceInterfaces("Interop.i2GraphLayouts._DLinkConnectivityClusterEvents\0\0")]
     public class i2LinkConnectivityClusterClass : _DLinkConnectivityCluster, i2LinkConnectivityCluster, _DLinkConnectivityClusterEvents_Event
     {
+        [DispId(1)]
+        public virtual extern string TopLevelOptionsKey { [MethodImpl(MethodImplOptions.InternalCall)] get; [MethodImpl(MethodImplOptions.InternalCall)] set; }
+
+        [DispId(2)]
+        public virtual extern object Chart { [MethodImpl(MethodImplOptions.InternalCall)] get; [MethodImpl(MethodImplOptions.InternalCall)] set; }
+
+        [DispId(3)]
+        public virtual extern bool SelectClusters { [MethodImpl(MethodImplOptions.InternalCall)] get; [MethodImpl(MethodImplOptions.InternalCall)] set; }
+
+        [DispId(4)]
+        public virtual extern bool HideNonClusters { [MethodImpl(MethodImplOptions.InternalCall)] get; [MethodImpl(MethodImplOptions.InternalCall)] set; }
+
+        [DispId(5)]
+        public virtual extern string BindingStrengthAttribute { [MethodImpl(MethodImplOptions.InternalCall)] get; [MethodImpl(MethodImplOptions.InternalCall)] set; }
+
+        [DispId(6)]
+        public virtual extern string ClusterAttribute { [MethodImpl(MethodImplOptions.InternalCall)] get; [MethodImpl(MethodImplOptions.InternalCall)] set; }
+
+        [DispId(7)]
+        public virtual extern bool BindingStrengthFlag { [MethodImpl(MethodImplOptions.InternalCall)] get; [MethodImpl(MethodImplOptions.InternalCall)] set; }
+
+        [DispId(8)]
+        public virtual extern bool ClusterFlag { [MethodImpl(MethodImplOptions.InternalCall)] get; [MethodImpl(MethodImplOptions.InternalCall)] set; }
+
+        [DispId(9)]
+        public virtual extern double BindingStrengthThreshold { [MethodImpl(MethodImplOptions.InternalCall)] get; [MethodImpl(MethodImplOptions.InternalCall)] set; }
+
+        [DispId(10)]
+        public virtual extern LinkWeightType LinkWeightOption { [MethodImpl(MethodImplOptions.InternalCall)] get; [MethodImpl(MethodImplOptions.InternalCall)] set; }
+
+        [DispId(11)]
+        public virtual extern string LinkWeightAttribute { [MethodImpl(MethodImplOptions.InternalCall)] get; [MethodImpl(MethodImplOptions.InternalCall)] set; }
+
+        public virtual extern event _DLinkConnectivityClusterEvents_CommandStateChangeAfterEventHandler CommandStateChangeAfter;
+
         /// <summary>
         /// DispIds must match those on _DLinkConnectivityCluster. The cluster command takes 12
         /// where the layouts have DoLayout.
@@ -497,7 +544,7 @@ namespace Interop.i2GraphLayouts
 
         public void Dispose()
         {
-            this.Finalize();
+            this.Release();
             GC.SuppressFinalize(this);
         }
 
@@ -511,6 +558,29 @@ namespace Interop.i2GraphLayouts
     [ComSourceInterfaces("Interop.i2GraphLayouts._DGroupLayoutEvents\0\0")]
     public class i2LinkGroupLayoutClass : _DGroupLayout, i2LinkGroupLayout, _DGroupLayoutEvents_Event
     {
+        [DispId(1)]
+        public virtual extern string UsedLinkWeightAttribute { [MethodImpl(MethodImplOptions.InternalCall)] get; [MethodImpl(MethodImplOptions.InternalCall)] set; }
+
+        [DispId(2)]
+        public virtual extern object Chart { [MethodImpl(MethodImplOptions.InternalCall)] get; [MethodImpl(MethodImplOptions.InternalCall)] set; }
+
+        [DispId(3)]
+        public virtual extern bool SkipNegativeLinks { [MethodImpl(MethodImplOptions.InternalCall)] get; [MethodImpl(MethodImplOptions.InternalCall)] set; }
+
+        [DispId(4)]
+        public virtual extern bool UpsideDown { [MethodImpl(MethodImplOptions.InternalCall)] get; [MethodImpl(MethodImplOptions.InternalCall)] set; }
+
+        [DispId(5)]
+        public virtual extern double EnsureDist { [MethodImpl(MethodImplOptions.InternalCall)] get; [MethodImpl(MethodImplOptions.InternalCall)] set; }
+
+        [DispId(6)]
+        public virtual extern double MinSliceAngle { [MethodImpl(MethodImplOptions.InternalCall)] get; [MethodImpl(MethodImplOptions.InternalCall)] set; }
+
+        [DispId(7)]
+        public virtual extern string TopLevelOptionsKey { [MethodImpl(MethodImplOptions.InternalCall)] get; [MethodImpl(MethodImplOptions.InternalCall)] set; }
+
+        public virtual extern event _DGroupLayoutEvents_CommandStateChangeAfterEventHandler CommandStateChangeAfter;
+
         /// <summary>
         /// The group layout uses 9 and 10 rather than 12 and 13. These must stay equal to the ones
         /// on _DGroupLayout.
@@ -534,6 +604,17 @@ namespace Interop.i2GraphLayouts
     [InterfaceType(ComInterfaceType.InterfaceIsIDispatch)]
     public interface _DCircleLayout
     {
+        // The wrapper gives these properties no DispIds, so a call looks them up by name.
+        double MajorAxis { get; set; }
+
+        string LinkWeightAttribute { get; set; }
+
+        LinkWeightType LinkWeightOption { get; set; }
+
+        string TopLevelOptionsKey { get; set; }
+
+        object Chart { get; set; }
+
         [MethodImpl(MethodImplOptions.PreserveSig | MethodImplOptions.InternalCall)]
         [DispId(12)]
         void DoLayout();
@@ -574,6 +655,27 @@ namespace Interop.i2GraphLayouts
     [InterfaceType(ComInterfaceType.InterfaceIsIDispatch)]
     public interface _DGroupLayout
     {
+        [DispId(1)]
+        string UsedLinkWeightAttribute { get; set; }
+
+        [DispId(2)]
+        object Chart { get; set; }
+
+        [DispId(3)]
+        bool SkipNegativeLinks { get; set; }
+
+        [DispId(4)]
+        bool UpsideDown { get; set; }
+
+        [DispId(5)]
+        double EnsureDist { get; set; }
+
+        [DispId(6)]
+        double MinSliceAngle { get; set; }
+
+        [DispId(7)]
+        string TopLevelOptionsKey { get; set; }
+
         [MethodImpl(MethodImplOptions.PreserveSig | MethodImplOptions.InternalCall)]
         [DispId(9)]
         void DoLayout();
@@ -610,6 +712,39 @@ namespace Interop.i2GraphLayouts
     [InterfaceType(ComInterfaceType.InterfaceIsIDispatch)]
     public interface _DLinkConnectivityCluster
     {
+        [DispId(1)]
+        string TopLevelOptionsKey { get; set; }
+
+        [DispId(2)]
+        object Chart { get; set; }
+
+        [DispId(3)]
+        bool SelectClusters { get; set; }
+
+        [DispId(4)]
+        bool HideNonClusters { get; set; }
+
+        [DispId(5)]
+        string BindingStrengthAttribute { get; set; }
+
+        [DispId(6)]
+        string ClusterAttribute { get; set; }
+
+        [DispId(7)]
+        bool BindingStrengthFlag { get; set; }
+
+        [DispId(8)]
+        bool ClusterFlag { get; set; }
+
+        [DispId(9)]
+        double BindingStrengthThreshold { get; set; }
+
+        [DispId(10)]
+        LinkWeightType LinkWeightOption { get; set; }
+
+        [DispId(11)]
+        string LinkWeightAttribute { get; set; }
+
         [MethodImpl(MethodImplOptions.PreserveSig | MethodImplOptions.InternalCall)]
         [DispId(12)]
         void DoCluster();

@@ -236,7 +236,7 @@ namespace AxInterop.i2GraphLayouts {
             if (ocx == null) {
                 throw new AxHost.InvalidActiveXStateException("DoCircle", ActiveXInvokeKind.MethodInvoke);
             }
-            ocx.DoCircle();
+            ocx.DoLayout();
         }
 
         /// <summary>
@@ -510,7 +510,7 @@ namespace AxInterop.i2GraphLayouts {
             if (ocx == null) {
                 throw new AxHost.InvalidActiveXStateException("DoGrouping", ActiveXInvokeKind.MethodInvoke);
             }
-            ocx.DoGrouping();
+            ocx.DoLayout();
         }
 
         /// <summary>

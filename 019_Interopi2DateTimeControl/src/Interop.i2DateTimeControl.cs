@@ -143,7 +143,7 @@ namespace Interop.i2DateTimeControl
         
         public void Dispose()
         {
-            this.Finalize();
+            this.Release();
             GC.SuppressFinalize(this);
         }
     }
@@ -158,6 +158,27 @@ namespace Interop.i2DateTimeControl
     public interface _DateTime
     {
         
+        [DispId(1)]
+        string Format { get; set; }
+
+        [DispId(2)]
+        bool ShowDropDownCalendar { get; set; }
+
+        [DispId(3)]
+        System.DateTime DateTime { get; set; }
+
+        [DispId(4)]
+        bool FastEdit { get; set; }
+
+        [DispId(5)]
+        string FormattedDateTime { get; set; }
+
+        [DispId(-514)]
+        bool Enabled { get; set; }
+
+        [DispId(-512)]
+        stdole.StdFont Font { get; set; }
+
         /// <summary>
         /// -552 is the standard OLE dispatch id for AboutBox.
         /// </summary>
@@ -186,6 +207,29 @@ namespace Interop.i2DateTimeControl
     public class i2DateTimePickerClass : _DateTime, i2DateTimePicker, _DateTimeEvents_Event
     {
         
+        [DispId(1)]
+        public virtual extern string Format { [MethodImpl(MethodImplOptions.InternalCall)] get; [MethodImpl(MethodImplOptions.InternalCall)] set; }
+
+        [DispId(2)]
+        public virtual extern bool ShowDropDownCalendar { [MethodImpl(MethodImplOptions.InternalCall)] get; [MethodImpl(MethodImplOptions.InternalCall)] set; }
+
+        [DispId(3)]
+        public virtual extern System.DateTime DateTime { [MethodImpl(MethodImplOptions.InternalCall)] get; [MethodImpl(MethodImplOptions.InternalCall)] set; }
+
+        [DispId(4)]
+        public virtual extern bool FastEdit { [MethodImpl(MethodImplOptions.InternalCall)] get; [MethodImpl(MethodImplOptions.InternalCall)] set; }
+
+        [DispId(5)]
+        public virtual extern string FormattedDateTime { [MethodImpl(MethodImplOptions.InternalCall)] get; [MethodImpl(MethodImplOptions.InternalCall)] set; }
+
+        [DispId(-514)]
+        public virtual extern bool Enabled { [MethodImpl(MethodImplOptions.InternalCall)] get; [MethodImpl(MethodImplOptions.InternalCall)] set; }
+
+        [DispId(-512)]
+        public virtual extern stdole.StdFont Font { [MethodImpl(MethodImplOptions.InternalCall)] get; [MethodImpl(MethodImplOptions.InternalCall)] set; }
+
+        public virtual extern event _DateTimeEvents_DateTimeChangedEventHandler DateTimeChanged;
+
         [DispId(-552)]
         [MethodImpl(MethodImplOptions.PreserveSig | MethodImplOptions.InternalCall)]
         public virtual extern void AboutBox();

@@ -45,6 +45,42 @@ namespace Interop.lanvoNex
         [MethodImpl(MethodImplOptions.PreserveSig | MethodImplOptions.InternalCall)]
         [DispId(-552)]
         public virtual extern void AboutBox();
+
+        public virtual extern event _DLinkReadEvents_MouseDownDoEventHandler MouseDownDo;
+        public virtual extern event _DLinkReadEvents_MouseDownAfterEventHandler MouseDownAfter;
+        public virtual extern event _DLinkReadEvents_MouseUpDoEventHandler MouseUpDo;
+        public virtual extern event _DLinkReadEvents_MouseUpAfterEventHandler MouseUpAfter;
+        public virtual extern event _DLinkReadEvents_MouseDoubleClickDoEventHandler MouseDoubleClickDo;
+        public virtual extern event _DLinkReadEvents_MouseDoubleClickAfterEventHandler MouseDoubleClickAfter;
+        public virtual extern event _DLinkReadEvents_MouseDragStartDoEventHandler MouseDragStartDo;
+        public virtual extern event _DLinkReadEvents_MouseDragStartAfterEventHandler MouseDragStartAfter;
+        public virtual extern event _DLinkReadEvents_MouseDragOverDoEventHandler MouseDragOverDo;
+        public virtual extern event _DLinkReadEvents_MouseDragOverAfterEventHandler MouseDragOverAfter;
+        public virtual extern event _DLinkReadEvents_MouseDragFinishDoEventHandler MouseDragFinishDo;
+        public virtual extern event _DLinkReadEvents_MouseDragFinishAfterEventHandler MouseDragFinishAfter;
+        public virtual extern event _DLinkReadEvents_MouseDragEnterDoEventHandler MouseDragEnterDo;
+        public virtual extern event _DLinkReadEvents_MouseDragEnterAfterEventHandler MouseDragEnterAfter;
+        public virtual extern event _DLinkReadEvents_MouseDragLeaveDoEventHandler MouseDragLeaveDo;
+        public virtual extern event _DLinkReadEvents_MouseDragLeaveAfterEventHandler MouseDragLeaveAfter;
+        public virtual extern event _DLinkReadEvents_AddEndDoEventHandler AddEndDo;
+        public virtual extern event _DLinkReadEvents_AddEndAfterEventHandler AddEndAfter;
+        public virtual extern event _DLinkReadEvents_AddLinkDoEventHandler AddLinkDo;
+        public virtual extern event _DLinkReadEvents_AddLinkAfterEventHandler AddLinkAfter;
+        public virtual extern event _DLinkReadEvents_AttributeChangeAfterEventHandler AttributeChangeAfter;
+        public virtual extern event _DLinkReadEvents_IconTypeChangeDoEventHandler IconTypeChangeDo;
+        public virtual extern event _DLinkReadEvents_IconTypeChangeAfterEventHandler IconTypeChangeAfter;
+        public virtual extern event _DLinkReadEvents_AttributeChangeDoEventHandler AttributeChangeDo;
+        public virtual extern event _DLinkReadEvents_CurrentModeChangeAfterEventHandler CurrentModeChangeAfter;
+        public virtual extern event _DLinkReadEvents_PaletteChangeAfterEventHandler PaletteChangeAfter;
+        public virtual extern event _DLinkReadEvents_PaletteSelectionChangeAfterEventHandler PaletteSelectionChangeAfter;
+        public virtual extern event _DLinkReadEvents_SelectionChangeAfterEventHandler SelectionChangeAfter;
+        public virtual extern event _DLinkReadEvents_ModifiedSinceSaveAfterEventHandler ModifiedSinceSaveAfter;
+        public virtual extern event _DLinkReadEvents_CommandStateChangeAfterEventHandler CommandStateChangeAfter;
+        public virtual extern event _DLinkReadEvents_ChartItemTextEditDoEventHandler ChartItemTextEditDo;
+        public virtual extern event _DLinkReadEvents_ChartItemTextEditAfterEventHandler ChartItemTextEditAfter;
+        public virtual extern event _DLinkReadEvents_ChartItemTextConfirmDoEventHandler ChartItemTextConfirmDo;
+        public virtual extern event _DLinkReadEvents_ChartItemTextConfirmAfterEventHandler ChartItemTextConfirmAfter;
+        public virtual extern event _DLinkReadEvents_ChartItemTextCancelAfterEventHandler ChartItemTextCancelAfter;
     }
     
     /// <summary>

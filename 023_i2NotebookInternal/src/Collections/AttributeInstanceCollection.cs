@@ -20,5 +20,10 @@ namespace i2.Notebook.Internal.Collections
         {
             return model.InstanceId;
         }
+
+        public AttributeInstanceCollection()
+            : base(KeyProvider)
+        {
+        }
     }
 }

@@ -19,5 +19,10 @@ namespace i2.Notebook.Internal.Collections
         {
             return model.TypeId;
         }
+
+        public LinkTypeCollection()
+            : base(KeyProvider)
+        {
+        }
     }
 }

@@ -27,6 +27,11 @@ namespace i2.Notebook.Internal.Collections
             return model.PaletteId;
         }
 
+        public PaletteReferenceCollection()
+            : base(KeyProvider)
+        {
+        }
+
         /// <summary>
         /// Calls Add through the IMutableKeyedCollection interface, so that interface's
         /// implementation is the one invoked.
