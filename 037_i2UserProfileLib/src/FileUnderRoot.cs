@@ -429,8 +429,7 @@ namespace i2.UserProfileLib
                 if (StoreFileExist)
                 {
                     FileUnderRoot userFile = this.ToUserFile();
-                    return (userFile != null) && userFile.File.Exists &&
-                           (this.fileLength == userFile.fileLength && this.crcValue == userFile.CRC);
+                    return (userFile != null) && userFile.File.Exists && userFile.ValidateLenCRC();
                 }
                 // store file doesn't exists
                 return true;
