@@ -68,10 +68,10 @@ namespace i2.iLink.Http.Resources
                     // then make sure the problems are fixed, not ignored.
                     retVal = rawString;
                     // The fallback substitutes "{0}", "{1}" and so on by plain text replacement,
-                    // using the original args.
-                    for (int jj = 0; jj < args.Length; ++jj)
+                    // using the same argument texts as String.Format.
+                    for (int jj = 0; jj < stringArgs.Length; ++jj)
                     {
-                        retVal = retVal.Replace("{" + jj + "}", args[jj].ToString());
+                        retVal = retVal.Replace("{" + jj + "}", stringArgs[jj]);
                     };
                 };
 

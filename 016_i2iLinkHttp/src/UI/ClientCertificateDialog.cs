@@ -56,7 +56,7 @@ namespace i2.iLink.Http.UI
         // The certificate travels on the item's Tag, and SelectedCertificate reads it back from
         // there.
         lvwItem.Tag = certificate;
-        if (lvwCertificates.Items.Count == 1)
+        if (lvwCertificates.Items.Count == 0)
         {
           lvwItem.Selected = true;
         }
