@@ -1032,46 +1032,16 @@ namespace i2.Windows.Forms
 		}
 		
 		/// <summary>
-		/// The Graphics may not be used between GetHdc and ReleaseHdc. The DC colours and font are
-		/// restored before the DC is released.
+		/// TextRenderer draws as DrawText does, with the same flags, given the font and colours
+		/// that DrawText would take from the device context.
 		/// </summary>
 		private void DrawUntrimmedString(Graphics g, string text, Font textFont, Color backColor, Color foreColor,Win32.Rect drawRect, Win32.DrawTextFormatFlags formatFlags)
 		{
 			drawRect.Left = drawRect.Left + 1;
 			drawRect.Right = drawRect.Right - 1;
 
-			IntPtr hdc = g.GetHdc();
-			HandleRef robject = new HandleRef(this, hdc);
-
-			int oldBkColor = Win32.Gdi32.SetBackColor(robject, ColorTranslator.ToWin32(backColor));
-			int oldForeColor = Win32.Gdi32.SetForeColor(robject, ColorTranslator.ToWin32(foreColor));
-			IntPtr oldFont = IntPtr.Zero;
-			IntPtr drawFont = textFont.ToHfont();
-						
-			try
-			{
-				oldFont = Win32.Gdi32.SelectObject(robject, drawFont);
-						
-				Win32.User32.DrawText(robject, text,
-					-1, ref drawRect, 
-					formatFlags );
-			}
-			finally
-			{
-				Win32.Gdi32.SetBackColor(robject, oldBkColor);
-				Win32.Gdi32.SetForeColor(robject, oldForeColor);
-
-				// The font is deselected and deleted only if SelectObject ran, which is when
-				// oldFont is set.
-				if(oldFont != IntPtr.Zero)
-				{
-					Win32.Gdi32.SelectObject(robject, oldFont);
-					Win32.Gdi32.DeleteObject(new HandleRef(this, drawFont));
-				}
-
-				g.ReleaseHdc(hdc);
-			}
-
+			TextRenderer.DrawText(g, text, textFont, drawRect.ToRectangle(), foreColor, backColor,
+				(TextFormatFlags)formatFlags | TextFormatFlags.NoPadding);
 		}
 
 		/// <summary>
@@ -1091,63 +1061,36 @@ namespace i2.Windows.Forms
 			Win32.Rect calcRect = drawRect;
 			drawRect.Left = drawRect.Left + 1;
 			drawRect.Right = drawRect.Right - 1;
-			
-			IntPtr hdc = g.GetHdc();
-			HandleRef robject = new HandleRef(this, hdc);
-			int oldBkColor = Win32.Gdi32.SetBackColor(robject, ColorTranslator.ToWin32(backColor));
-			int oldForeColor = Win32.Gdi32.SetForeColor(robject, ColorTranslator.ToWin32(foreColor));
-			IntPtr oldFont = IntPtr.Zero;
-			IntPtr drawFont = textFont.ToHfont();
-			
-			try
-			{				
-				oldFont = Win32.Gdi32.SelectObject(robject, drawFont);
-				
-				Win32.User32.DrawText(robject, text,
-					-1, ref calcRect, 
-					formatFlags | Win32.DrawTextFormatFlags.CalculateRect);
 
-				// Empty text is drawn as is, with no ellipsis and no Trimmed event.
-				if(text.Length == 0 || calcRect.Right < drawRect.Right)
-				{
-					Win32.User32.DrawText(robject, text,
-						-1, ref drawRect, 
-						formatFlags );
-				}
-				else
-				{
-					switch(m_trimmingStyle)
-					{
-						case StringEllipsis.Character:
-							formatFlags |= Win32.DrawTextFormatFlags.EndEllipsis;
-							break;
-						case StringEllipsis.Word:
-							formatFlags |= Win32.DrawTextFormatFlags.WordEllipsis;
-							break;
-						case StringEllipsis.Path:
-							formatFlags |= Win32.DrawTextFormatFlags.PathEllipsis;
-							break;
-					}
+			// The measured width from the left of the full rectangle gives the right edge of the text.
+			calcRect.Right = calcRect.Left + TextRenderer.MeasureText(g, text, textFont, calcRect.ToRectangle().Size,
+				(TextFormatFlags)formatFlags | TextFormatFlags.NoPadding).Width;
 
-					Win32.User32.DrawText(robject, text,
-						-1, ref drawRect, 
-						formatFlags );
-
-					OnTrimmed(EventArgs.Empty);
-				}
-			}
-			finally
+			// Empty text is drawn as is, with no ellipsis and no Trimmed event.
+			if(text.Length == 0 || calcRect.Right < drawRect.Right)
 			{
-				Win32.Gdi32.SetBackColor(robject, oldBkColor);
-				Win32.Gdi32.SetForeColor(robject, oldForeColor);
-
-				if(oldFont != IntPtr.Zero)
+				TextRenderer.DrawText(g, text, textFont, drawRect.ToRectangle(), foreColor, backColor,
+					(TextFormatFlags)formatFlags | TextFormatFlags.NoPadding);
+			}
+			else
+			{
+				switch(m_trimmingStyle)
 				{
-					Win32.Gdi32.SelectObject(robject, oldFont);
-					Win32.Gdi32.DeleteObject(new HandleRef(this, drawFont));
+					case StringEllipsis.Character:
+						formatFlags |= Win32.DrawTextFormatFlags.EndEllipsis;
+						break;
+					case StringEllipsis.Word:
+						formatFlags |= Win32.DrawTextFormatFlags.WordEllipsis;
+						break;
+					case StringEllipsis.Path:
+						formatFlags |= Win32.DrawTextFormatFlags.PathEllipsis;
+						break;
 				}
 
-				g.ReleaseHdc(hdc);
+				TextRenderer.DrawText(g, text, textFont, drawRect.ToRectangle(), foreColor, backColor,
+					(TextFormatFlags)formatFlags | TextFormatFlags.NoPadding);
+
+				OnTrimmed(EventArgs.Empty);
 			}
 		}
 
@@ -1172,20 +1115,15 @@ namespace i2.Windows.Forms
 
 			using(Graphics g = this.CreateGraphics())
 			{
-				IntPtr hdc=g.GetHdc();
-				HandleRef robject = new HandleRef(this, hdc);
-				
 				for(int i = 0; i < m_items.Count; i++)
 				{
 					ComboBoxItem item = m_items[i];
 					if(item.Text.Length > 0)
 					{
-						// The measuring rectangle starts at the client origin, so after
-						// CalculateRect its Right is the text width.
+						// The measuring rectangle starts at the client origin, so its Right
+						// becomes the text width.
 						Win32.Rect calcRect  = (Win32.Rect) this.ClientRectangle;
 						Font textFont = null;
-						IntPtr oldFont=IntPtr.Zero;
-						IntPtr drawFont = IntPtr.Zero;
 						Win32.DrawTextFormatFlags formatFlags = Win32.DrawTextFormatFlags.CenterVertically |  
 							Win32.DrawTextFormatFlags.SingleLine | Win32.DrawTextFormatFlags.NoClipping |
 							Win32.DrawTextFormatFlags.NoPrefix;
@@ -1206,23 +1144,11 @@ namespace i2.Windows.Forms
 								textFont = this.Font;
 							}
 
-							// ToHfont makes a new GDI font that must be deleted after it is
-							// deselected. This happens in the finally block.
-							drawFont = textFont.ToHfont();
-							oldFont = Win32.Gdi32.SelectObject(robject, drawFont);
-							
-							Win32.User32.DrawText(robject, item.Text,
-								-1, ref calcRect, 
-								formatFlags | Win32.DrawTextFormatFlags.CalculateRect);
+							calcRect.Right = calcRect.Left + TextRenderer.MeasureText(g, item.Text, textFont,
+								calcRect.ToRectangle().Size, (TextFormatFlags)formatFlags | TextFormatFlags.NoPadding).Width;
 						}
 						finally
 						{
-							if(oldFont != IntPtr.Zero)
-							{
-								Win32.Gdi32.SelectObject(robject, oldFont);
-								Win32.Gdi32.DeleteObject(new HandleRef(this, drawFont));
-							}
-							
 							if(item.IsTitle && textFont!=null)
 							{
 								textFont.Dispose();
@@ -1234,10 +1160,6 @@ namespace i2.Windows.Forms
 						stringWidth = Math.Max(calcRect.Right, stringWidth);
 					}
 				}
-			
-
-
-				g.ReleaseHdc(hdc);
 			}			
 
 			result = result + stringWidth + scrollBarSize;
@@ -1271,16 +1193,12 @@ namespace i2.Windows.Forms
 
 			using(Graphics g = this.CreateGraphics())
 			{
-				IntPtr hdc=g.GetHdc();
-				HandleRef robject = new HandleRef(this, hdc);
 				{
 					ComboBoxItem item = m_items[index];
 					if(item.Text.Length > 0)
 					{
 						Win32.Rect calcRect  = (Win32.Rect) this.ClientRectangle;
 						Font textFont = null;
-						IntPtr oldFont=IntPtr.Zero;
-						IntPtr drawFont = IntPtr.Zero;
 						Win32.DrawTextFormatFlags formatFlags = Win32.DrawTextFormatFlags.CenterVertically |  
 							Win32.DrawTextFormatFlags.SingleLine | Win32.DrawTextFormatFlags.NoClipping |
 							Win32.DrawTextFormatFlags.NoPrefix;
@@ -1300,28 +1218,16 @@ namespace i2.Windows.Forms
 							{
 								textFont = this.Font;
 							}
-							
-							drawFont = textFont.ToHfont();
-							oldFont = Win32.Gdi32.SelectObject(robject, drawFont);
-							
-							Win32.User32.DrawText(robject, item.Text,
-								-1, ref calcRect, 
-								formatFlags | Win32.DrawTextFormatFlags.CalculateRect);
+
+							calcRect.Right = calcRect.Left + TextRenderer.MeasureText(g, item.Text, textFont,
+								calcRect.ToRectangle().Size, (TextFormatFlags)formatFlags | TextFormatFlags.NoPadding).Width;
 						}
 						finally
 						{
-							if(oldFont != IntPtr.Zero)
-							{
-								Win32.Gdi32.SelectObject(robject, oldFont);
-								Win32.Gdi32.DeleteObject(new HandleRef(this, drawFont));
-							}
-							
 							if(item.IsTitle && textFont != null)
 							{
 								textFont.Dispose();
 							}
-							
-							g.ReleaseHdc(hdc);
 						}
 
 						stringWidth = calcRect.Right + 6;

@@ -78,7 +78,7 @@ namespace i2.Windows.Forms
 		{
 			get
 			{
-				ComboBox owner = m_owner;
+				System.Windows.Forms.ComboBox owner = m_owner;
 				return owner.Items.Count;
 			}
 		}
@@ -164,12 +164,12 @@ namespace i2.Windows.Forms
 		{
 			get
 			{
-				ComboBox owner = m_owner;
+				System.Windows.Forms.ComboBox owner = m_owner;
 				return (ComboBoxItem)owner.Items[index];
 			}
 			set
 			{
-				ComboBox owner = m_owner;
+				System.Windows.Forms.ComboBox owner = m_owner;
 				owner.Items[index] = value;
 
 				// A set or insert passes only the changed index to the width calculation, while
@@ -213,7 +213,7 @@ namespace i2.Windows.Forms
 
 		public virtual void Clear()
 		{
-			ComboBox owner = m_owner;
+			System.Windows.Forms.ComboBox owner = m_owner;
 			owner.Items.Clear();
 			// The owner's last valid index is refreshed once the list is empty, so it is not left
 			// pointing at a removed item.
@@ -237,7 +237,7 @@ namespace i2.Windows.Forms
 
 		public virtual bool Contains(ComboBoxItem item)
 		{
-			ComboBox owner = m_owner;
+			System.Windows.Forms.ComboBox owner = m_owner;
 			return owner.Items.Contains(item);
 		}
 
@@ -253,7 +253,7 @@ namespace i2.Windows.Forms
 
 		public virtual int IndexOf(ComboBoxItem item)
 		{
-			ComboBox owner = m_owner;
+			System.Windows.Forms.ComboBox owner = m_owner;
 			return owner.Items.IndexOf(item);
 		}
 
@@ -273,7 +273,7 @@ namespace i2.Windows.Forms
 
 		public virtual ComboBoxItem Insert(int index, ComboBoxItem item)
 		{
-			ComboBox owner = m_owner;
+			System.Windows.Forms.ComboBox owner = m_owner;
 			// The owner is assigned before the item enters the list, so the item already has it
 			// when the owner's list holds it.
 			item.SetOwner(m_owner);
@@ -306,7 +306,7 @@ namespace i2.Windows.Forms
 
 		public virtual void Remove(ComboBoxItem item)
 		{
-			ComboBox owner = m_owner;
+			System.Windows.Forms.ComboBox owner = m_owner;
 			owner.Items.Remove(item);
 
 			if (m_owner.AutoSizeDropDownWidth)
@@ -315,7 +315,7 @@ namespace i2.Windows.Forms
 
 		public virtual void RemoveAt(int index)
 		{
-			ComboBox owner = m_owner;
+			System.Windows.Forms.ComboBox owner = m_owner;
 			owner.Items.RemoveAt(index);
 
 			if (m_owner.AutoSizeDropDownWidth)
@@ -344,7 +344,7 @@ namespace i2.Windows.Forms
 
 		public virtual void AddRange(ComboBoxItem[] items)
 		{
-			ComboBox owner = m_owner;
+			System.Windows.Forms.ComboBox owner = m_owner;
 			for (int i = 0; i < items.Length; i++)
 				items[i].SetOwner(m_owner);
 			owner.Items.AddRange(items);

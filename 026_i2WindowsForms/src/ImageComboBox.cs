@@ -10,7 +10,7 @@ namespace i2.Windows.Forms
   /// Owner-drawn combo box that puts an ImageList image beside each ImageComboBoxItem, greys items
   /// when disabled and can show tips for entries wider than the list.
   /// </summary>
-  public class ImageComboBox : ComboBox
+  public class ImageComboBox : System.Windows.Forms.ComboBox
   {
     /// <summary>
     /// Initializes a new instance of the ImageComboBox class.

@@ -8,6 +8,11 @@ using i2.Windows.Forms.Win32;
 using System.Runtime.CompilerServices;
 using System.Runtime.InteropServices;
 using System.Security.Permissions;
+using HeaderItem = i2.Windows.Forms.ListViewHeaderToolTipHelper.NativeMethods.HeaderItem;
+using HeaderItemFlags = i2.Windows.Forms.ListViewHeaderToolTipHelper.NativeMethods.HeaderItemFlags;
+using HeaderItemFormatFlags = i2.Windows.Forms.ListViewHeaderToolTipHelper.NativeMethods.HeaderItemFormatFlags;
+using HeaderMessage = i2.Windows.Forms.ListViewHeaderToolTipHelper.NativeMethods.HeaderMessage;
+using ListViewMessage = i2.Windows.Forms.ListViewHeaderToolTipHelper.NativeMethods.ListViewMessage;
 
 namespace i2.Windows.Forms
 {

@@ -247,7 +247,7 @@ namespace i2.Windows.Forms
 
         #region Native methods
 
-        private class NativeMethods
+        internal class NativeMethods
         {
             // ReSharper disable UnusedMember.Local
             // ReSharper disable FieldCanBeMadeReadOnly.Local

@@ -68,8 +68,8 @@ namespace i2.Windows.Forms
 						try
 						{
 							childControl.RightToLeft = RightToLeft.Yes;
-							if (childControl is ListView)
-								((ListView)childControl).RightToLeftLayout = true;
+							if (childControl is System.Windows.Forms.ListView)
+								((System.Windows.Forms.ListView)childControl).RightToLeftLayout = true;
 							if( childControl is TabControl)
 								((TabControl)childControl).RightToLeftLayout = true;
 						}

@@ -8,6 +8,8 @@ namespace i2.Windows.Forms
     None      = 0,
     Character = 3,
     Word      = 4,
-    Path      = 5
+    Path      = 5,
+    // The name the importer form uses for Character trimming, which ends in an ellipsis.
+    EndEllipsis = Character
   }
 }

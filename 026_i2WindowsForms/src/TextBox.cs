@@ -66,7 +66,9 @@ namespace i2.Windows.Forms
 		/// <param name="e"></param>
 		protected override void OnForeColorChanged(EventArgs e)
 		{
-			if (DesignMode == true) 
+			// The base constructor can set ForeColor before this constructor has made the
+			// validator; that colour is recorded as the valid colour once the validator exists.
+			if ((DesignMode == true) || (m_validator == null)) 
 			{
 				base.OnForeColorChanged(e);
 			}
@@ -231,72 +233,24 @@ namespace i2.Windows.Forms
 				// Check the message
 				switch (m.Msg) 
 				{
-					// Painting is done once into an offscreen bitmap that is then copied to the
-					// screen, so the base text, trimmed text and border never show separately.
+					// The edit control paints its text straight onto the window (the device context
+					// in WParam is not used here), so the trimmed text and the border go on top.
 					case Messages.WM_PAINT:
 						if (DesignMode == false) 
 						{
 							// Set the appropriate text color
 							SetForeColor();
 
-							// Setup for our completion and double-buffering (img)
-							Win32.PaintStruct structPs;
-							IntPtr hdc = Win32.User32.BeginPaint(new 
-														  HandleRef(this, m.HWnd), 
-														  out structPs);
-
-							try 
+							// Let the original handler paint, then perform our own painting
+							base.WndProc(ref m);
+							using (Graphics dc = Graphics.FromHwnd(m.HWnd)) 
 							{
-								// Create a graphics object of the DC, create our img and graphics object
-								// for double buffering, then let the original handler paint to the img DC.
-								using (Graphics dc = Graphics.FromHdc(hdc)) 
+								using (PaintEventArgs ePaint = new PaintEventArgs(dc, ClientRectangle)) 
 								{
-									using (Bitmap img = new Bitmap(ClientRectangle.Width, 
-										ClientRectangle.Height, dc)) 
-									{
-										using (Graphics imgGraphics = Graphics.FromImage(img))  
-                                        {
-											// Create a PaintEvent to use our Graphics object
-                                            using (PaintEventArgs ePaint = new PaintEventArgs(imgGraphics, 
-												ClientRectangle)) 
-											{
-												// Clear background
-                                                if ((Enabled == false) || (ReadOnly == true))
-                                                    imgGraphics.Clear(SystemColors.Control);
-                                                else
-                                                    imgGraphics.Clear(BackColor);
-
-												// Let the original handler paint the img DC.
-                                                // This prevents flickering.
-                                                IntPtr imgHdc = imgGraphics.GetHdc();
-                                                // The edit control paints into the DC passed in
-                                                // WParam when one is given, so its own text is drawn
-                                                // into the bitmap rather than onto the screen.
-                                                m.WParam = imgHdc;
-                                                base.WndProc(ref m);
-                                                // The HDC must be released before OnPaint, because
-                                                // DrawTrimmedString calls GetHdc on this same
-                                                // Graphics, and a Graphics cannot draw while its HDC
-                                                // is held.
-                                                imgGraphics.ReleaseHdc(imgHdc);
-
-												// Perform our own painting
-                                                OnPaint(ePaint);
-                                            }
-
-											// Blit the img DC onto the control, flicker free
-                                            dc.DrawImage(img, 0, 0);
-                                        }
-									}
+									OnPaint(ePaint);
 								}
 							}
-							finally 
-							{
-								// End the painting
-								Win32.User32.EndPaint(new HandleRef(this, m.HWnd), ref structPs);
-							}
-							// We've already performed the OnPaint. Don't call the original, it will
-							// overwrite our completed image
+							// We've already performed the OnPaint. Don't call the original again
 							callOriginal = false;
 						}
 						break;
@@ -414,77 +368,49 @@ namespace i2.Windows.Forms
 						format |= Win32.DrawTextFormatFlags.RightToLeft;
 					}
 
-					// The HDC is held until the finally block, and g cannot be used by GDI+ until
-					// it is released.
-					IntPtr hdc = g.GetHdc();
-					HandleRef hrDC = new HandleRef(this, hdc);
-					int oldBackColor, oldTextColor;
-
-					// Set the text back color
+					// TextRenderer draws as DrawText does, with the same flags, given the font and
+					// the colours DrawText would take from the device context.
+					Color backColor = BackColor;
+					Color textColor = ForeColor;
 					if ((Enabled == false) || (ReadOnly == true))
 					{
-						oldBackColor = Win32.Gdi32.SetBackColor(hrDC, ColorTranslator.ToWin32(SystemColors.Control));
-						oldTextColor = Win32.Gdi32.SetForeColor(hrDC, ColorTranslator.ToWin32(SystemColors.GrayText));
-					}
-					else
-					{
-						oldBackColor = Win32.Gdi32.SetBackColor(hrDC, ColorTranslator.ToWin32(BackColor));
-						oldTextColor = Win32.Gdi32.SetForeColor(hrDC, ColorTranslator.ToWin32(ForeColor));
+						backColor = SystemColors.Control;
+						textColor = SystemColors.GrayText;
 					}
 
-					IntPtr hf = IntPtr.Zero;
-					// ToHfont creates a new GDI font owned by this method. It is deleted only
-					// after the previous font has been selected back, because a font still
-					// selected into a DC should not be deleted.
-					IntPtr hFont = Font.ToHfont();
+					// Measure once to check if trimming is necessary
+					Size textSize = TextRenderer.MeasureText(g, txt, Font, paintRc.ToRectangle().Size, 
+						(TextFormatFlags)format | TextFormatFlags.NoPadding);
 
-					try
+					// Empty text is never trimmed. paintRc is the unadjusted client rectangle, so
+					// its Left plus the text width is where the text ends.
+					m_isTrimmed = txt.Length > 0 && paintRc.Left + textSize.Width >= rc.Right ? true : false;
+
+					// Prepare for trimming if needed
+					if (m_isTrimmed == true)
 					{
-						// Select the text font so the DrawText function knows what to draw with.
-						hf = Win32.Gdi32.SelectObject(hrDC, hFont);
-
-						// Call once to check if trimming is necessary
-						Win32.User32.DrawText(hrDC, txt, -1, ref paintRc, format | 
-												Win32.DrawTextFormatFlags.CalculateRect);
-
-						// Empty text is never trimmed. paintRc was measured from the unadjusted
-						// client rectangle, so its Right is the text width.
-						m_isTrimmed = txt.Length > 0 && paintRc.Right >= rc.Right ? true : false;
-
-						// Prepare for trimming if needed
-						if (m_isTrimmed == true)
+						switch (m_trimmingStyle)
 						{
-							switch (m_trimmingStyle)
-							{
-								case StringEllipsis.Character:
-									format |= Win32.DrawTextFormatFlags.EndEllipsis;
-									break;
-								case StringEllipsis.Word:
-									format |= Win32.DrawTextFormatFlags.WordEllipsis;
-									break;
-								case StringEllipsis.Path:
-									format |= Win32.DrawTextFormatFlags.PathEllipsis;
-									break;
-							}
-							// Draw the trimmed string.
-							Win32.User32.DrawText(hrDC, txt, -1, ref rc, format);
-							// Raised on every unfocused paint while the text does not fit, not
-							// once per text change, so handlers may run many times.
-							OnTrimmed(EventArgs.Empty);
+							case StringEllipsis.Character:
+								format |= Win32.DrawTextFormatFlags.EndEllipsis;
+								break;
+							case StringEllipsis.Word:
+								format |= Win32.DrawTextFormatFlags.WordEllipsis;
+								break;
+							case StringEllipsis.Path:
+								format |= Win32.DrawTextFormatFlags.PathEllipsis;
+								break;
 						}
-					}
-					finally
-					{
-						// Reset the device context stuff
-						Win32.Gdi32.SetBackColor(hrDC, oldBackColor);
-						Win32.Gdi32.SetForeColor(hrDC, oldTextColor);
-
-						if (hf != IntPtr.Zero)
+						// Draw the trimmed string in place of the text the edit control painted.
+						using (Brush backBrush = new SolidBrush(backColor))
 						{
-							Win32.Gdi32.SelectObject(hrDC, hf);
-							Win32.Gdi32.DeleteObject(new HandleRef(this, hFont));
+							g.FillRectangle(backBrush, ClientRectangle);
 						}
-						g.ReleaseHdc(hdc);
+						TextRenderer.DrawText(g, txt, Font, rc.ToRectangle(), textColor, backColor, 
+							(TextFormatFlags)format | TextFormatFlags.NoPadding);
+						// Raised on every unfocused paint while the text does not fit, not
+						// once per text change, so handlers may run many times.
+						OnTrimmed(EventArgs.Empty);
 					}
 					break;
 				// With no trimming style the edit control's own text is left alone and IsTrimmed
@@ -732,212 +658,66 @@ namespace i2.Windows.Forms
 		}
 
 		/// <summary>
-		/// Sets the autocomplete objects compound list, flags and enable state
+		/// Sets the autocomplete list, flags and enable state of the text box
 		/// </summary>
 		/// <param name="enabled"><c>true</c> to enable, <c>false</c> to disable</param>
+		/// <remarks>The autocomplete of the base text box does what the shell autocomplete object
+		/// does, and it needs no COM object.</remarks>
 		private void SetAutoComplete(bool enabled)
 		{
-			// Create the autocomplete object and save its interface
-			Win32.UCOMIAutoComplete2 autoComplete = 
-				GetAutoCompleteObject(Win32.Shell32.AutoCompleteClsid) as Win32.UCOMIAutoComplete2;
-			// A new autocomplete object is created on every call, even when disabling.
-			if (autoComplete == null)
-				throw new TypeLoadException("Unable to create autocomplete object.");
+			AutoCompleteMode mode = AutoCompleteMode.None;
 
-			// Create a list 
-			object autoCompleteList = GetAutoCompleteList();
-			if (autoCompleteList == null)
-				throw new NullReferenceException("The autocomplete list cannot be null.");
-
-			/* Nessecary for when user is dynamically changing the autocomplete parameters at run time 
-			(like adding or removing autocompletion types) and want to keep constant the text for FromInput
-			combo boxes */
-			autoComplete.Init(new HandleRef(this, this.Handle), autoCompleteList, 
-				null, m_autocompleteFormat);
-		
-			// Apply the flags if enabling autocomplete
+			// Apply the flags and the list if enabling autocomplete
 			if (enabled == true)
 			{
-				// Get the flags
-				Win32.AutoCompleteFlags flags = Win32.AutoCompleteFlags.Default;
-				// Each TextBoxAutoCompleteFlags bit is mapped to its Win32 counterpart one by one;
-				// any other bit is dropped.
-				if (((int)m_autocompleteFlags & 
-					(int)TextBoxAutoCompleteFlags.AutoAppend) != 0) 
+				bool append = (m_autocompleteFlags & TextBoxAutoCompleteFlags.AutoAppend) != 0;
+				bool suggest = (m_autocompleteFlags & TextBoxAutoCompleteFlags.AutoSuggest) != 0;
+				// Without either flag the standard behaviour applies, which appends the completion.
+				if (suggest == true)
 				{
-					flags |= Win32.AutoCompleteFlags.AutoAppend;
+					mode = (append == true) ? AutoCompleteMode.SuggestAppend : AutoCompleteMode.Suggest;
 				}
-				if (((int)m_autocompleteFlags & 
-					(int)TextBoxAutoCompleteFlags.AutoSuggest) != 0) 
+				else
 				{
-					flags |= Win32.AutoCompleteFlags.AutoSuggest;
+					mode = AutoCompleteMode.Append;
 				}
-				if (((int)m_autocompleteFlags & 
-					(int)TextBoxAutoCompleteFlags.FilterPrefixes) != 0) 
-				{
-					flags |= Win32.AutoCompleteFlags.FilterPrefixes;
-				}
-				if (((int)m_autocompleteFlags & 
-					(int)TextBoxAutoCompleteFlags.RightToLeft) != 0) 
-				{
-					flags |= Win32.AutoCompleteFlags.RightToLeft;
-				}
-				if (((int)m_autocompleteFlags & 
-					(int)TextBoxAutoCompleteFlags.Search) != 0) 
-				{
-					flags |= Win32.AutoCompleteFlags.Search;
-				}
-				if (((int)m_autocompleteFlags & 
-					(int)TextBoxAutoCompleteFlags.UpDownKeyDropsList) != 0) 
-				{
-					flags |= Win32.AutoCompleteFlags.UpDownKeyDropsList;
-				}
-				if (((int)m_autocompleteFlags & 
-					(int)TextBoxAutoCompleteFlags.UseTab) != 0) 
-				{
-					flags |= Win32.AutoCompleteFlags.UseTab;
-				}
-
-				// Set the flags
-				if (flags != Win32.AutoCompleteFlags.Default)
-				{
-					autoComplete.SetOptions(flags);
-				}
+				AutoCompleteSource = GetAutoCompleteSource();
 			}
 
 			// Enable/disable
-			autoComplete.Enable(enabled);
+			AutoCompleteMode = mode;
 
 			// Save state
 			m_autocompleteEnabled = enabled;
-
-            // Release COM objects.
-			Marshal.ReleaseComObject(autoCompleteList);
-            Marshal.ReleaseComObject(autoComplete);
 		}
 
 		/// <summary>
-		/// Gets an autocompletion interface to a COM component
+		/// Chooses the list the completions come from: the custom list, else the file system (the
+		/// shell namespace), else the history, else the most recently used list.
 		/// </summary>
-		/// <param name="clsid">Class identifier</param>
-		/// <returns></returns>
-		private object GetAutoCompleteObject(Guid clsid)
+		private AutoCompleteSource GetAutoCompleteSource()
 		{
-			return Activator.CreateInstance(Type.GetTypeFromCLSID(clsid, true));
-		}
-
-		/// <summary>
-		/// Creates various objects for the autocomplete list (custom, history, mru, shell)
-		/// </summary>
-		/// <returns>
-		/// Autocomplete list object with specific list types appended
-		/// </returns>
-		private object GetAutoCompleteList()
-		{
-			// Create the autocompletion list object and save its interface
-			Win32.UCOMIObjMgr autoCompleteList = 
-				GetAutoCompleteObject(Win32.Shell32.AutoCompleteListCompoundClsid) as 
-                Win32.UCOMIObjMgr;
-			if (autoCompleteList == null)
-				throw new TypeLoadException("Unable to create autocomplete compound list object.");
-
-			// Check for custom autocompletion list and add it to the compound list if needed
 			if ((m_autocompleteListType & TextBoxAutoCompleteListTypes.Custom) != 0)
 			{
-				// Create a custom list
-                TextBoxAutoCompleteCustomList customList = new TextBoxAutoCompleteCustomList(m_autocompleteCustomList);
-				// Add the list to our collection
-				autoCompleteList.Append(customList);
-				// Note we DON'T release our custom list object coz it will crash on the call to Marshal.ReleaseComObject!
+				AutoCompleteCustomSource.Clear();
+				AutoCompleteCustomSource.AddRange(m_autocompleteCustomList);
+				return AutoCompleteSource.CustomSource;
 			}
-
-			// Clipboard history list?
-			if ((m_autocompleteListType & TextBoxAutoCompleteListTypes.History) != 0)
-			{
-				// Create the clipboard history list
-				object clipboardList = GetAutoCompleteObject(Win32.Shell32.AutoCompleteListHistoryClsid);
-                if (clipboardList == null)
-                    throw new System.InvalidCastException("Unable to retrieve autocomplete list interface.");
-
-                // Add it to our collection
-				autoCompleteList.Append(clipboardList);
-
-                // Release object.
-                Marshal.ReleaseComObject(clipboardList);
-			}
-
-			// Clipboard MRU list?
-			if ((m_autocompleteListType & TextBoxAutoCompleteListTypes.MostRecentlyUsed) != 0)
-			{
-				// Create the clipboard MRU list
-				object clipboardList = GetAutoCompleteObject(Win32.Shell32.AutoCompleteListMruClsid);
-                if (clipboardList == null)
-                    throw new System.InvalidCastException("Unable to retrieve autocomplete list interface.");
-
-                // Add it to our collection
-				autoCompleteList.Append(clipboardList);
-
-                // Release object.
-                Marshal.ReleaseComObject(clipboardList);
-			}
-
-			// The specific type?
 			if ((m_autocompleteListType & TextBoxAutoCompleteListTypes.ShellNamespace) != 0)
 			{
-				// Get the parameters for the specific type
-				Win32.AutoCompleteListFlags flags = Win32.AutoCompleteListFlags.Default;
-				// The list flags are read only here, so they matter only for the ShellNamespace
-				// list type.
-				if ((m_autocompleteListFlags & TextBoxAutoCompleteListFlags.CurrentDirectory) != 0)
-				{
-					flags |= Win32.AutoCompleteListFlags.CurrentDirectory;
-				}
-				if ((m_autocompleteListFlags & TextBoxAutoCompleteListFlags.Desktop) != 0)
-				{
-					flags |= Win32.AutoCompleteListFlags.Desktop;
-				}
-				if ((m_autocompleteListFlags & TextBoxAutoCompleteListFlags.Favorites) != 0)
-				{
-					flags |= Win32.AutoCompleteListFlags.Favorites;
-				}
+				// The list flags matter only for the shell namespace list.
 				if ((m_autocompleteListFlags & TextBoxAutoCompleteListFlags.FileSystemDirectories) != 0)
 				{
-					flags |= Win32.AutoCompleteListFlags.FileSystemDirectories;
+					return AutoCompleteSource.FileSystemDirectories;
 				}
-				if ((m_autocompleteListFlags & TextBoxAutoCompleteListFlags.FileSystemOnly) != 0)
-				{
-					flags |= Win32.AutoCompleteListFlags.FileSystemOnly;
-				}
-				if ((m_autocompleteListFlags & TextBoxAutoCompleteListFlags.MyComputer) != 0)
-				{
-					flags |= Win32.AutoCompleteListFlags.MyComputer;
-				}
-				
-				// Create the specific list
-				object shellList = 
-					GetAutoCompleteObject(Win32.Shell32.AutoCompleteListShellClsid);
-				Win32.UCOMIACList2 listFlags = shellList as Win32.UCOMIACList2;
-				if (listFlags == null)
-					throw new InvalidCastException("Unable to retrieve autocomplete list interface.");
-
-				// Apply the shell namespace autocompletion flags
-				if (flags != Win32.AutoCompleteListFlags.Default)
-				{
-					listFlags.SetOptions(flags);
-				}
-
-				// Add the list to our collection
-				autoCompleteList.Append(shellList);
-
-                // Release objects.
-                Marshal.ReleaseComObject(listFlags);
-                Marshal.ReleaseComObject(shellList);
+				return AutoCompleteSource.FileSystem;
 			}
-
-			// Return the list
-			return autoCompleteList;
+			if ((m_autocompleteListType & TextBoxAutoCompleteListTypes.History) != 0)
+			{
+				return AutoCompleteSource.HistoryList;
+			}
+			return AutoCompleteSource.RecentlyUsedList;
 		}
-
 		/// <summary>
 		/// Gets or sets the configuration of trimming for the text box control.
 		/// </summary>
