@@ -1,6 +1,7 @@
 namespace Interop.cyriRo {
     using System.Runtime.CompilerServices;
     using System.Runtime.InteropServices;
+    using System.Runtime.InteropServices.ComTypes;
 
     /// <summary>
     /// FHidden only hides the interface from type-library browsers; it is still callable, and its

@@ -6,6 +6,7 @@ namespace Interop.cyriRo
     using System.Runtime.CompilerServices;
     using System.Runtime.InteropServices;
     using System.Runtime.InteropServices.ComTypes;
+    using FILETIME = System.Runtime.InteropServices.ComTypes.FILETIME;
     using System.Security;
     using System.Security.Permissions;
 
@@ -262,7 +263,8 @@ namespace Interop.cyriRo
         LocalTimeAmbiguous = 0,
         LocalTimeDaylightSaving = 1,
         LocalTimeInvalid = 2,
-        LocalTimeStandard = 3
+        LocalTimeStandard = 3,
+        i2lstsAmbiguous = 0, i2lstsAdjustedForDaylightSavingTime = 1, i2lstsValid = 3
     }
 
     /// <summary>

@@ -85,6 +85,31 @@ namespace Interop.cyriRo
         ButtonPressedGradientDark = 16,
         TitleFont = 17,
         DisabledBackground = 18,
+        /// <summary>
+        /// The names the themed controls use, each for the colour above that plays its part.
+        /// </summary>
+        ChromedTopNormal = GradientLight, ChromedBottomNormal = GradientDark,
+        ToolStripButtonGradientBegin = GradientLight, ToolStripButtonGradientEnd = GradientDark,
+        Control = Background, CaptionBackground = Background,
+        Highlight = Edge, ToolStripBorder = Edge, DockableWindow_CaptionBorder = Edge, kBorder = Edge,
+        ButtonBrushOuter = Edge,
+        ToolStripSeparatorDark = Separator, uiDropSeperator = Separator, kWindowDivider = Separator,
+        uiMainWindow = MenuBackground,
+        ToolStripMenuGutterGradientBegin = MenuBitmapBackground, uiDropLeftMargin = MenuBitmapBackground,
+        uiMenuSelectedHighlight = MenuItemHot, UITHEMECOLOUR_COMMAND_BACK_HIGHLIGHT = MenuItemHot,
+        ChromedBorderMouseOver = ButtonHotBorder, ToolStripButtonBorderSelected = ButtonHotBorder,
+        uiMenuSelectedBorder = ButtonHotBorder, ToolbarBorderHover = ButtonHotBorder,
+        ButtonHighlightOuter = ButtonHotBorder,
+        ChromedTopMouseOver = ButtonHotGradientLight, ToolStripButtonSelectedGradientBegin = ButtonHotGradientLight,
+        ChromedBottomMouseOver = ButtonHotGradientDark, ToolStripButtonSelectedGradientEnd = ButtonHotGradientDark,
+        ChromedBorderSelected = ButtonCheckedBorder,
+        ChromedTopSelected = ButtonCheckedGradientLight, ChromedBottomSelected = ButtonCheckedGradientDark,
+        ChromedBorderPressed = ButtonPressedBorder, ToolStripButtonBorderPressed = ButtonPressedBorder,
+        ChromedTopPressed = ButtonPressedGradientLight, ToolStripButtonPressedGradientBegin = ButtonPressedGradientLight,
+        ToolStripMenuPressBegin = ButtonPressedGradientLight,
+        ChromedBottomPressed = ButtonPressedGradientDark, ToolStripButtonPressedGradientEnd = ButtonPressedGradientDark,
+        ToolStripMenuPressEnd = ButtonPressedGradientDark,
+        ToolStripMenuItemDisabledText = DisabledBackground,
     }
 
     /// <summary>

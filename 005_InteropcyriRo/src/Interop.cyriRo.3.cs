@@ -69,11 +69,13 @@ namespace Interop.cyriRo
 
         /// <summary>
         /// SpecialName marks this as the getter of a parameterised COM property that C# cannot
-        /// express as a property. Call it as a method with both arguments, in this order.
+        /// express as a property. Call it as a method, arguments in this order; left out, they
+        /// select every item. The build adds the property over it (build/IndexedProperties), so
+        /// VB calls it as ChartItems(SelMask, Id).
         /// </summary>
         [DispId(0x6003000A), MethodImpl(MethodImplOptions.InternalCall), SpecialName]
         [return: MarshalAs(UnmanagedType.Interface)]
-        LNChartItemIterator get_ChartItems([In] ChartItemSelectionMask SelMask, [In] int Id);
+        LNChartItemIterator get_ChartItems([In] ChartItemSelectionMask SelMask = ChartItemSelectionMask.ChartItemsAll, [In] int Id = 0);
         [DispId(0x6003000B)]
         int ChartMinX { [DispId(0x6003000B), MethodImpl(MethodImplOptions.InternalCall)] get; }
 
@@ -194,10 +196,10 @@ namespace Interop.cyriRo
 
         [DispId(0x6003003F), MethodImpl(MethodImplOptions.InternalCall), SpecialName]
         [return: MarshalAs(UnmanagedType.Interface)]
-        LNEndIterator get_Ends([In] ChartItemSelectionMask SelMask, [In] int Id);
+        LNEndIterator get_Ends([In] ChartItemSelectionMask SelMask = ChartItemSelectionMask.ChartItemsAll, [In] int Id = 0);
         [DispId(0x60030040), MethodImpl(MethodImplOptions.InternalCall), SpecialName]
         [return: MarshalAs(UnmanagedType.Interface)]
-        LNEntityIterator get_Entities([In] ChartItemSelectionMask SelMask, [In] int Id);
+        LNEntityIterator get_Entities([In] ChartItemSelectionMask SelMask, [In] int Id = 0);
         [DispId(0x60030041)]
         LNEntityTypeCollection EntityTypes { [DispId(0x60030041), MethodImpl(MethodImplOptions.InternalCall)] [return: MarshalAs(UnmanagedType.Interface)] get; }
 
@@ -277,7 +279,7 @@ namespace Interop.cyriRo
 
         [DispId(0x6003005F), MethodImpl(MethodImplOptions.InternalCall), SpecialName]
         [return: MarshalAs(UnmanagedType.Interface)]
-        LNLinkIterator get_Links([In] ChartItemSelectionMask SelMask, [In] int Id);
+        LNLinkIterator get_Links([In] ChartItemSelectionMask SelMask, [In] int Id = 0);
         [DispId(0x60030060)]
         LNLinkTypeCollection LinkTypes { [DispId(0x60030060), MethodImpl(MethodImplOptions.InternalCall)] [return: MarshalAs(UnmanagedType.Interface)] get; }
 
@@ -341,7 +343,7 @@ namespace Interop.cyriRo
         LNTextBlockIterator get_TextBlocks([In] ChartItemSelectionMask SelMask, [In] int Id);
         [DispId(0x6003007A), MethodImpl(MethodImplOptions.InternalCall), SpecialName]
         [return: MarshalAs(UnmanagedType.Interface)]
-        LNThemeIterator get_Themes([In] ChartItemSelectionMask SelMask, [In] int Id);
+        LNThemeIterator get_Themes([In] ChartItemSelectionMask SelMask = ChartItemSelectionMask.ChartItemsAll, [In] int Id = 0);
         [DispId(0x6003007B)]
         LNTimeBar TimeBar { [DispId(0x6003007B), MethodImpl(MethodImplOptions.InternalCall)] [return: MarshalAs(UnmanagedType.Interface)] get; }
 

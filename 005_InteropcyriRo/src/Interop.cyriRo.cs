@@ -209,7 +209,8 @@ namespace Interop.cyriRo
     {
         ChartCloseWithoutSave = 0,
         ChartCloseAfterSave = 1,
-        ChartPromptBeforeClose = 2
+        ChartPromptBeforeClose = 2,
+        blnChartCloseDoNotSave = 0
     }
 
     /// <summary>
@@ -227,7 +228,17 @@ namespace Interop.cyriRo
         ChartItemsAfterID = 0x10,
         ChartItemsBeforeID = 0x20,
         ChartItemsVisible = 0x40,
-        ChartItemsNotVisible = 0x80
+        ChartItemsNotVisible = 0x80,
+        /// <summary>
+        /// The names callers use for the filters above. cisHiddenEnd leaves hidden ends out, so it
+        /// is ChartItemsVisible. ChartItemSelectionMaskUnlinkedEnds, the next free bit, keeps only
+        /// the ends that no link joins.
+        /// </summary>
+        cmAll = 0, ChartItemSelectionType_All = 0, CHARTITEM_NORMAL = 0, LN_ISM_Ord = 0,
+        ChartItemSelected = 1, ciSelected = 1, cmSelected = 1,
+        cmUnselected = 2,
+        cwlChartItemIsVisible = 0x40, cisHiddenEnd = 0x40,
+        ChartItemSelectionMaskUnlinkedEnds = 0x100
     }
 
     [Guid("29C44EF1-28D6-4C95-8DEF-A666763F5B70")]
@@ -251,7 +262,13 @@ namespace Interop.cyriRo
         ChartItemIcon = 0x23,
         ChartItemLabel = 0x11,
         ChartItemTextBlock = 0x103,
-        ChartItemTheme = 0x403
+        ChartItemTheme = 0x403,
+        /// <summary>
+        /// The names callers use for the values above: itAll matches every item, itEntityStyle
+        /// every entity and itLinkStyle every link.
+        /// </summary>
+        itAll = 0, i2citEnd = 1, itEntityStyle = 3, itLinkStyle = 4, i2citLink = 4, itLabel = 0x11,
+        i2ChartItemTypeTheme = 0x403, i2citTheme = 0x403, chartITAllThemeLines = 0x403
     }
 
     [Guid("29C44EEF-28D6-4C95-8DEF-A666763F5B70")]
@@ -423,6 +440,7 @@ namespace Interop.cyriRo
         AnalysisAttributeSourceType = 0x1f,
         AnalysisAttributeSourceReference = 0x20,
         AnalysisAttributeHasDate = 0x21,
+        aatHasDate = 0x21,
         AnalysisAttributeDate = 0x22,
         AnalysisAttributeHasTime = 0x23,
         AnalysisAttributeTime = 0x24,
@@ -491,7 +509,8 @@ namespace Interop.cyriRo
     {
         CurrentCheckpoint = 0,
         SaveCheckpoint = 1,
-        LoadCheckpoint = 2
+        LoadCheckpoint = 2,
+        blnLastSavedCheckpoint = 1
     }
 
     [Guid("29C44FDF-28D6-4C95-8DEF-A666763F5B70")]
@@ -588,7 +607,12 @@ namespace Interop.cyriRo
         AttFlag = 0,
         AttNumber = 1,
         AttText = 2,
-        AttTime = 3
+        AttTime = 3,
+        /// <summary>
+        /// The names other callers use for the same four types. A value has several names, so
+        /// ToString may give any of them.
+        /// </summary>
+        ltLogical = 0, igAttributeFlags = 0, ltNumeric = 1, ltString = 2, ltDate = 3
     }
 
     [Guid("29C44F24-28D6-4C95-8DEF-A666763F5B70")]
@@ -596,7 +620,14 @@ namespace Interop.cyriRo
     {
         Autosize = 0,
         AutosizeManualWidth = 1,
-        AutosizeManualHeight = 2
+        AutosizeManualHeight = 2,
+        /// <summary>
+        /// Callers' names: AutoSizeOnlyHeight is read from and written as "AutosizeManualHeight",
+        /// AutoSizeOnlyWidth as "AutosizeManualWidth"; lcHeight and lcWidth are the sizes a caller
+        /// then sets by hand. AutoSizeManual (lcBoth) sets both by hand.
+        /// </summary>
+        AutoSize = 0, AutoSizeOnlyWidth = 1, lcWidth = 1, AutoSizeOnlyHeight = 2, lcHeight = 2,
+        AutoSizeManual = 3, lcBoth = 3
     }
 
     [Guid("29C44F9D-28D6-4C95-8DEF-A666763F5B70")]
@@ -604,7 +635,8 @@ namespace Interop.cyriRo
     {
         BorderNone = 0,
         BorderLine = 1,
-        BorderReferenceGrid = 2
+        BorderReferenceGrid = 2,
+        BorderStyleNone = 0, BorderStyleLine = 1, BorderStyleGridRef = 2
     }
 
     /// <summary>
@@ -616,6 +648,8 @@ namespace Interop.cyriRo
     [ComImport, TypeLibType((short)0x12), ClassInterface((short)0), Guid("29C44FDD-28D6-4C95-8DEF-A666763F5B70")]
     public class CObjectCollectionClass : LNObjectCollection, CObjectCollection, IEnumerable
     {
+        [DispId(0x60020000)]
+        public virtual extern int GetpThis { [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType = MethodCodeType.Runtime), TypeLibFunc(0x41)] get; }
         /// <summary>
         /// DispId -4 is the standard new-enum slot. The custom marshaler wraps the returned
         /// IEnumVARIANT as an IEnumerator, which lets foreach walk the collection.
@@ -671,6 +705,8 @@ namespace Interop.cyriRo
     [ComImport, ClassInterface((short)0), TypeLibType((short)0x12), Guid("29C44FDC-28D6-4C95-8DEF-A666763F5B70")]
     public class CObjectsClass : LNObjectIterator, CObjects, IEnumerable
     {
+        [DispId(0x60020000)]
+        public virtual extern int GetpThis { [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType = MethodCodeType.Runtime), TypeLibFunc(0x41)] get; }
         /// <summary>
         /// The enumerator is marshaled the same way as CObjectCollectionClass.GetEnumerator.
         /// </summary>
@@ -691,6 +727,13 @@ namespace Interop.cyriRo
     [ComImport, Guid("29C44FDE-28D6-4C95-8DEF-A666763F5B70"), TypeLibType((short)0x12), ClassInterface((short)0)]
     public class CStringCollectionClass : LNStringCollection, CStringCollection
     {
+        [DispId(0x60020000)]
+        public virtual extern int GetpThis { [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType = MethodCodeType.Runtime), TypeLibFunc(0x41)] get; }
+        [DispId(0x60020000)]
+        public virtual extern int Count { [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType = MethodCodeType.Runtime)] get; }
+        [DispId(0x60020001), SpecialName, MethodImpl(MethodImplOptions.InternalCall, MethodCodeType = MethodCodeType.Runtime)]
+        [return: MarshalAs(UnmanagedType.BStr)]
+        public virtual extern string get_GetItem([In] int Index);
         /// <summary>
         /// SpecialName marks this as the setter of the indexed SetItem property. The index comes
         /// first and the new string second.

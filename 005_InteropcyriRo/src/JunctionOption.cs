@@ -7,5 +7,8 @@ namespace Interop.cyriRo {
         StyleCustom = 2,
         StyleFromPrevious = 1,
         StyleFromTheme = 0,
+        JunctionOptionCustom = 2,
+        JunctionOptionFromPrevious = 1,
+        JunctionOptionFromTheme = 0,
     }
 }

@@ -9,6 +9,19 @@ namespace Interop.cyriRo
 	[TypeLibType(4288)]
 	public interface LNStringCollection : II2_Dispatch
 	{
+		[DispId(1610809344)]
+		int Count { [MethodImpl(MethodImplOptions.InternalCall)] get; }
+
+		/// <summary>
+		/// Read-only parameterized property GetItem, exposed as a method: the string at Index,
+		/// counting from 0.
+		/// </summary>
+		[DispId(1610809345)]
+		[SpecialName]
+		[MethodImpl(MethodImplOptions.InternalCall)]
+		[return: MarshalAs(UnmanagedType.BStr)]
+		string get_GetItem([In] int Index);
+
 		/// <summary>
 		/// Write-only parameterized property SetItem, exposed as a method. Index comes first, then
 		/// the value.

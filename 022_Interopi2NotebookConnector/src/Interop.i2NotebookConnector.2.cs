@@ -3,6 +3,7 @@ namespace Interop.i2NotebookConnector
     using System;
     using System.Collections;
     using System.Runtime.InteropServices;
+    using Interop.cyriRo;
     
     
     /// <summary>
@@ -16,6 +17,12 @@ namespace Interop.i2NotebookConnector
     [TypeLibType(4288)]
     public interface LNObjectCollection : II2_Dispatch, System.Collections.IEnumerable
     {
+        [DispId(1610809344)]
+        int Count { [System.Runtime.CompilerServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)] get; }
+
+        [DispId(0)]
+        object this[[In()] [MarshalAs(UnmanagedType.Struct)] object Index] { [System.Runtime.CompilerServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)] [return: MarshalAs(UnmanagedType.IDispatch)] get; }
+
         /// <summary>
         /// DispId -4 is the standard _NewEnum member. The server hands back IEnumVARIANT, and the
         /// custom marshaler wraps it as an IEnumerator. "new" hides IEnumerable.GetEnumerator, so a
@@ -42,6 +49,9 @@ namespace Interop.i2NotebookConnector
         [return: MarshalAs(UnmanagedType.IUnknown)]
         object get__GetAt([In()] int Index);
         
+        [DispId(1610809348)]
+        LNObjectCollection Duplicate { [System.Runtime.CompilerServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)] [return: MarshalAs(UnmanagedType.Interface)] get; }
+
         /// <summary>
         /// Name is sent as a BSTR, so a null Name reaches the server as a null BSTR rather than an
         /// empty one.
@@ -51,6 +61,9 @@ namespace Interop.i2NotebookConnector
         [return: MarshalAs(UnmanagedType.IUnknown)]
         object get_FindByName([In()] [MarshalAs(UnmanagedType.BStr)] string Name);
         
+        [DispId(1610809350)]
+        LNObjectIterator NewIterator { [System.Runtime.CompilerServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)] [return: MarshalAs(UnmanagedType.Interface)] get; }
+
         /// <summary>
         /// The object crosses as IUnknown. A COM object passes its own pointer, and a plain .NET
         /// object is first wrapped in a COM callable wrapper.
@@ -147,6 +160,12 @@ namespace Interop.i2NotebookConnector
     [TypeLibType(4288)]
     public interface LNObjectIterator : II2_Dispatch, System.Collections.IEnumerable
     {
+        [DispId(1610809344)]
+        int Count { [System.Runtime.CompilerServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)] get; }
+
+        [DispId(0)]
+        object this[[In()] [MarshalAs(UnmanagedType.Struct)] object Index] { [System.Runtime.CompilerServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)] [return: MarshalAs(UnmanagedType.IDispatch)] get; }
+
         /// <summary>
         /// This is the same _NewEnum pattern as on LNObjectCollection. The joined marshaler name
         /// must stay intact here too.
@@ -159,6 +178,24 @@ namespace Interop.i2NotebookConnector
             "a")]
         new System.Collections.IEnumerator GetEnumerator();
         
+        [DispId(1610809347)]
+        LNObjectIterator Duplicate { [System.Runtime.CompilerServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)] [return: MarshalAs(UnmanagedType.Interface)] get; }
+
+        [DispId(1610809348)]
+        LNObjectCollection GetCollection { [System.Runtime.CompilerServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)] [return: MarshalAs(UnmanagedType.Interface)] get; }
+
+        [DispId(1610809349)]
+        object GetCurrent { [System.Runtime.CompilerServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)] [return: MarshalAs(UnmanagedType.IUnknown)] get; }
+
+        [DispId(1610809350)]
+        int GetIsAtEnd { [System.Runtime.CompilerServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)] get; }
+
+        [DispId(1610809351)]
+        object GetNext { [System.Runtime.CompilerServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)] [return: MarshalAs(UnmanagedType.IUnknown)] get; }
+
+        [DispId(1610809352)]
+        object GetPrev { [System.Runtime.CompilerServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)] [return: MarshalAs(UnmanagedType.IUnknown)] get; }
+
         [System.Runtime.CompilerServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
         [DispId(1610809353)]
         void MoveToHead();

@@ -3,6 +3,7 @@ using System.Collections;
 using System.Runtime.CompilerServices;
 using System.Runtime.InteropServices;
 using System.Runtime.InteropServices.ComTypes;
+using Interop.cyriRo;
 
 namespace Interop.i2NotebookConnector
 {
@@ -72,6 +73,21 @@ namespace Interop.i2NotebookConnector
     [Guid("29C44FDD-28D6-4C95-8DEF-A666763F5B70")]
     public class CObjectCollectionClass : LNObjectCollection, CObjectCollection, IEnumerable
     {
+		[DispId(1610743808)]
+		public virtual extern int GetpThis { [MethodImpl(MethodImplOptions.InternalCall), TypeLibFunc((short)65)] get; }
+
+		[DispId(1610809344)]
+		public virtual extern int Count { [MethodImpl(MethodImplOptions.InternalCall)] get; }
+
+		[DispId(0)]
+		public virtual extern object this[[In, MarshalAs(UnmanagedType.Struct)] object Index] { [MethodImpl(MethodImplOptions.InternalCall)] [return: MarshalAs(UnmanagedType.IDispatch)] get; }
+
+		[DispId(1610809348)]
+		public virtual extern LNObjectCollection Duplicate { [MethodImpl(MethodImplOptions.InternalCall)] [return: MarshalAs(UnmanagedType.Interface)] get; }
+
+		[DispId(1610809350)]
+		public virtual extern LNObjectIterator NewIterator { [MethodImpl(MethodImplOptions.InternalCall)] [return: MarshalAs(UnmanagedType.Interface)] get; }
+
 		/// <summary>
 		/// DispId -4 is the standard COM enumerator slot. The custom marshaler wraps the returned
 		/// IEnumVARIANT as an IEnumerator, so foreach works over the collection.
@@ -146,6 +162,33 @@ namespace Interop.i2NotebookConnector
 	[Guid("29C44FDC-28D6-4C95-8DEF-A666763F5B70")]
 	public class CObjectsClass : LNObjectIterator, CObjects, IEnumerable
 	{
+		[DispId(1610743808)]
+		public virtual extern int GetpThis { [MethodImpl(MethodImplOptions.InternalCall), TypeLibFunc((short)65)] get; }
+
+		[DispId(1610809344)]
+		public virtual extern int Count { [MethodImpl(MethodImplOptions.InternalCall)] get; }
+
+		[DispId(0)]
+		public virtual extern object this[[In, MarshalAs(UnmanagedType.Struct)] object Index] { [MethodImpl(MethodImplOptions.InternalCall)] [return: MarshalAs(UnmanagedType.IDispatch)] get; }
+
+		[DispId(1610809347)]
+		public virtual extern LNObjectIterator Duplicate { [MethodImpl(MethodImplOptions.InternalCall)] [return: MarshalAs(UnmanagedType.Interface)] get; }
+
+		[DispId(1610809348)]
+		public virtual extern LNObjectCollection GetCollection { [MethodImpl(MethodImplOptions.InternalCall)] [return: MarshalAs(UnmanagedType.Interface)] get; }
+
+		[DispId(1610809349)]
+		public virtual extern object GetCurrent { [MethodImpl(MethodImplOptions.InternalCall)] [return: MarshalAs(UnmanagedType.IUnknown)] get; }
+
+		[DispId(1610809350)]
+		public virtual extern int GetIsAtEnd { [MethodImpl(MethodImplOptions.InternalCall)] get; }
+
+		[DispId(1610809351)]
+		public virtual extern object GetNext { [MethodImpl(MethodImplOptions.InternalCall)] [return: MarshalAs(UnmanagedType.IUnknown)] get; }
+
+		[DispId(1610809352)]
+		public virtual extern object GetPrev { [MethodImpl(MethodImplOptions.InternalCall)] [return: MarshalAs(UnmanagedType.IUnknown)] get; }
+
 		[MethodImpl(MethodImplOptions.InternalCall)]
 		[TypeLibFunc((short)1)]
 		[DispId(-4)]
@@ -171,6 +214,18 @@ namespace Interop.i2NotebookConnector
 	[ClassInterface(ClassInterfaceType.None)]
 	public class CStringCollectionClass : LNStringCollection, CStringCollection
 	{
+		[DispId(1610743808)]
+		public virtual extern int GetpThis { [MethodImpl(MethodImplOptions.InternalCall), TypeLibFunc((short)65)] get; }
+
+		[DispId(1610809344)]
+		public virtual extern int Count { [MethodImpl(MethodImplOptions.InternalCall)] get; }
+
+		[MethodImpl(MethodImplOptions.InternalCall)]
+		[SpecialName]
+		[DispId(1610809345)]
+		[return: MarshalAs(UnmanagedType.BStr)]
+		public virtual extern string get_GetItem([In] int Index);
+
 		[MethodImpl(MethodImplOptions.InternalCall)]
 		[DispId(1610809347)]
 		public virtual extern void AddAt([MarshalAs(UnmanagedType.BStr), In] string Value, [In] int Index);

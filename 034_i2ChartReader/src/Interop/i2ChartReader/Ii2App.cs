@@ -64,6 +64,15 @@ namespace Interop.i2ChartReader
     int StartHourGlass([In][MarshalAs(UnmanagedType.BStr)] string Message, [In] int ProgressMin, [In] int ProgressMax);
   }
 
+  /// <summary>
+  /// The host application object handed to the viewer's Application property. It has no
+  /// members of its own: the viewer reaches the host through Ii2AppCaption, Ii2AppHelp and
+  /// Ii2AppHourglass on the same object.
+  /// </summary>
+  public interface IApplicationInternal
+  {
+  }
+
   [Guid("29C44FAE-28D6-4C95-8DEF-A666763F5B70")]
   public enum SearchActionOption
   {
@@ -199,6 +208,31 @@ namespace Interop.i2ChartReader
     i2SelectConnections = 14104,
     i2SelectionPropertiesInTurn = 14103,
     i2PageBoundaries = 14050,
+    // The names the reader program uses for the same commands.
+    i2READER_CMD_COPY = i2EditCopy,
+    i2READER_CMD_COPY_AS_CARDS = i2CopyCards,
+    i2READER_CMD_FIND = i2EditFind,
+    i2READER_CMD_FIND_NEXT = i2EditFindNext,
+    i2READER_CMD_SELECT_ALL = i2EditSelectAll,
+    i2READER_CMD_SELECT_INVERT = i2InvertSelection,
+    i2READER_CMD_PROPERTIES = i2Properties,
+    i2READER_CMD_PRINT = i2FilePrint,
+    i2READER_CMD_PRINT_SETUP = i2FilePrintSetup,
+    i2READER_CMD_ZOOM_IN = i2ZoomIn,
+    i2READER_CMD_ZOOM_OUT = i2ZoomOut,
+    i2READER_CMD_ZOOM_BOX = i2ZoomToArea,
+    i2READER_CMD_VIEW_100 = i2ActualSize,
+    i2READER_CMD_VIEW_FIT = i2FitChartInWindow,
+    i2READER_CMD_VIEW_FIT_SELECTION = i2FitSelectionInWindow,
+    i2READER_CMD_VIEW_FIT_VERTICAL = i2SmoothFitHeightInWindow,
+    i2READER_CMD_SNAPSHOTS = i2Snapshots,
+    i2READER_CMD_SNAPSHOT_NEXT = i2NextSnapshot,
+    i2READER_CMD_SNAPSHOT_PREVIOUS = i2PreviousSnapshot,
+    i2READER_CMD_REVEAL_HIDDEN = i2RevealHiddenChartItems,
+    i2READER_CMD_REVEAL_HIDDEN_GRAYSCALE = i2RevealHiddenChartItemsAsGrayed,
+    i2READER_CMD_PAGE_BOUNDARIES = i2PageBoundaries,
+    i2READER_CMD_DRAG_MODE = i2SetDragMode,
+    i2READER_CMD_POINTER_DEFAULT = i2SetEditMode,
   }
 
   // Summary:
@@ -209,6 +243,24 @@ namespace Interop.i2ChartReader
   [InterfaceType(ComInterfaceType.InterfaceIsIDispatch)]
   public interface _DChartReader
 	{
+		// Properties.
+		[DispId(1)]
+		object Application { get; set; }
+
+		[DispId(2)]
+		string HelpFilePath { [return: MarshalAs(UnmanagedType.BStr)] get; [param: MarshalAs(UnmanagedType.BStr)] set; }
+
+		[DispId(3)]
+		int LocaleId { get; set; }
+
+		[DispId(4)]
+		bool ToolbarVisible { get; set; }
+
+		/// <summary>
+		/// -518 is the standard dispatch id for Caption.
+		/// </summary>
+		[DispId(-518)]
+		string Caption { [return: MarshalAs(UnmanagedType.BStr)] get; [param: MarshalAs(UnmanagedType.BStr)] set; }
 			
 		// Ordinary members.		
 		[DispId(5), MethodImpl(MethodImplOptions.PreserveSig | MethodImplOptions.InternalCall)]
@@ -292,6 +344,20 @@ namespace Interop.i2ChartReader
 		[DispId(4), MethodImpl(MethodImplOptions.PreserveSig | MethodImplOptions.InternalCall)]
 		void MouseDragFinishDo(short Button, short Shift, int ChartX, int ChartY, [MarshalAs(UnmanagedType.IDispatch)] object ChartItem, [MarshalAs(UnmanagedType.IDispatch)] object View, ref bool EnableDefault);
 	}
+
+  // Summary:
+  //     The .NET event side of _DChartReaderEvents; the event provider joins its handlers to
+  //     the component's connection point.
+  [ComEventInterface(typeof(_DChartReaderEvents), typeof(_DChartReaderEvents_EventProvider))]
+  [ComVisible(false)]
+  [TypeLibType(TypeLibTypeFlags.FHidden)]
+  public interface _DChartReaderEvents_Event
+  {
+    event _DChartReaderEvents_DataCommandStateChangeAfterEventHandler DataCommandStateChangeAfter;
+    event _DChartReaderEvents_OnChartLoadCompletedEventHandler OnChartLoadCompleted;
+    event _DChartReaderEvents_ViewCommandStateChangeAfterEventHandler ViewCommandStateChangeAfter;
+    event _DChartReaderEvents_MouseDragFinishDoEventHandler MouseDragFinishDo;
+  }
 
   // Summary:
   //     Event delegate for _DChartReaderEvents.DataCommandStateChangeAfter.Represents the method that will handle the DataCommandStateChangeAfter event of the _DChartReaderEvents interface.

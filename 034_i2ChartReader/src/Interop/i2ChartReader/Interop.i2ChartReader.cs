@@ -5,6 +5,15 @@ using System.Runtime.InteropServices;
 namespace Interop.i2ChartReader
 {
     /// <summary>
+    /// The coclass interface: `new i2ChartReader()` creates i2ChartReaderClass. It carries the
+    /// default interface's Guid.
+    /// </summary>
+    [ComImport, Guid("29C44EAA-28D6-4C95-8DEF-A666763F5B70"), CoClass(typeof(i2ChartReaderClass))]
+    public interface i2ChartReader : _DChartReader, _DChartReaderEvents_Event
+    {
+    }
+
+    /// <summary>
     /// CLSID the runtime uses to create the control, so it must match the registered class.
     /// TypeLibType 34 is FCanCreate (2) plus FControl (32). The event interface name is a
     /// null-separated list ending in two nulls.
@@ -12,6 +21,22 @@ namespace Interop.i2ChartReader
     [ComImport, Guid("29C44E95-28D6-4C95-8DEF-A666763F5B70"), TypeLibType(34), ClassInterface(ClassInterfaceType.None), ComSourceInterfaces("Interop.i2ChartReader._DChartReaderEvents\0\0")]
     public class i2ChartReaderClass : _DChartReader, i2ChartReader, _DChartReaderEvents_Event
     {
+        [DispId(1)]
+        public virtual extern object Application { [MethodImpl(MethodImplOptions.InternalCall)] get; [MethodImpl(MethodImplOptions.InternalCall)] set; }
+        [DispId(2)]
+        public virtual extern string HelpFilePath { [MethodImpl(MethodImplOptions.InternalCall)] [return: MarshalAs(UnmanagedType.BStr)] get; [MethodImpl(MethodImplOptions.InternalCall)] [param: MarshalAs(UnmanagedType.BStr)] set; }
+        [DispId(3)]
+        public virtual extern int LocaleId { [MethodImpl(MethodImplOptions.InternalCall)] get; [MethodImpl(MethodImplOptions.InternalCall)] set; }
+        [DispId(4)]
+        public virtual extern bool ToolbarVisible { [MethodImpl(MethodImplOptions.InternalCall)] get; [MethodImpl(MethodImplOptions.InternalCall)] set; }
+        [DispId(-518)]
+        public virtual extern string Caption { [MethodImpl(MethodImplOptions.InternalCall)] [return: MarshalAs(UnmanagedType.BStr)] get; [MethodImpl(MethodImplOptions.InternalCall)] [param: MarshalAs(UnmanagedType.BStr)] set; }
+
+        public virtual extern event _DChartReaderEvents_DataCommandStateChangeAfterEventHandler DataCommandStateChangeAfter;
+        public virtual extern event _DChartReaderEvents_OnChartLoadCompletedEventHandler OnChartLoadCompleted;
+        public virtual extern event _DChartReaderEvents_ViewCommandStateChangeAfterEventHandler ViewCommandStateChangeAfter;
+        public virtual extern event _DChartReaderEvents_MouseDragFinishDoEventHandler MouseDragFinishDo;
+
         /// <summary>
         /// Extern InternalCall members have no managed body; calls go through the COM object. Each
         /// DispId must match the control's own dispatch id.
