@@ -4,7 +4,7 @@
 set -euo pipefail
 cd "$(dirname "$0")/.."
 export MONO_IOMAP=all
-dotnet build Parts.slnx -nologo -v q
+dotnet build Parts.slnx -c Release -nologo -v q
 mapfile -t assemblies < <(find tests -path '*/bin/Release/net48/*.Tests.dll' | sort)
 if [ ${#assemblies[@]} -eq 0 ]; then echo "no test assemblies"; exit 0; fi
 runner="${NUGET_PACKAGES:-$HOME/.nuget/packages}/xunit.runner.console/2.9.3/tools/net472/xunit.console.exe"
