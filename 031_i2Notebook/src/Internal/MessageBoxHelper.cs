@@ -99,7 +99,7 @@ namespace i2.Notebook.Internal
                 const MessageBoxOptions serviceOptions = MessageBoxOptions.ServiceNotification | MessageBoxOptions.DefaultDesktopOnly;
 
                 // Check to see if the message box can be shown.
-                if (!SystemInformation.UserInteractive
+                if (!UserInteractive
                     && ((options & serviceOptions) == 0))
                 {
                     throw new InvalidOperationException("Cannot show a message box when the application is not running in UserInteractive mode.");
@@ -143,6 +143,20 @@ namespace i2.Notebook.Internal
         }
 
             /// <summary>
+            /// Mono reports every session as non-interactive; there a session with an X display is
+            /// interactive.
+            /// </summary>
+            private static bool UserInteractive
+            {
+                get
+                {
+                    if (Environment.OSVersion.Platform == PlatformID.Unix)
+                        return !String.IsNullOrEmpty(Environment.GetEnvironmentVariable("DISPLAY"));
+                    return SystemInformation.UserInteractive;
+                }
+            }
+
+            /// <summary>
             /// Close and Help have no DialogResult counterpart and give None. Any value not listed
             /// throws InvalidEnumArgumentException.
             /// </summary>
@@ -161,6 +175,8 @@ namespace i2.Notebook.Internal
 
                     case MessageBoxResult.Ignore:
                     case MessageBoxResult.Continue:
+                        dialogResult = DialogResult.Ignore;
+                        break;
                     case MessageBoxResult.TryAgain:
                     case MessageBoxResult.Retry:
                         dialogResult = DialogResult.Retry;

@@ -57,6 +57,11 @@ namespace i2.Notebook.Xml
 		Link = 5,
 		
 		TimeZone = 6,
+
+		/// <summary>
+		/// A separator between entries; no XML text gives it, and the importer adds no such entry.
+		/// </summary>
+		lcType_Separator = 7,
 	}
 	/// <summary>
 	/// Uses the same numbering as the horizontal alignment: 1 is the near edge, 2 is free, 3 is the

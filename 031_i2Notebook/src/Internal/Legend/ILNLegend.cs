@@ -1,6 +1,7 @@
 using System;
 using System.Runtime.CompilerServices;
 using System.Runtime.InteropServices;
+using Interop.cyriRo;
 
 namespace i2.Notebook.Internal.Legend
 {

@@ -254,6 +254,9 @@ namespace i2.Notebook.Internal.Shell
 
         public DialogResult ShowDialog(IWin32Window owner)
         {
+            // Without the Windows shell, the Windows Forms folder browser asks for the folder.
+            if (Environment.OSVersion.Platform == PlatformID.Unix)
+                return ShowFolderBrowserDialog(owner);
             IntPtr pidlRoot = IntPtr.Zero;
             IntPtr hwndOwner;
             if (owner != null) {
@@ -322,6 +325,26 @@ namespace i2.Notebook.Internal.Shell
                 }
             }
             return DialogResult.OK;
+        }
+
+        /// <summary>
+        /// The same choice made with the Windows Forms folder browser: the root folder, the
+        /// description and the preselected path are handed on, and only a folder of the file system
+        /// can be chosen. An owner that is no window of this process is left out.
+        /// </summary>
+        private DialogResult ShowFolderBrowserDialog(IWin32Window owner)
+        {
+            using (FolderBrowserDialog dialog = new FolderBrowserDialog())
+            {
+                dialog.RootFolder = startLocation;
+                dialog.Description = descriptionText;
+                dialog.SelectedPath = selectedPath;
+                dialog.ShowNewFolderButton = UseNewDialogStyle;
+                if (dialog.ShowDialog(owner == null ? null : Control.FromHandle(owner.Handle)) != DialogResult.OK)
+                    return DialogResult.Cancel;
+                selectedPath = dialog.SelectedPath;
+                return DialogResult.OK;
+            }
         }
 
         /// <summary>
