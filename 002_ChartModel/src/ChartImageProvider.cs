@@ -251,7 +251,7 @@ class ChartImageProvider : ImageProvider, IDisposable
         }
     }
 
-    public sealed override void Dispose()
+    public void Dispose()
     {
         // Do not change this code. Put cleanup code in Dispose(bool disposing) above.
         Dispose(true);

@@ -1,8 +1,11 @@
+using System;
 using System.Drawing;
+using System.Runtime.InteropServices;
 
 using i2.Notebook.Internal;
 using i2.Notebook.Internal.Models;
 using i2.Notebook.Internal.Models.Editable;
+using Interop.cyriRo;
 
 /// <summary>
 /// Implements chart-specific image logic that is used to generate images associated with palette details.
@@ -26,18 +29,61 @@ class ChartImageService : ImageService
         if (item == null)
             return null;
 
-        unsafe
+        // A null reference yields no image.
+        LNAttributeClass attributeClass = ChartObject(item) as LNAttributeClass;
+        if (attributeClass != null)
         {
-            // A null native reference yields no image.
-            NB_AttributeClass* attributeClass = (NB_AttributeClass*)((IUnsafeInterface)item).UnsafeReference;
-            if (attributeClass != null)
-            {
-                // The image pointer is read at a fixed byte offset, so this depends on the native
-                // attribute class layout staying the same.
-                WLV_Image* attributeImage = *(WLV_Image**)((byte*)attributeClass + 196);
-                return RenderToImage(attributeImage);
-            }
+            return RenderToImage(attributeClass[BackColour]);
         }
         return null;
+    }
+
+    /// <summary>
+    /// Gets the image of an end: the picture of its type. An end without a type, a label, has none.
+    /// </summary>
+    public override Image GetImageForItem(EndModel item)
+    {
+        if (item == null)
+            return null;
+
+        return GetImageForItem(item.Type as EndTypeModel);
+    }
+
+    /// <summary>
+    /// Gets the image of an end type: its icon.
+    /// </summary>
+    public override Image GetImageForItem(EndTypeModel item)
+    {
+        if (item == null)
+            return null;
+
+        LNEntityType entityType = ChartObject(item) as LNEntityType;
+        if (entityType != null)
+        {
+            return RenderToImage(entityType[BackColour]);
+        }
+        return null;
+    }
+
+    // Pictures are drawn on magenta, the colour the image lists make transparent.
+    private static readonly int BackColour = ColorTranslator.ToWin32(Color.Magenta);
+
+    /// <summary>
+    /// The chart object a palette model stands for: its unsafe reference is the address of a
+    /// handle to it (see ChartModel.Reference).
+    /// </summary>
+    private static object ChartObject(object item)
+    {
+        IntPtr reference = ((IUnsafeInterface)item).UnsafeReference;
+        return reference == IntPtr.Zero ? null : GCHandle.FromIntPtr(reference).Target;
+    }
+
+    /// <summary>
+    /// Copies a picture of the chart engine into an image of its own.
+    /// </summary>
+    private static Image RenderToImage(object picture)
+    {
+        Image image = picture as Image;
+        return image != null ? new Bitmap(image) : null;
     }
 }

@@ -1,4 +1,3 @@
-using i2.Notebook.Internal.Actions;
 using i2.Notebook.Internal.Models.Editable;
 using i2.Notebook.Internal.Models;
 
@@ -16,6 +15,11 @@ class ChartItemEditRecord : IEditableChartItem
         // setters change only this record.
         m_shown = chartItemModel.IsShown;
         m_selected = chartItemModel.IsSelected;
+    }
+
+    internal ChartItemModel ChartItemModel
+    {
+        get { return m_chartItemModel; }
     }
 
     public virtual bool Shown

@@ -2,19 +2,20 @@ using System;
 using i2.Notebook.Internal.Collections;
 using i2.Notebook.Internal.Collections.Mutable;
 using i2.Notebook.Internal.Models;
+using i2.Notebook.Internal.ChartModel;
+using Interop.cyriRo;
 
 /// <summary>
 /// A fixed set whose whole contents come from the constructor. Its 95 entries split by value type
 /// into 34 Int32, 32 String, 14 DateTime, 9 Boolean and 6 Double.
 /// </summary>
-public unsafe sealed class ConcreteAnalysisAttributes : AnalysisAttributeReferenceCollection
+public sealed class ConcreteAnalysisAttributes : AnalysisAttributeReferenceCollection
 {
     /// <summary>
     /// Being internal, only this assembly can build the set. Both arguments pass unchanged to every
-    /// one of the 95 attributes, and this constructor reads neither of them itself. Taking the raw
-    /// LCI_Chart pointer is what makes the class unsafe.
+    /// one of the 95 attributes, and this constructor reads neither of them itself.
     /// </summary>
-    internal ConcreteAnalysisAttributes(IChartModel chartModel, LCI_Chart* chart)
+    internal ConcreteAnalysisAttributes(IChartModel chartModel, LNChart chart)
     {
         // This local is the same object seen through IMutableKeyedCollection, so every Add below
         // fills this collection and not a separate one.

@@ -18,7 +18,7 @@ namespace Iesi.Collections.Generic
 		{
 			// Without a comparer the entries are kept in a SortedDictionary, which inserts in
 			// O(log n).
-			_map = new SortedDictionary<T,object>();
+			t = new SortedDictionary<T,object>();
 		}
 
 		/// <summary>
@@ -30,7 +30,7 @@ namespace Iesi.Collections.Generic
 		{
 			// With a comparer a SortedList is used instead, which inserts in O(n) but stores
 			// entries in compact arrays. Both order entries by the comparer.
-			_map = new SortedList<T,object>(comparer);
+			t = new SortedList<T,object>(comparer);
 		}
 
 		/// <summary>

@@ -43,7 +43,39 @@ namespace i2.Notebook.Support
         /// <summary>
         /// Button appropriate for use on system windows such as the background of a search form.
         /// </summary>
-        SystemWindow = 0x8
+        SystemWindow = 0x8,
+        /// <summary>
+        /// Resting appearance of a button that is not flat: a plain fill in the chromed top colour,
+        /// without a border.
+        /// </summary>
+        Default = 0x9
+    }
+
+    /// <summary>
+    /// The visual theme the themed controls follow.
+    /// </summary>
+    public enum ThemeType
+    {
+        WindowsClassic,
+        XPBlue,
+        XPGreen,
+        XPSilver,
+        Vista
+    }
+
+    /// <summary>
+    /// How a themed label draws its text.
+    /// </summary>
+    public enum TextType
+    {
+        /// <summary>
+        /// Drawn as a plain label, in its fore colour.
+        /// </summary>
+        Normal,
+        /// <summary>
+        /// Drawn in the theme's text colour, grey when disabled.
+        /// </summary>
+        Themed
     }
 
     /// <summary>

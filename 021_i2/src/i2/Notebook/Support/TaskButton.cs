@@ -154,11 +154,6 @@ namespace i2.Notebook.Support
     }
 
     /// <summary>
-    /// isDropped carries the new value.
-    /// </summary>
-    public delegate void DroppedChangedHandler(object sender, bool isDropped);
-
-    /// <summary>
     /// Drop-down button. A click, Return or Space toggles IsDropped and raises DroppedChanged. An
     /// arrow is drawn at the right edge, or the left edge in right-to-left layout.
     /// </summary>

@@ -5,11 +5,6 @@ using i2.Notebook.Support.Properties;
 namespace i2.Notebook.Support
 {
     /// <summary>
-    /// Represents the method that handles a change of the collapsed state.
-    /// </summary>
-    public delegate void CollapsedChangedHandler(object sender, bool collapsed);
-
-    /// <summary>
     /// A control intended for collapsing another control. Renders in a manner appropriate for the operating system's visual theme.
     /// </summary>
     public class ThemedCollapseButton : ThemedTaskButton

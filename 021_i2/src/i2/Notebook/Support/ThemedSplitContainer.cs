@@ -86,15 +86,15 @@ namespace i2.Notebook.Support
         // Paint-in the splitterbar and its handles.
         protected override void OnPaint(PaintEventArgs e)
         {
-            base.Panel1.BackColor = i2.Notebook.Internal.TaskBarTheming.GetColourFromTheme(Interop.cyriRo.UIThemeColours.Highlight);
-            base.Panel2.BackColor = i2.Notebook.Internal.TaskBarTheming.GetColourFromTheme(Interop.cyriRo.UIThemeColours.Highlight);
+            base.Panel1.BackColor = TaskBarTheming.GetColourFromTheme(Interop.cyriRo.UIThemeColours.Highlight);
+            base.Panel2.BackColor = TaskBarTheming.GetColourFromTheme(Interop.cyriRo.UIThemeColours.Highlight);
 
             // Get the splitterbar rectangle as the basis for rendering the handles 
             Rectangle r = this.SplitterRectangle;
 
             int yCenter = r.Y + (int)Math.Ceiling((r.Height) / 2.0);
             int w = r.Width < 10 ? r.Width : r.Width - 10;
-            i2.Notebook.Internal.TaskBarTheming.PaintBackgroundRectangle(r, e.Graphics, PaintType.Chromed);
+            TaskBarTheming.PaintBackgroundRectangle(r, e.Graphics, PaintType.Chromed);
 
             // Use the theme colour for the handles,
             // fallback to no theming - different colour.

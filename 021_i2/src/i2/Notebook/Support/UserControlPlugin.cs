@@ -1,5 +1,6 @@
 using System;
 using System.Runtime.InteropServices;
+using System.Runtime.InteropServices.ComTypes;
 using i2.Windows.Forms;
 using Interop.cyriRo;
 using System.Runtime.Serialization;

@@ -5,7 +5,6 @@ using System.ComponentModel;
 using AttributeNumberValueCollection=System.Collections.Generic.IDictionary<i2.Notebook.Internal.Models.AnalysisAttributeId, double>;
 using AttributeStringValueCollection=System.Collections.Generic.IDictionary<i2.Notebook.Internal.Models.AnalysisAttributeId, string>;
 using AttributeDateTimeValueCollection=System.Collections.Generic.IDictionary<i2.Notebook.Internal.Models.AnalysisAttributeId, System.DateTime>;
-using ConfigValue = i2.Notebook.Internal.Models.Config.ConfigValue;
 
 using i2.Notebook.Internal;
 using i2.Notebook.Internal.Collections;
@@ -13,12 +12,13 @@ using i2.Notebook.Internal.Collections.Mutable;
 using i2.Notebook.Internal.Models;
 using i2.Notebook.Internal.Models.Editable;
 using i2.Notebook.Internal.Models.Mutable;
+using Interop.cyriRo;
 
 namespace i2.Notebook.Internal.ChartModel
 {
-	unsafe internal partial class ChartModel : IChartModel, IImageServiceProvider, IDisposable
+	internal partial class ChartModel : IChartModel, IImageServiceProvider, IDisposable
 	{
-		public ChartModel (LCI_Chart* chart)
+		public ChartModel (LNChart chart)
 		{
 			m_chart = chart;
 			m_endItems = new EndCollection();
@@ -95,8 +95,7 @@ namespace i2.Notebook.Internal.ChartModel
 
 		public virtual IChartModelTransaction CreateTransaction()
 		{
-			// Each call returns a new transaction with its own edit records, all on the same chart
-			// pointer.
+			// Each call returns a new transaction with its own edit records, all on the same chart.
 			return new ChartModelTransaction (m_chart);
 		}
 		#endregion IChartModel
@@ -181,13 +180,15 @@ namespace i2.Notebook.Internal.ChartModel
 
 		protected virtual void Dispose (bool disposing)
 		{
-			// Only the image provider is disposed; the chart pointer is left as it is.
+			// The image provider and the references to the chart's objects are released; the chart
+			// is left as it is.
 			if (disposing)
 			{
 				if (m_chartImageProvider != null)
 				{
 					m_chartImageProvider.Dispose();
 				}
+				FreeReferences();
 			}
 		}
 	

@@ -7,15 +7,16 @@ using i2.Notebook.Internal.Collections.Mutable;
 using i2.Notebook.Internal.Models;
 using i2.Notebook.Internal.Models.Editable;
 using i2.Notebook.Internal.Models.Mutable;
+using Interop.cyriRo;
 
 namespace i2.Notebook.Internal.ChartModel
 {
-	unsafe internal partial class ChartModelTransaction : IChartModelTransaction
+	internal partial class ChartModelTransaction : IChartModelTransaction
 	{
-		private LCI_Chart* m_chart;
+		private LNChart m_chart;
 		private Dictionary<IntPtr, ChartItemEditRecord> m_editRecords;
 
-		internal ChartModelTransaction (LCI_Chart* chart)
+		internal ChartModelTransaction (LNChart chart)
 		{
 			m_chart = chart;
 			m_editRecords = new Dictionary<IntPtr, ChartItemEditRecord>();

@@ -3,16 +3,25 @@ using System;
 using i2.Notebook.Internal;
 using i2.Notebook.Internal.Collections;
 using i2.Notebook.Internal.Models;
+using Interop.cyriRo;
 
 namespace i2.Notebook.Internal.ChartModel
 {
-	unsafe internal class ConcreteAnalysisAttribute : AnalysisAttributeModel
+	internal class ConcreteAnalysisAttribute : AnalysisAttributeModel
 	{
 		private Type m_valueType;
 		private string m_name;
 		private AnalysisAttributeId m_analysisAttributeId;
-		private LCI_Chart* m_chart;	
+		private LNChart m_chart;	
 		IChartModel m_chartModel;
+
+		internal ConcreteAnalysisAttribute (IChartModel chartModel, LNChart chart, AnalysisAttributeId analysisAttributeId, Type valueType)
+		{
+			m_chartModel = chartModel;
+			m_chart = chart;
+			m_analysisAttributeId = analysisAttributeId;
+			m_valueType = valueType;
+		}
 
 		#region AnalysisAttributeModel overrides
 
