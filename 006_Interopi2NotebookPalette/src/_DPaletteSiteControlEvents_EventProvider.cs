@@ -21,8 +21,32 @@ namespace Interop.i2NotebookPalette {
         /// Runs the finalizer's cleanup now, then suppresses finalization so it won't run again.
         /// </summary>
         public void Dispose() {
-            Finalize();
+            Release();
             System.GC.SuppressFinalize(this);
+        }
+
+        ~_DPaletteSiteControlEvents_EventProvider() {
+            Release();
+        }
+
+        /// <summary>
+        /// Unadvises every sink still connected and releases the connection point.
+        /// </summary>
+        private void Release() {
+            System.Threading.Monitor.Enter(this);
+            try {
+                if (m_ConnectionPoint != null) {
+                    foreach (_DPaletteSiteControlEvents_SinkHelper sinkHelper in m_aEventSinkHelpers) {
+                        m_ConnectionPoint.Unadvise(sinkHelper.m_dwCookie);
+                    }
+                    System.Runtime.InteropServices.Marshal.ReleaseComObject(m_ConnectionPoint);
+                }
+            }
+            catch (Exception) {
+            }
+            finally {
+                System.Threading.Monitor.Exit(this);
+            }
         }
 
         private void Init() {

@@ -5,6 +5,7 @@ namespace Interop.i2NotebookImporter
     using System.Runtime.InteropServices;
     using System.Runtime.InteropServices.ComTypes;
     using System.Collections;
+    using Interop.cyriRo;
 
     /// <summary>
     /// Members of a ComImport interface are bound by declaration order for early-bound calls, so

@@ -11,7 +11,7 @@ namespace Interop.i2NotebookView
     [Guid("29C44FDD-28D6-4C95-8DEF-A666763F5B70")]
     [ClassInterface(((System.Int16)(0)))]
     [TypeLibType(((System.Int16)(18)))]
-    public class CObjectCollectionClass : Interop.cyriRo.LNObjectCollection, CObjectCollection, System.Collections.IEnumerable
+    public class CObjectCollectionClass : Interop.cyriRo.LNObjectCollection, Interop.cyriRo.CObjectCollection, System.Collections.IEnumerable
     {
         /// <summary>
         /// DispId 0 makes this the default member. Index is passed as a VARIANT and the result as
@@ -116,9 +116,7 @@ namespace Interop.i2NotebookView
         /// <summary>
         /// TypeLibFunc 65 is FRestricted (1) plus FHidden (64).
         /// </summary>
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
         [DispId(1610743808)]
-        [TypeLibFunc(((System.Int16)(65)))]
-        public virtual extern int get_GetpThis();
+        public virtual extern int GetpThis { [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)] [TypeLibFunc(((System.Int16)(65)))] get; }
     }
 }

@@ -11,7 +11,7 @@ namespace Interop.i2NotebookView
     [Guid("29C44FDC-28D6-4C95-8DEF-A666763F5B70")]
     [ClassInterface(((System.Int16)(0)))]
     [TypeLibType(((System.Int16)(18)))]
-    public class CObjectsClass : Interop.cyriRo.LNObjectIterator, CObjects, System.Collections.IEnumerable
+    public class CObjectsClass : Interop.cyriRo.LNObjectIterator, Interop.cyriRo.CObjects, System.Collections.IEnumerable
     {
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
         [return: System.Runtime.InteropServices.MarshalAs(System.Runtime.InteropServices.UnmanagedType.IDispatch)]
@@ -87,9 +87,7 @@ namespace Interop.i2NotebookView
         /// <summary>
         /// FRestricted plus FHidden (1 + 64 = 65), as on the collection class.
         /// </summary>
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
         [DispId(1610743808)]
-        [TypeLibFunc(((System.Int16)(65)))]
-        public virtual extern int get_GetpThis();
+        public virtual extern int GetpThis { [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)] [TypeLibFunc(((System.Int16)(65)))] get; }
     }
 }

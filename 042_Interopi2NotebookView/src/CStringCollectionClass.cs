@@ -10,7 +10,7 @@ namespace Interop.i2NotebookView
     [Guid("29C44FDE-28D6-4C95-8DEF-A666763F5B70")]
     [ClassInterface(((System.Int16)(0)))]
     [TypeLibType(((System.Int16)(18)))]
-    public class CStringCollectionClass : Interop.cyriRo.LNStringCollection, CStringCollection
+    public class CStringCollectionClass : Interop.cyriRo.LNStringCollection, Interop.cyriRo.CStringCollection
     {
         /// <summary>
         /// Read by position only. There is no name or VARIANT lookup here.
@@ -43,13 +43,10 @@ namespace Interop.i2NotebookView
         [DispId(1610809346)]
         public virtual extern void set_SetItem([In] int Index, [In] [MarshalAs(System.Runtime.InteropServices.UnmanagedType.BStr)] string p1);
 
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
         [DispId(1610809344)]
-        public virtual extern int get_Count();
+        public virtual extern int Count { [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)] get; }
 
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
         [DispId(1610743808)]
-        [TypeLibFunc(((System.Int16)(65)))]
-        public virtual extern int get_GetpThis();
+        public virtual extern int GetpThis { [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)] [TypeLibFunc(((System.Int16)(65)))] get; }
     }
 }

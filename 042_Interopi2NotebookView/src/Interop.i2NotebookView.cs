@@ -5,6 +5,7 @@ using System.Runtime.CompilerServices;
 using System.Runtime.InteropServices;
 using System.Runtime.Versioning;
 using System.Security;
+using Interop.cyriRo;
 
 namespace Interop.i2NotebookView
 {

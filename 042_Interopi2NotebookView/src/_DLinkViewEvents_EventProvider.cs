@@ -190,7 +190,7 @@ namespace Interop.i2NotebookView
         
         public void Dispose()
         {
-            this.Finalize();
+            this.Release();
             // Stops the finalizer from running the same cleanup again after the explicit call.
             System.GC.SuppressFinalize(this);
         }
