@@ -79,8 +79,8 @@ Public Module Main
 
     Dim splash As SplashForm = Nothing
     Try
-      Application.EnableVisualStyles()
-      Application.DoEvents()
+      System.Windows.Forms.Application.EnableVisualStyles()
+      System.Windows.Forms.Application.DoEvents()
 
       Dim locale As Integer
       Dim localeOverriden As Boolean = False
@@ -153,7 +153,7 @@ Public Module Main
       RegisterClassObject()
 
       ' This blocks until the main form closes.
-      Application.Run(initialForm)
+      System.Windows.Forms.Application.Run(initialForm)
 
     Catch ex As Exception
       ExceptionHandler.Handle(ex)
@@ -290,7 +290,7 @@ Public Module Main
           Dim coClsServerKey As RegistryKey = Nothing
           Try
               coClsServerKey = coClsKey.CreateSubKey("LocalServer32")
-              coClsServerKey.SetValue("", Application.ExecutablePath())
+              coClsServerKey.SetValue("", System.Windows.Forms.Application.ExecutablePath())
           Finally
               If (Not coClsServerKey Is Nothing) Then coClsServerKey.Close()
           End Try

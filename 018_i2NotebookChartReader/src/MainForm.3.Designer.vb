@@ -205,6 +205,10 @@ Partial Class MainForm
         'MenuStrip
         '
         Me.MenuStrip.Dock = System.Windows.Forms.DockStyle.None
+        ' Under Mono the panel's height comes from a flow of its strips' sizes: a menu sized to its items
+        ' would leave no row for the toolbar, and the toolbar, stretched along its row, keeps all its
+        ' buttons in view when they are shown after a chart loads.
+        Me.MenuStrip.AutoSize = False
         Me.MenuStrip.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.mnuFile, Me.mnuEdit, Me.mnuView, Me.mnuData, Me.mnuHelp})
         Me.MenuStrip.Location = New System.Drawing.Point(0, 0)
         Me.MenuStrip.Name = "MenuStrip"
@@ -685,6 +689,7 @@ Partial Class MainForm
         'ToolStrip
         '
         Me.ToolStrip.Dock = System.Windows.Forms.DockStyle.None
+        Me.ToolStrip.Stretch = True
         Me.ToolStrip.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.ToolStripButtonOpen, Me.ToolStripButtonPrint, Me.ToolStripButtonCopy, Me.ToolStripSeparatorFilePrintCopy, Me.ToolStripButtonSelectAll, Me.ToolStripButtonInvertSelection, Me.ToolStripSeparatorSelectAllInvert, Me.ToolStripButtonFindText, Me.ToolStripButtonFindNextText, Me.ToolStripSeparatorFindText, Me.ToolStripButtonZoomIn, Me.ToolStripButtonZoomOut, Me.ToolStripButtonZoomToArea, Me.ToolStripButtonActualSize, Me.ToolStripButtonFitChart, Me.ToolStripButtonFitHeight, Me.ToolStripButtonFitSelection, Me.ToolStripSeparatorZoom, Me.ToolStripButtonSnapshots, Me.ToolStripButtonPrevSnapshot, Me.ToolStripButtonNextSnapshot})
         Me.ToolStrip.Location = New System.Drawing.Point(3, 24)
         Me.ToolStrip.Name = "ToolStrip"

@@ -438,7 +438,7 @@ Friend Class MRUManager
 
             Dim idx As Integer
             For idx = 1 To MAX_MRU_ENTRIES
-                Dim o As Object = regMRUkey.GetValue("RecentFile" & VB.CStr(idx))
+                Dim o As Object = regMRUkey.GetValue("RecentFile" & CStr(idx))
                 ' Reading stops at the first missing value. With RecentFile1, RecentFile2 and
                 ' RecentFile4 present, only two paths are loaded.
                 If IsNothing(o) Then
@@ -461,7 +461,7 @@ Friend Class MRUManager
             Dim pathname As String
             For Each pathname In m_pathnames
                 idx += 1
-                regMRUkey.SetValue("RecentFile" & VB.CStr(idx), pathname)
+                regMRUkey.SetValue("RecentFile" & CStr(idx), pathname)
             Next
         Finally
             regMRUkey.Close()

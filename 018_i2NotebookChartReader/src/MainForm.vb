@@ -40,14 +40,6 @@ Partial Public Class MainForm
     ''' down right now.
     ''' </summary>
     Public Declare Function GetKeyState Lib "user32" (ByVal nVirtKey As Integer) As Integer
-    ''' <summary>
-    ''' cchMax counts characters including the terminating null, and pszOut must already have at
-    ''' least that capacity. For example, a StringBuilder of 30 and cchMax 30 give at most 29
-    ''' visible characters, with an ellipsis replacing the middle of the path. dwFlags is reserved
-    ''' and must be 0. A False return leaves pszOut unusable, so keep the full path as the fallback.
-    ''' </summary>
-    Public Declare Auto Function PathCompactPathEx Lib "shlwapi.dll" (ByVal pszOut As StringBuilder,
-        ByVal szPath As String, ByVal cchMax As Integer, ByVal dwFlags As Integer) As Boolean
 
 
     Friend WithEvents ToolStripContainer As System.Windows.Forms.ToolStripContainer

@@ -27,7 +27,7 @@ Friend Class SplashForm
             lblLegalese.Text = "Use of this software is governed by the terms of the " + TranslationHelper.String("Licence") + " Agreement."
 
             Dim VersionInfo As FileVersionInfo
-            VersionInfo = FileVersionInfo.GetVersionInfo(Application.ExecutablePath)
+            VersionInfo = FileVersionInfo.GetVersionInfo(System.Windows.Forms.Application.ExecutablePath)
             lbllcreader.Text += String.Format("{0}.{1}.{2}", VersionInfo.FileMajorPart, VersionInfo.FileMinorPart, VersionInfo.FileBuildPart)
 
         Catch ex As Exception
@@ -87,8 +87,8 @@ Friend Class SplashForm
             Dim Creation As Date
             Dim Build As String
 
-            VersionInfo = FileVersionInfo.GetVersionInfo(Application.ExecutablePath)
-            Creation = File.GetCreationTime(Application.ExecutablePath)
+            VersionInfo = FileVersionInfo.GetVersionInfo(System.Windows.Forms.Application.ExecutablePath)
+            Creation = File.GetCreationTime(System.Windows.Forms.Application.ExecutablePath)
             Build = Registry.GetValue( _
                 "HKEY_LOCAL_MACHINE\Software\i2\Chart Reader 7\", _
                 "Build", _
