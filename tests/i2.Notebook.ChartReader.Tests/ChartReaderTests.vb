@@ -168,13 +168,23 @@ Public Class ChartReaderTests
         End Using
     End Function
 
-    ''' <summary>Runs the program's exe in a process of its own, with one variable of its environment set.</summary>
-    Private Shared Function StartExe(variable As String, value As String, ParamArray args As String()) As Process
+    ''' <summary>Runs the program's exe in a process of its own, with variables of its environment set.</summary>
+    Private Shared Function StartExe(variables As IDictionary(Of String, String), ParamArray args As String()) As Process
         Dim exe = GetType(i2.Notebook.ChartReader.MainForm).Assembly.Location
         Dim info As New ProcessStartInfo("mono", """" & exe & """ " & String.Join(" ", args)) With {.UseShellExecute = False}
-        info.EnvironmentVariables(variable) = value
+        For Each pair In variables : info.EnvironmentVariables(pair.Key) = pair.Value : Next
         Return Process.Start(info)
     End Function
+
+    ''' <summary>Waits up to a minute for a condition while the program runs, then ends the program.</summary>
+    Private Shared Sub WaitThenKill(program As Process, condition As Func(Of Boolean))
+        Dim deadline = DateTime.Now.AddSeconds(60)
+        While Not condition() AndAlso DateTime.Now < deadline
+            Threading.Thread.Sleep(200)
+        End While
+        program.Kill()
+        program.WaitForExit()
+    End Sub
 
 #End Region
 
@@ -214,15 +224,28 @@ Public Class ChartReaderTests
         ' A path with a space, unquoted, arrives as two arguments that are joined again.
         Dim file = Chart("my charts/case.anb")
         Dim values = Path.Combine(folder, ".mono/registry/CurrentUser/software/i2/chart reader 7/values.xml")
-        Using reader = StartExe("HOME", folder, "-X40C", file)
-            Dim deadline = DateTime.Now.AddSeconds(60)
-            While Not (IO.File.Exists(values) AndAlso IO.File.ReadAllText(values).Contains(file)) AndAlso DateTime.Now < deadline
-                Threading.Thread.Sleep(200)
-            End While
-            reader.Kill()
-            reader.WaitForExit()
+        Using reader = StartExe(New Dictionary(Of String, String) From {{"HOME", folder}}, "-X40C", file)
+            WaitThenKill(reader, Function() IO.File.Exists(values) AndAlso IO.File.ReadAllText(values).Contains(file))
         End Using
         Assert.Contains(">" & file & "<", IO.File.ReadAllText(values))
+    End Sub
+
+    <Fact>
+    Public Sub Start_CopiesTheProfileStoreIntoTheUsersFolders()
+        ' The store's folder is an install value of the machine (HKLM, kept under MONO_REGISTRY_PATH).
+        Dim store = Path.Combine(folder, "store"), machine = Path.Combine(folder, "machine")
+        IO.Directory.CreateDirectory(Path.Combine(store, "CSIDL_APPDATA/i2"))
+        IO.File.WriteAllText(Path.Combine(store, "CSIDL_APPDATA/i2/profile.txt"), "settings")
+        i2.UserProfileLib.ManifestFile.MakeManifestFile(store, "manifest.txt", Nothing)
+        Dim install = Path.Combine(machine, "LocalMachine/software/i2/i2 chartreader 8")
+        IO.Directory.CreateDirectory(install)
+        IO.File.WriteAllText(Path.Combine(install, "values.xml"), "<values><value name=""UserProfileStore"" type=""string"">" & store & "</value></values>")
+        Dim copy = Path.Combine(folder, "config/i2/profile.txt")
+        Dim environment As New Dictionary(Of String, String) From {{"HOME", folder}, {"MONO_REGISTRY_PATH", machine}, {"XDG_CONFIG_HOME", Path.Combine(folder, "config")}}
+        Using reader = StartExe(environment)
+            WaitThenKill(reader, Function() IO.File.Exists(copy))
+        End Using
+        Assert.Equal("settings", IO.File.ReadAllText(copy))
     End Sub
 
     <Fact>
@@ -422,12 +445,12 @@ Public Class ChartReaderTests
     Public Sub RegServerAndUnregServer_WriteAndRemoveTheComEntries()
         Dim server = Path.Combine(folder, "ClassesRoot/clsid/{" & ApplicationClsid.ToLowerInvariant() & "}")
         Dim progId = Path.Combine(folder, "ClassesRoot/chartreader.application.7")
-        Using register = StartExe("MONO_REGISTRY_PATH", folder, "/REGSERVER")
+        Using register = StartExe(New Dictionary(Of String, String) From {{"MONO_REGISTRY_PATH", folder}}, "/REGSERVER")
             register.WaitForExit()
         End Using
         Assert.Contains(">" & GetType(i2.Notebook.ChartReader.MainForm).Assembly.Location & "<", IO.File.ReadAllText(Path.Combine(server, "localserver32/values.xml")))
         Assert.Contains("{" & ApplicationClsid & "}", IO.File.ReadAllText(Path.Combine(progId, "clsid/values.xml")))
-        Using unregister = StartExe("MONO_REGISTRY_PATH", folder, "-unregserver")
+        Using unregister = StartExe(New Dictionary(Of String, String) From {{"MONO_REGISTRY_PATH", folder}}, "-unregserver")
             unregister.WaitForExit()
         End Using
         Assert.False(Directory.Exists(server) OrElse Directory.Exists(progId))
