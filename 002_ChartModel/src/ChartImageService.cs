@@ -79,11 +79,11 @@ class ChartImageService : ImageService
     }
 
     /// <summary>
-    /// Copies a picture of the chart engine into an image of its own.
+    /// Copies a picture of the chart engine, an OLE picture, into an image of its own.
     /// </summary>
     private static Image RenderToImage(object picture)
     {
-        Image image = picture as Image;
+        Image image = AxHostHelper.GetPicture((stdole.IPicture)picture);
         return image != null ? new Bitmap(image) : null;
     }
 }

@@ -164,6 +164,7 @@ Partial Public NotInheritable Class CXmlImporter
 
             ' Initialize runtime helper object.
             m_helper = New Ci2VBHelper7Class
+            m_baseFolder = m_helper.Options.BaseFolder
 
 
             ' Initialize information strings.
@@ -913,7 +914,10 @@ Partial Public NotInheritable Class CXmlImporter
         ' Do not resolve external entities.
         xdoc.XmlResolver = Nothing
         xdoc.Load(fileName)
+        Return MemoryStreamFromDocument(xdoc)
+    End Function
 
+    Private Function MemoryStreamFromDocument(ByVal xdoc As XmlDocument) As MemoryStream
         Dim inputStream As New MemoryStream
         '3460 - Make sure Xml file is converted to unicode.
         Dim XmlSettings As XmlWriterSettings = New XmlWriterSettings()
@@ -1041,6 +1045,54 @@ Partial Public NotInheritable Class CXmlImporter
 
     End Sub
 
+    ' Import XML read from a stream into the current chart.
+    Private Sub Import(ByVal inputStream As Stream)
+        If inputStream Is Nothing Then
+            Throw New ArgumentNullException("inputStream", "Argument cannot be null.")
+        End If
+        Dim xdoc As New XmlDocument
+        ' Do not resolve external entities.
+        xdoc.XmlResolver = Nothing
+        xdoc.Load(inputStream)
+        ImportDocument(xdoc)
+    End Sub
+
+    ' Import XML text into the current chart.
+    Private Sub Import(ByVal inputReader As TextReader)
+        If inputReader Is Nothing Then
+            Throw New ArgumentNullException("inputReader", "Argument cannot be null.")
+        End If
+        Dim xdoc As New XmlDocument
+        ' Do not resolve external entities.
+        xdoc.XmlResolver = Nothing
+        xdoc.Load(inputReader)
+        ImportDocument(xdoc)
+    End Sub
+
+    ' Import an XML document that has no file into the current chart, as Import(String) does.
+    Private Sub ImportDocument(ByVal xdoc As XmlDocument)
+        Dim data As Byte() = MemoryStreamFromDocument(xdoc).ToArray()
+
+        If Not CheckXMLValid(New MemoryStream(data), GetSchemaLocation()) Then
+            With m_helper.Translator
+                Throw New XmlSchemaException(.Translate("The file does not conform to standard XML schema.") _
+                    + vbCrLf + m_schemaErrors.ToString())
+            End With
+        End If
+
+        Dim xmlChartReader As New XmlChartReader(m_helper)
+        For Each pass As ReaderPassType In New ReaderPassType() {ReaderPassType.TemplateAndEnds, ReaderPassType.LinksAndPalettes}
+            Dim trs As New XmlTextReader(New MemoryStream(data))
+            trs.XmlResolver = Nothing
+            Dim reader As XmlReader = XmlReader.Create(trs, New XmlReaderSettings())
+            Try
+                xmlChartReader.ReadDocument(m_chart, m_app, reader, pass, String.Empty)
+            Finally
+                reader.Close()
+            End Try
+        Next
+    End Sub
+
 #End Region ' XML to Chart Import Methods
 
 #Region " Transformation Methods "
@@ -1065,7 +1117,6 @@ Partial Public NotInheritable Class CXmlImporter
             xtwSettings = New XmlWriterSettings()
             xtwSettings.Encoding = Encoding.Unicode
             xtwSettings.Indent = True
-            xtw = XmlWriter.Create(resultStream, xtwSettings)
 
             Try
                 ' Set credentials to default to process transformation.
@@ -1077,8 +1128,10 @@ Partial Public NotInheritable Class CXmlImporter
                 'Modified to process all selected transform files
                 For transformCounter As Integer = 0 To arrLastXslFileNames.Length - 1
                     resultStream.SetLength(0)
+                    xtw = XmlWriter.Create(resultStream, xtwSettings)
                     xslt.Load(arrLastXslFileNames(transformCounter).Trim(), New XsltSettings(), xmlResolver)
                     xslt.Transform(xtr, Nothing, xtw, xmlResolver)
+                    xtw.Flush()
 
                     passStream = New MemoryStream()
                     resultStream.WriteTo(passStream)
@@ -1397,7 +1450,7 @@ Partial Public NotInheritable Class CXmlImporter
                     'Perform the transform, optionally validating the input.
                     Transform(xpathInput, xpathStyleSheet, ms)
 
-                    Dim resultBuffer As Byte() = ms.GetBuffer()
+                    Dim resultBuffer As Byte() = ms.ToArray()
                     result = resultBuffer.Clone()
                 Finally
                     If ms IsNot Nothing Then
@@ -1593,7 +1646,7 @@ Partial Public NotInheritable Class CXmlImporter
     Private Function GetExecutingAssemblySchemaLocation() As String
         Return Path.Combine( _
                     Path.GetDirectoryName( _
-                        Assembly.GetExecutingAssembly.CodeBase), _
+                        Assembly.GetExecutingAssembly.Location), _
                     DefaultSchemaFileName)
     End Function
 #End Region
@@ -1629,7 +1682,7 @@ Partial Public NotInheritable Class CXmlImporter
     Private Function GetExecutingAssemblyEnhancedSchemaLocation() As String
         Return Path.Combine( _
                     Path.GetDirectoryName( _
-                        Assembly.GetExecutingAssembly.CodeBase), _
+                        Assembly.GetExecutingAssembly.Location), _
                     DefaultEnhancedSchemaFileName)
     End Function
 #End Region
@@ -1665,7 +1718,7 @@ Partial Public NotInheritable Class CXmlImporter
     Private Function GetExecutingAssemblyEnhancedTransformLocation() As String
         Return Path.Combine( _
                     Path.GetDirectoryName( _
-                        Assembly.GetExecutingAssembly.CodeBase), _
+                        Assembly.GetExecutingAssembly.Location), _
                     DefaultEnhancedTransformFileName)
     End Function
 #End Region

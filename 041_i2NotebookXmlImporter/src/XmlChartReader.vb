@@ -5344,7 +5344,7 @@ Friend Class XmlChartReader
         Dim vertAlign As Integer
         Dim x As Integer
         Dim y As Integer
-        Dim font As Internal.Legend.LNFont = Nothing
+        Dim font As Interop.cyriRo.LNFont = Nothing
         Dim parentDepth As Integer
         Dim legend As Internal.Legend.ILNLegend = CType(Me.m_chart, Internal.Legend.ILNLegend)
 
@@ -5387,7 +5387,7 @@ Friend Class XmlChartReader
                             ImportLegendItem(legend)
 
                         Case "Font"
-                            font = CType(ImportFont(), Internal.Legend.LNFont)
+                            font = CType(ImportFont(), Interop.cyriRo.LNFont)
                         Case Else
                             reader.Skip()
                     End Select
@@ -5411,7 +5411,7 @@ Friend Class XmlChartReader
         Dim arrows As ArrowStyle
         Dim colour As Integer
         Dim dashStyle As DotStyle
-        Dim font As Internal.Legend.LNFont = Nothing
+        Dim font As Interop.cyriRo.LNFont = Nothing
         Dim iconShadingColour As Int64 = CLng("&HFF000000")
         Dim imageName As String = ""
         Dim label As String = ""
@@ -5456,7 +5456,7 @@ Friend Class XmlChartReader
                 Case XmlNodeType.Element
                     Select Case reader.Name
                         Case "Font"
-                            font = CType(ImportFont(), Internal.Legend.LNFont)
+                            font = CType(ImportFont(), Interop.cyriRo.LNFont)
                         Case Else
                             reader.Skip()
                     End Select

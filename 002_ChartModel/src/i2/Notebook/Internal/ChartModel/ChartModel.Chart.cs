@@ -93,7 +93,7 @@ namespace i2.Notebook.Internal.ChartModel
 					LNEntity entity = (LNEntity)end;
 					model = new EntityModel(this, new IntPtr(end.Id));
 					((IMutableEntityModel)model).Identity = entity.Identity;
-					SetType(model, m_basePalette.EndTypes[Reference(entity.Style.Type)]);
+					SetType(model, m_basePalette.EndTypes, entity.Style.Type);
 				}
 				else
 				{
@@ -113,7 +113,7 @@ namespace i2.Notebook.Internal.ChartModel
 				// values of the directions None, AToB, BToA and Both.
 				mutable.Direction = (LinkDirection)(int)link.Style.ArrowStyle;
 				mutable.CornerCount = link.CornerCount;
-				SetType(model, m_basePalette.LinkTypes[Reference(link.Style.Type)]);
+				SetType(model, m_basePalette.LinkTypes, link.Style.Type);
 				LoadItem(link, model);
 				mutable.EndA.Links.Add(model);
 				if (model.EndB != model.EndA)
@@ -162,10 +162,17 @@ namespace i2.Notebook.Internal.ChartModel
 			}
 		}
 
-		private static void SetType(ChartItemModel item, TypeModel type)
+		/// <summary>
+		/// An item of a type is listed by its type; an item the chart gives no type keeps none.
+		/// </summary>
+		private void SetType<TType>(ChartItemModel item, KeyedCollection<IntPtr, TType> types, object chartType) where TType : TypeModel
 		{
-			((IMutableChartItemModel)item).Type = type;
-			((IMutableTypeModel)type).ChartItems.Add(item);
+			if (chartType != null)
+			{
+				TypeModel type = types[Reference(chartType)];
+				((IMutableChartItemModel)item).Type = type;
+				((IMutableTypeModel)type).ChartItems.Add(item);
+			}
 		}
 
 		private static int TimeZoneIdOf(LNTimeZone timeZone)
