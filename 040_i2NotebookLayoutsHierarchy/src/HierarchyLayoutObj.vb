@@ -330,8 +330,8 @@ ExitFunction:
         'Set Roots first
         If RootAttribute = "" Then
 
-            'Use the ends with no links.
-            iterends = objChart.Ends(ChartItemSelectionMask.ChartItemSelectionMaskUnlinkedEnds)
+            'Use the selected ends.
+            iterends = objChart.Ends(ChartItemSelectionMask.ChartItemsSelected)
             Do Until iterends.AtLast
                 If HowToHandleNode(iterends.Current) = HandleNodeEnum.AddNode Then
                     AddRoot(iterends.Current)
@@ -403,7 +403,7 @@ ExitFunction:
 
             For Each objlnendshadow In rootObjects
 
-                If BooLevelsExeeded = False Or ErrorStop = True Then
+                If BooLevelsExeeded = False And Not ErrorStop Then
 
 
                     ' SuggestedX and RightMost are read back after each root, so the next subtree
@@ -418,7 +418,7 @@ ExitFunction:
 
             Next objlnendshadow
 
-            If BooLevelsExeeded = False Or ErrorStop = True Then
+            If BooLevelsExeeded = False And Not ErrorStop Then
 
 
                 For Each objlnendshadow In rootObjects
@@ -427,29 +427,32 @@ ExitFunction:
                     ' same offsets are passed in both passes.
                     SetparamArrayForPosition(varParams, HorizontalSep, VerticalSep, layoutHorizontally, CType(rootObjects.Item(1), LNEndShadow).chartEnd.X, CType(rootObjects.Item(1), LNEndShadow).chartEnd.Y, AddCorners, lngCountEntities, lngProgress, lngLastPercent, 0)
 
-                    ' Slots 15 to 17 are cleared before each root's preparation.
+                    ' Slots 15 to 18 are cleared before each root's preparation.
                     varParams(15) = Nothing
                     varParams(17) = Nothing
                     varParams(16) = Nothing
-                    varParams(16) = Nothing
+                    varParams(18) = Nothing
 
                     objlnendshadow.PreparePositionSubTree(varParams)
                 Next objlnendshadow
 
-                ' This runs after every root's PreparePositionSubTree and before any
-                ' DoPositionSubTree. SetparamArrayForPosition never writes slot 19, so the shift
-                ' stays in place for the positioning pass.
-                ComputeVerticalShift(objChart, varParams)
+                ' A co-ordinate out of range while preparing leaves every end where it was.
+                If Not ErrorStop Then
+                    ' This runs after every root's PreparePositionSubTree and before any
+                    ' DoPositionSubTree. SetparamArrayForPosition never writes slot 19, so the shift
+                    ' stays in place for the positioning pass.
+                    ComputeVerticalShift(objChart, varParams)
 
-                For Each objlnendshadow In rootObjects
+                    For Each objlnendshadow In rootObjects
 
-                    SetparamArrayForPosition(varParams, HorizontalSep, VerticalSep, layoutHorizontally, CType(rootObjects.Item(1), LNEndShadow).chartEnd.X, CType(rootObjects.Item(1), LNEndShadow).chartEnd.Y, AddCorners, lngCountEntities, lngProgress, lngLastPercent, 0) '0 - not currently used
+                        SetparamArrayForPosition(varParams, HorizontalSep, VerticalSep, layoutHorizontally, CType(rootObjects.Item(1), LNEndShadow).chartEnd.X, CType(rootObjects.Item(1), LNEndShadow).chartEnd.Y, AddCorners, lngCountEntities, lngProgress, lngLastPercent, 0) '0 - not currently used
 
-                    objlnendshadow.DoPositionSubTree(varParams)
+                        objlnendshadow.DoPositionSubTree(varParams)
 
-                    GetParamsFromArrayForPosition(varParams, lngProgress, lngLastPercent)
+                        GetParamsFromArrayForPosition(varParams, lngProgress, lngLastPercent)
 
-                Next objlnendshadow
+                    Next objlnendshadow
+                End If
 
             End If
         End If
