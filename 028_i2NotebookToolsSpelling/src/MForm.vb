@@ -52,7 +52,7 @@ Module MForm
         Dim itemType As Integer
         Dim strImagename As String
         Dim strText As String
-        Dim font As Internal.Legend.LNFont
+        Dim font As Interop.cyriRo.LNFont
         Dim width As Integer
         Dim dashStyle As Integer
         Dim colour As Integer

@@ -408,6 +408,14 @@ End Sub
 
 #End Region
     
+#Region "Ii2LocaleScope Implementation"
+
+	Private Sub Ii2LocaleScope_SetLocale(ByVal LocaleID As Integer) Implements Interop.cyriRo.Ii2LocaleScope.SetLocale
+		gobjHelper.InitLibrary(LocaleID)
+	End Sub
+
+#End Region
+
 #Region "Ii2Options Implementation"
 
 	Private Sub Ii2Options_OnOptionsChanged() Implements Interop.cyriRo.Ii2Options.OnOptionsChanged
@@ -485,7 +493,7 @@ End Sub
 
 		' The search hourglass is released before any dialog opens. objHG is set to Nothing so
 		' that errhand does not release it again.
-		System.Runtime.InteropServices.Marshal.ReleaseComObject(objHG)
+		objHG.EndHourGlass()
 		objHG = Nothing
 
 		SSCEVB.SSCEVB_SetOption(SSCEVB.SSCEVB_GetSid, 131072, 1)
@@ -539,7 +547,7 @@ End Sub
 errhand:
 
 		If objHG Is Nothing = False Then
-			System.Runtime.InteropServices.Marshal.ReleaseComObject(objHG)
+			objHG.EndHourGlass()
 			objHG = Nothing
 		End If
 
@@ -608,7 +616,7 @@ errhand:
 		Loop While IncrementHourGlass(objHG, lngCount, lngInc) AndAlso Not iter.AtLast
 
 errhand:
-		System.Runtime.InteropServices.Marshal.ReleaseComObject(objHG)
+		objHG.EndHourGlass()
 		objHG = Nothing
 	End Sub
 
@@ -1289,7 +1297,7 @@ errhand:
 
 		' Entries 0 to intTotalNumOfLegEnts - 1 are the ones checked and later re-added.
 		ReDim TypeArr(intTotalNumOfLegEnts)
-		For c = 0 To intTotalNumOfLegEnts
+		For c = 0 To intTotalNumOfLegEnts - 1
 			objLegend.GetItemProperties(c, TypeArr(c).itemType, TypeArr(c).strImagename, TypeArr(c).strText, TypeArr(c).font, TypeArr(c).width, TypeArr(c).dashStyle, TypeArr(c).colour, TypeArr(c).arrows, TypeArr(c).imageShadeColour)
 		Next c
 
