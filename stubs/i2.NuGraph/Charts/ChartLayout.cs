@@ -158,7 +158,8 @@ namespace i2.NuGraph.Charts
             int y = (int)Math.Round(box.Y - (viewHeight / relative - box.Height) / 2);
             if (smoothFit)
             {
-                view.SmoothZoomAndPanTo(x, y, (float)scale);
+                // the view pans to centre on the point it is given
+                view.SmoothZoomAndPanTo((int)Math.Round(box.X + box.Width / 2), (int)Math.Round(box.Y + box.Height / 2), (float)scale);
             }
             else
             {
