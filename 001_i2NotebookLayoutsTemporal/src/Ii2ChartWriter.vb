@@ -8,7 +8,7 @@ Option Explicit On
 Friend Class Ii2ChartWriter
 	Implements _Ii2ChartWriter
 	
-	Public Property Chart() As Interop.cyriRo.LNChart
+	Public Property Chart() As Interop.cyriRo.LNChart Implements _Ii2ChartWriter.Chart
 		Set(ByVal Value As Interop.cyriRo.LNChart)
 		End Set
 		Get
@@ -16,7 +16,7 @@ Friend Class Ii2ChartWriter
 		End Get
 	End Property
 	
-	Public Property Graph() As i2GLGraph
+	Public Property Graph() As i2GLGraph Implements _Ii2ChartWriter.Graph
 		Set(ByVal Value As i2GLGraph)
 		End Set
 		Get
@@ -24,7 +24,7 @@ Friend Class Ii2ChartWriter
 		End Get
 	End Property
 	
-	Public Property Options() As Interop.i2PropertyBags.LNPropertyBag
+	Public Property Options() As Interop.i2PropertyBags.LNPropertyBag Implements _Ii2ChartWriter.Options
 		Set(ByVal Value As Interop.i2PropertyBags.LNPropertyBag)
 		End Set
 		Get

@@ -668,7 +668,7 @@ ErrorHandler:
 
     End Sub
 
-    Public Sub PropertySheetHelp() Implements IOrderedLayout.PropertySheetHelp, Interop.cyriRo.Ii2SpecifyPropertyPages.PropertySheetHelp
+    Public Sub PropertySheetHelp() Implements IOrderedLayout.PropertySheetHelp
         ' Uses FL_HELP_CONTEXT_ID with no file name, unlike CallHelpOn, which passes an explicit
         ' help file and TOOLBAR_BUTTON_HELP_ID.
         PlugInLibHelper.Application.Help(CInt(FL_HELP_CONTEXT_ID))

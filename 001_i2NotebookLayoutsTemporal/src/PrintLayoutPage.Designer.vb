@@ -109,7 +109,7 @@ Partial Class PrintLayoutPage
         Me.cboAlign.RightToLeft = System.Windows.Forms.RightToLeft.No
         Me.cboAlign.SelectedItem = Nothing
         Me.cboAlign.Size = New System.Drawing.Size(204, 21)
-        Me.cboAlign.Sorted = True
+        Me.cboAlign.Sorted = False
         Me.cboAlign.TabIndex = 1
         '
         'cboBoundaries
@@ -126,7 +126,7 @@ Partial Class PrintLayoutPage
         Me.cboBoundaries.RightToLeft = System.Windows.Forms.RightToLeft.No
         Me.cboBoundaries.SelectedItem = Nothing
         Me.cboBoundaries.Size = New System.Drawing.Size(204, 21)
-        Me.cboBoundaries.Sorted = True
+        Me.cboBoundaries.Sorted = False
         Me.cboBoundaries.TabIndex = 3
         '
         'cboOverlapping
@@ -143,7 +143,7 @@ Partial Class PrintLayoutPage
         Me.cboOverlapping.RightToLeft = System.Windows.Forms.RightToLeft.No
         Me.cboOverlapping.SelectedItem = Nothing
         Me.cboOverlapping.Size = New System.Drawing.Size(204, 21)
-        Me.cboOverlapping.Sorted = True
+        Me.cboOverlapping.Sorted = False
         Me.cboOverlapping.TabIndex = 5
         '
         'hlpWTH

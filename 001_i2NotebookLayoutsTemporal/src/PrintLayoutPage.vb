@@ -119,7 +119,7 @@ Error_Handler:
     End Sub
 
     ''' <summary>ComboBox changed event handler.</summary>
-    Private Sub cboAlign_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub cboAlign_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cboAlign.SelectedIndexChanged
         On Error GoTo Error_Handler
         ' The page is marked dirty first, so the change is recorded even if refreshing the
         ' controls then fails.
@@ -133,7 +133,7 @@ Error_Handler:
     End Sub
 
     ''' <summary>ComboBox changed event handler.</summary>
-    Private Sub cboBoundaries_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub cboBoundaries_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cboBoundaries.SelectedIndexChanged
         On Error GoTo Error_Handler
         Call SetChanged(True)
         Call RefreshControlStates()
@@ -145,7 +145,7 @@ Error_Handler:
     End Sub
 
     ''' <summary>ComboBox changed event handler.</summary>
-    Private Sub cboOverlapping_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub cboOverlapping_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cboOverlapping.SelectedIndexChanged, chkPages.CheckStateChanged
         On Error GoTo Error_Handler
         Call SetChanged(True)
         Call RefreshControlStates()

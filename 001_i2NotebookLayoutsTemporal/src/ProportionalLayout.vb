@@ -592,7 +592,7 @@ ErrorHandler:
     ''' The property-sheet help uses FL_HELP_CONTEXT_ID. The toolbar button help in CallHelpOn
     ''' uses TOOLBAR_BUTTON_HELP_ID instead.
     ''' </summary>
-    Public Sub PropertySheetHelp() Implements IProportionalLayout.PropertySheetHelp, cyriRo.Ii2SpecifyPropertyPages.PropertySheetHelp
+    Public Sub PropertySheetHelp() Implements IProportionalLayout.PropertySheetHelp
         DirectCast(PlugInLibHelper, PlginLib._Ci2VBHelper7).Application.Help(ProportionalLayout.FL_HELP_CONTEXT_ID)
     End Sub
 

@@ -422,7 +422,7 @@ PropertyPage_Activate_Error:
 	End Sub
 
 	' -- Ii2PropertyPage -- '
-    Public ReadOnly Property IsPageDirty() As Boolean Implements Interop.cyriRo.Ii2PropertyPage.IsDirty
+    Public ReadOnly Property IsPageDirty() As Boolean Implements Interop.cyriRo.Ii2PropertyPage.IsPageDirty
         Get
             Return m_isDirty
         End Get
@@ -430,7 +430,7 @@ PropertyPage_Activate_Error:
     ''' <summary>
     ''' The value must be a ProportionalLayout. Each assignment reloads every control from it.
     ''' </summary>
-    Public WriteOnly Property Control() As Object Implements Interop.cyriRo.Ii2PropertyPage.Attach
+    Public WriteOnly Property Control() As Object Implements Interop.cyriRo.Ii2PropertyPage.Control
         Set(ByVal Value As Object)
             foProportionalLayoutControl = CType(Value, ProportionalLayout)
             PropertyPage_Activate()

@@ -32,7 +32,7 @@ ErrLabel:
     ''' <summary>
     ''' The chart to be read.
     ''' </summary>
-    Public Property Chart() As LNChart
+    Public Property Chart() As LNChart Implements _Ii2ChartReader.Chart
         Get
             On Error GoTo ErrLabel
             Chart = coChart
@@ -56,7 +56,7 @@ ErrLabel:
     ''' <summary>
     ''' Summary and intelligence information from the chart being read.
     ''' </summary>
-    Public ReadOnly Property ChartInfo() As i2ChartInfo
+    Public ReadOnly Property ChartInfo() As i2ChartInfo Implements _Ii2ChartReader.ChartInfo
         Get
             On Error GoTo ErrLabel
             ChartInfo = coChartInfo
@@ -69,7 +69,7 @@ ErrLabel:
     ''' <summary>
     ''' The graph into which the chart data is being loaded.
     ''' </summary>
-    Public Property Graph() As i2GLGraph
+    Public Property Graph() As i2GLGraph Implements _Ii2ChartReader.Graph
         Get
             On Error GoTo ErrLabel
             Graph = coGraph
@@ -93,7 +93,7 @@ ErrLabel:
     ''' LayoutIncrementally, FirstImportedItemId, ExcludeEndThemes and LayOutSingleItem. Any
     ''' that are absent take the defaults given at their reads.
     ''' </summary>
-    Public Property Options() As Interop.i2PropertyBags.LNPropertyBag
+    Public Property Options() As Interop.i2PropertyBags.LNPropertyBag Implements _Ii2ChartReader.Options
         Get
             On Error GoTo ErrLabel
             Options = coOptions
@@ -129,8 +129,9 @@ ErrLabel:
 
         'Get option values
         Dim leApplyToCriteria As i2TemporalLayoutsEnums.i2tlApplyToOptionsEnum = coOptions.ReadProperty("ReaderApplyTo", i2TemporalLayoutsEnums.i2tlApplyToOptionsEnum.i2tlAptEntireChart)
-        Dim ldSpecifiedPeriodFrom As Date
-        Dim ldSpecifiedPeriodTo As Date
+        ' Objects, so that an absent period date (DBNull) reaches the IsDate tests below.
+        Dim ldSpecifiedPeriodFrom As Object
+        Dim ldSpecifiedPeriodTo As Object
         Dim llSpecifiedPeriodFromPos As Integer
         Dim llSpecifiedPeriodToPos As Integer
         ' Compared later with the exact string "Yes". Any other value, including "yes", keeps

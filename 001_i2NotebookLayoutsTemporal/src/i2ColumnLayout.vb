@@ -4,6 +4,7 @@ Option Explicit On
 Imports Interop.cyriRo
 Imports Interop.PlginLib
 Imports Interop.i2PropertyBags
+Imports LNPropertyBag = Interop.i2PropertyBags.LNPropertyBag
 
 
 ''' <summary>

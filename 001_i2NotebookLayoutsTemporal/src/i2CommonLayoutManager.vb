@@ -9,6 +9,7 @@ Imports System.Windows.Forms
 Imports i2.Notebook.Layouts.Temporal.i2TemporalLayoutsEnums
 Imports Interop.cyriRo
 Imports Interop.i2PropertyBags
+Imports LNPropertyBag = Interop.i2PropertyBags.LNPropertyBag
 Imports Interop.PlginLib
 
 ''' <summary>
@@ -519,10 +520,11 @@ LTidyUpAndExit:
 
         Exit Sub
 
-' Errors skip LTidyUpAndExit. Only redraw is resumed before the error is re-raised, and no timings
-' file is written for the run.
+' Errors skip LTidyUpAndExit. Redraw is resumed and the hourglass ended before the error is
+' re-raised, and no timings file is written for the run.
 ErrHandler:
         coChart.ResumeRedraw()
+        If loHourGlass IsNot Nothing Then loHourGlass.EndHourGlass()
         ErrorManager.ReRaise(Err, "i2CommonLayoutManager")
     End Sub
 

@@ -24,7 +24,7 @@ ErrorHandler:
         Class_Initialize_Renamed()
     End Sub
 
-    Private Property Ii2ChartWriter_Chart() As cyriRo.LNChart
+    Private Property Ii2ChartWriter_Chart() As cyriRo.LNChart Implements _Ii2ChartWriter.Chart
         Get
             On Error GoTo ErrorHandler
 
@@ -45,7 +45,7 @@ ErrorHandler:
         End Set
     End Property
 
-    Private Property Ii2ChartWriter_Graph() As i2GLGraph
+    Private Property Ii2ChartWriter_Graph() As i2GLGraph Implements _Ii2ChartWriter.Graph
         Get
             On Error GoTo ErrorHandler
 
@@ -66,7 +66,7 @@ ErrorHandler:
         End Set
     End Property
 
-    Private Property Ii2ChartWriter_Options() As i2PropertyBags.LNPropertyBag
+    Private Property Ii2ChartWriter_Options() As i2PropertyBags.LNPropertyBag Implements _Ii2ChartWriter.Options
         Get
             On Error GoTo ErrorHandler
 

@@ -24,7 +24,7 @@ ErrorHandler:
         Class_Initialize_Renamed()
     End Sub
 
-    Public Property Chart() As cyriRo.LNChart
+    Public Property Chart() As cyriRo.LNChart Implements _Ii2ChartWriter.Chart
         Get
             On Error GoTo ErrorHandler
 
@@ -45,7 +45,7 @@ ErrorHandler:
         End Set
     End Property
 
-    Public Property Graph() As i2GLGraph
+    Public Property Graph() As i2GLGraph Implements _Ii2ChartWriter.Graph
         Get
             On Error GoTo ErrorHandler
 
@@ -66,7 +66,7 @@ ErrorHandler:
         End Set
     End Property
 
-    Public Property Options() As i2PropertyBags.LNPropertyBag
+    Public Property Options() As i2PropertyBags.LNPropertyBag Implements _Ii2ChartWriter.Options
         Get
             On Error GoTo ErrorHandler
 

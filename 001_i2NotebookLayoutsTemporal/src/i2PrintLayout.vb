@@ -4,6 +4,7 @@ Option Explicit On
 Imports i2.Notebook.Support.General
 Imports Interop.cyriRo
 Imports Interop.i2PropertyBags
+Imports LNPropertyBag = Interop.i2PropertyBags.LNPropertyBag
 
 ''' <summary>
 ''' This lays out a chart for printing. It shifts the chart onto page 1,1, then fits items to
@@ -647,7 +648,7 @@ ErrorHandler:   i2TemporalLayoutsGlobals.ErrorManager.ReRaise(Err, "i2PrintLayou
 ErrorHandler:   i2TemporalLayoutsGlobals.ErrorManager.ReRaise(Err, "i2PrintLayout.ExtendBoxesVertically")
     End Sub
 
-    Private Sub GetPageFromCoordinate(ByVal plX As Integer, ByVal plY As Integer, ByVal plPageCol As Integer, ByVal plPageRow As Integer)
+    Private Sub GetPageFromCoordinate(ByVal plX As Integer, ByVal plY As Integer, ByRef plPageCol As Integer, ByRef plPageRow As Integer)
         Dim llPageLeft As Integer
         Dim llPageTop As Integer
         Dim llPageBottom As Integer
@@ -662,7 +663,7 @@ ErrorHandler:   i2TemporalLayoutsGlobals.ErrorManager.ReRaise(Err, "i2PrintLayou
                 GetPageExtent(coChart, llCol, llRow, llPageLeft, llPageTop, llPageRight, llPageBottom)
 
                 'If the item is within the specified page extent then return...
-                If ((plX >= llPageLeft And plX <= llPageLeft) And (plY >= llPageTop And plY <= llPageBottom)) Then
+                If ((plX >= llPageLeft And plX <= llPageRight) And (plY >= llPageTop And plY <= llPageBottom)) Then
                     GoTo GotPage
                 End If
             Next

@@ -1,5 +1,6 @@
 Imports Interop.cyriRo
 Imports Interop.i2PropertyBags
+Imports LNPropertyBag = Interop.i2PropertyBags.LNPropertyBag
 Imports Interop.PlginLib
 
 ''' <summary>

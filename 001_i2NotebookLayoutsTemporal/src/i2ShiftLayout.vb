@@ -1,6 +1,7 @@
 Imports Interop.cyriRo
 Imports Interop.PlginLib
 Imports Interop.i2PropertyBags
+Imports LNPropertyBag = Interop.i2PropertyBags.LNPropertyBag
 ''' <summary>
 ''' Moves every item of the graph by the offsets held in the XVector and YVector options.
 ''' </summary>

@@ -2,6 +2,7 @@ Option Explicit On
 
 Imports Interop.cyriRo
 Imports Interop.i2PropertyBags
+Imports LNPropertyBag = Interop.i2PropertyBags.LNPropertyBag
 Imports Interop.PlginLib
 
 Friend Class i2ThemeEventReader
@@ -30,7 +31,7 @@ eh:
 
     End Sub
 
-    Public Property Chart() As LNChart
+    Public Property Chart() As LNChart Implements _Ii2ChartReader.Chart
         Get
             On Error GoTo eh
             Chart = coChart
@@ -49,7 +50,7 @@ eh:
         End Set
     End Property
 
-    Public ReadOnly Property ChartInfo() As i2ChartInfo
+    Public ReadOnly Property ChartInfo() As i2ChartInfo Implements _Ii2ChartReader.ChartInfo
         Get
             On Error GoTo eh
             ChartInfo = coChartInfo
@@ -59,7 +60,7 @@ eh:
         End Get
     End Property
 
-    Public Property Graph() As i2GLGraph
+    Public Property Graph() As i2GLGraph Implements _Ii2ChartReader.Graph
         Get
             On Error GoTo eh
             Graph = coGraph
@@ -76,7 +77,7 @@ eh:
         End Set
     End Property
 
-    Public Property Options() As LNPropertyBag
+    Public Property Options() As LNPropertyBag Implements _Ii2ChartReader.Options
         Get
             On Error GoTo eh
             Options = coOptions

@@ -229,6 +229,10 @@ Partial Friend Module i2TemporalLayoutsGlobals
     ''' moves.
     ''' </summary>
     Public Structure i2GLItemType
+        ''' <summary>
+        ''' The Type of an item read from a chart item (not a corner).
+        ''' </summary>
+        Public Const enmItemTypeNode As Integer = cyriRo.PositionedItemType.PositionedItemChartItem
         Dim Reference As Object    ' This is a ref to theme/link/corner
         Dim Type As Integer
         Dim Extent As i2GLExtent
@@ -453,6 +457,24 @@ ChartInfoRefreshNeeded_Let_Error:
 #End Region    'Properties
 
 #Region "Functions"
+
+    ''' <summary>
+    ''' Creates the plug-in library helper for the locale and keeps the locale and the host
+    ''' application's caption (message box captions) beside it.
+    ''' </summary>
+    Public Sub InitialisePlugInLibHelper(ByVal plLocaleId As Integer)
+        On Error GoTo InitialisePlugInLibHelper_Error
+
+        moPlgInLib = New PlginLib.Ci2VBHelper7Class
+        moPlgInLib.InitLibrary(plLocaleId)
+        mlLocaleId = plLocaleId
+        msApplicationCaption = moPlgInLib.Application.Caption
+
+        Exit Sub
+
+InitialisePlugInLibHelper_Error:
+        Call ErrorManager.ReRaise(Err, "i2TemporalLayoutsGlobals.InitialisePlugInLibHelper")
+    End Sub
 
     Public Function CountPositionedItems(ByVal poIterator As cyriRo.LNPositionedItemIterator) As Integer
         On Error GoTo CountPositionedItems_Error

@@ -42,7 +42,7 @@ HandleErrors:
 		Class_Initialize_Renamed()
 	End Sub
 	
-	Public Property Chart() As Interop.cyriRo.LNChart
+	Public Property Chart() As Interop.cyriRo.LNChart Implements _Ii2ChartReader.Chart
 		' used when assigning an Object to the property, on the left side of a Set statement.
 		Set(ByVal Value As Interop.cyriRo.LNChart)
 			On Error GoTo HandleErrors
@@ -70,7 +70,7 @@ HandleErrors:
 		End Get
 	End Property
 	
-	Public ReadOnly Property ChartInfo() As i2ChartInfo
+	Public ReadOnly Property ChartInfo() As i2ChartInfo Implements _Ii2ChartReader.ChartInfo
 		Get
 			On Error GoTo HandleErrors
 			
@@ -83,7 +83,7 @@ HandleErrors:
 		End Get
 	End Property
 	
-	Public Property Graph() As i2GLGraph
+	Public Property Graph() As i2GLGraph Implements _Ii2ChartReader.Graph
 		' used when assigning an Object to the property, on the left side of a Set statement.
 		Set(ByVal Value As i2GLGraph)
 			On Error GoTo HandleErrors
@@ -108,7 +108,7 @@ HandleErrors:
 		End Get
 	End Property
 	
-	Public Property Options() As Interop.i2PropertyBags.LNPropertyBag
+	Public Property Options() As Interop.i2PropertyBags.LNPropertyBag Implements _Ii2ChartReader.Options
 		' used when assigning an Object to the property, on the left side of a Set statement.
 		Set(ByVal Value As Interop.i2PropertyBags.LNPropertyBag)
 			On Error GoTo HandleErrors

@@ -10,6 +10,14 @@ Imports System.Runtime.InteropServices
 
 Friend Interface _Ii2ChartReader
 
+    Property Chart() As Interop.cyriRo.LNChart
+
+    ReadOnly Property ChartInfo() As i2ChartInfo
+
+    Property Graph() As i2GLGraph
+
+    Property Options() As Interop.i2PropertyBags.LNPropertyBag
+
     ''' <summary>
     ''' Friend, like every contract in this file, so it stays inside this assembly and is not
     ''' exposed to COM clients.
@@ -19,6 +27,12 @@ Friend Interface _Ii2ChartReader
 End Interface
 
 Friend Interface _Ii2ChartWriter
+
+    Property Chart() As Interop.cyriRo.LNChart
+
+    Property Graph() As i2GLGraph
+
+    Property Options() As Interop.i2PropertyBags.LNPropertyBag
 
     ''' <summary>
     ''' Progress is passed as an hourglass plus a minimum and maximum percentage, the same
