@@ -2,4 +2,4 @@ Option Strict Off
 Option Explicit On
 
 'DO NOT CHANGE THIS DECLARATARION
-Delegate Function CustomCompare(ByVal varPointA As Object, ByVal varPointB As Object) As Integer
+Public Delegate Function CustomCompare(ByVal varPointA As Object, ByVal varPointB As Object) As Integer

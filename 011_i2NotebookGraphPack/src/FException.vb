@@ -2,7 +2,6 @@ Option Strict Off
 Option Explicit On
 
 Imports VB = Microsoft.VisualBasic
-Imports VB6 = Microsoft.VisualBasic.Compatibility.VB6
 Imports i2Translator = i2.Language.i2Translator
 
 Friend Class FException
@@ -77,7 +76,7 @@ Friend Class FException
             
       objTranslator = Nothing
 
-      lblErrorName.Text = MGlobals.ErrorManager()(False)
+      lblErrorName.Text = MGlobals.ErrorManager().SavedErrDesc(False)
       txtErrorNumber.Text = MGlobals.ErrorManager().SavedErrNum
       If MGlobals.ErrorManager().SavedErrNum < 0 Then
          ' A negative number also shows its offset from -2147221504, e.g. -2147221503 shows as
@@ -104,7 +103,7 @@ Friend Class FException
         Dim strList As String
 
         ' These labels stay untranslated, unlike the dialog's texts.
-        strList = MGlobals.ErrorManager().SavedErrNum & " - " & MGlobals.ErrorManager()(False) & vbCrLf & _
+        strList = MGlobals.ErrorManager().SavedErrNum & " - " & MGlobals.ErrorManager().SavedErrDesc(False) & vbCrLf & _
                   "Component: " & MGlobals.ErrorManager().SavedErrStack.Item(1) & vbCrLf & _
                   "Call Stack:"
 
@@ -132,28 +131,41 @@ Friend Class FException
 			
 			' Measured in twips so the 340 gap below the error name matches the layout; at 15
 			' twips per pixel that is about 23 pixels.
-			fraDetails.Top = VB6.TwipsToPixelsY(VB6.PixelsToTwipsY(lblErrorName.Top) + VB6.PixelsToTwipsY(lblErrorName.Height) + 340)
+			fraDetails.Top = TwipsToPixelsY(PixelsToTwipsY(lblErrorName.Top) + PixelsToTwipsY(lblErrorName.Height) + 340)
 			
-			lngButtonTop = VB6.PixelsToTwipsY(fraDetails.Top) + VB6.PixelsToTwipsY(fraDetails.Height) + 150
+			lngButtonTop = PixelsToTwipsY(fraDetails.Top) + PixelsToTwipsY(fraDetails.Height) + 150
 		Else
 			
 			cmdDetails.Text = MGlobals.Translator().Translate("Show Details")
 			
-			lngButtonTop = VB6.PixelsToTwipsY(lblErrorName.Top) + VB6.PixelsToTwipsY(lblErrorName.Height) + 340
+			lngButtonTop = PixelsToTwipsY(lblErrorName.Top) + PixelsToTwipsY(lblErrorName.Height) + 340
 		End If
 		
 		fraDetails.Visible = mblnExpanded
 		
-		cmdDetails.Top = VB6.TwipsToPixelsY(lngButtonTop)
-		cmdCopyToClip.Top = VB6.TwipsToPixelsY(lngButtonTop)
-		cmdOK.Top = VB6.TwipsToPixelsY(lngButtonTop)
+		cmdDetails.Top = TwipsToPixelsY(lngButtonTop)
+		cmdCopyToClip.Top = TwipsToPixelsY(lngButtonTop)
+		cmdOK.Top = TwipsToPixelsY(lngButtonTop)
 		
 		' Height includes the title bar and border, so 500 twips are added beyond the buttons'
 		' bottom.
-		Me.Height = VB6.TwipsToPixelsY(lngButtonTop + VB6.PixelsToTwipsY(cmdOK.Height) + 500)
+		Me.Height = TwipsToPixelsY(lngButtonTop + PixelsToTwipsY(cmdOK.Height) + 500)
 	End Sub
 	
 	Private Sub cmdOK_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdOK.Click
 		Me.Close()
 	End Sub
+
+	' Twips (1/1440 inch) and pixels at the screen's vertical resolution.
+	Private Function TwipsToPixelsY(ByVal Twips As Double) As Integer
+		Using g As System.Drawing.Graphics = CreateGraphics()
+			Return CInt(Twips * g.DpiY / 1440)
+		End Using
+	End Function
+
+	Private Function PixelsToTwipsY(ByVal Pixels As Double) As Integer
+		Using g As System.Drawing.Graphics = CreateGraphics()
+			Return CInt(Pixels * 1440 / g.DpiY)
+		End Using
+	End Function
 End Class

@@ -82,7 +82,7 @@ ErrHandler:
                 ' raised.
                 Item = varTemp
                 ' Missing Key in Map
-                Call TheErrorManager.RaiseError(MapErrors.GMP_ERR_S_MAP_KEY_NOT_FOUND, strCOMPONENT_NAME)
+                Call TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_BLOCK_NOT_PRESENT_IN_BLOCK_MAP, strCOMPONENT_NAME)
             End If
 
             Exit Property
@@ -242,7 +242,7 @@ ErrHandler:
         ' values may pass Nothing.
         If ((CompareValues Is Nothing) And mblnObjectValues) Then
             ' Missing comparison routine
-            Call TheErrorManager.RaiseError(MapErrors.GMP_ERR_S_MAP_CMP_PROC_MISSING, strCOMPONENT_NAME)
+            Call TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_CANNOT_COMPARE_VALUES_IN_BLOCK_MAP, strCOMPONENT_NAME)
         End If
 
         ' ReDim arrSort(iSize) gives indices 0 to iSize. The blocks fill 1 to iSize, matching the
@@ -340,7 +340,7 @@ ErrHandler:
         ' An empty map accepts either kind, and the flag below takes the new value's kind.
         If mobjMapValues.Count > 0 Then
             If blnIsObject <> mblnObjectValues Then
-                Call TheErrorManager.RaiseError(MapErrors.GMP_ERR_S_MIXED_MAP, strCOMPONENT_NAME)
+                Call TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_INCONSISTENT_VALUE_TYPES_IN_BLOCK_MAP, strCOMPONENT_NAME)
             End If
         End If
 

@@ -204,7 +204,7 @@ HandleError:
 			Do 
 				' Collects the source position of each edge around the face, giving the region's
 				' corners in face-cycle order.
-				objPoint = mobjVoronoiDiagram.Item(objEdge.Source)
+				objPoint = mobjVoronoiDiagram.NodeProp(objEdge.Source)
 				Call RegionPoints.InsertLast(objPoint)
 				
 				objEdge = objEdge.FaceCycleSucc
@@ -390,9 +390,9 @@ HandleError:
 			If objNode.OutDegree = 1 Then
 				Call objVertexList.InsertLast(objNode)
 			Else
-				objCircle = mobjVoronoiDiagram.Item(objNode)
+				objCircle = mobjVoronoiDiagram.NodeProp(objNode)
 				objPoint = objCircle.Centre
-				mobjVoronoiDiagram.Item(objNode) = objPoint
+				mobjVoronoiDiagram.NodeProp(objNode) = objPoint
 				
 				Call objPointList.InsertLast(objPoint)
 			End If
@@ -451,7 +451,7 @@ HandleError:
 		
 		' The Item of an end node is still its GmpCircle at this point. Only nodes of other degree
 		' were converted to points, so this must run after that conversion.
-		objCircle = mobjVoronoiDiagram.Item(objNode)
+		objCircle = mobjVoronoiDiagram.NodeProp(objNode)
 		objPointA = objCircle.PointA
 		objPointC = objCircle.PointC
 		
@@ -475,7 +475,7 @@ HandleError:
 		objEdge = objNode.InEdges.First
 		' The ray starts from the position of the node reached through the first in-edge. That
 		' position must already be a GmpPoint.
-		objTargetPoint = mobjVoronoiDiagram.Item(objEdge.Item(objNode))
+		objTargetPoint = mobjVoronoiDiagram.NodeProp(objEdge.Opposite(objNode))
 		' Returns how many roots were written to dblNormVector(1..2), ascending; index 0 is never
 		' used. With two roots, dblNormVector(lngCnt) is the larger one, so the ray is taken to
 		' the far side of the circle.
@@ -494,7 +494,7 @@ HandleError:
 		objNewPoint = New GmpPoint
 		objNewPoint.x = objTargetPoint.x + dblLambda * dblDeltaX
 		objNewPoint.y = objTargetPoint.y + dblLambda * dblDeltaY
-		mobjVoronoiDiagram.Item(objNode) = objNewPoint
+		mobjVoronoiDiagram.NodeProp(objNode) = objNewPoint
 		
 		Exit Sub
 HandleError: 
@@ -625,8 +625,8 @@ HandleError:
 		Dim objSourceNode As GmpNode
 		Dim objTargetNode As GmpNode
 		
-		objV1Pos = mobjVoronoiDiagram.Item(objV1)
-		objV2Pos = mobjVoronoiDiagram.Item(objV2)
+		objV1Pos = mobjVoronoiDiagram.NodeProp(objV1)
+		objV2Pos = mobjVoronoiDiagram.NodeProp(objV2)
 		
 		'As a node moves towards infinity, the lines representing its
 		'adjacent edges will rotate into one another. Hence,
@@ -638,10 +638,10 @@ HandleError:
 		objDependentQueue = New GmpNodeHeap
 		For	Each objEdge1 In objActiveEdges
 			objSourceNode = objEdge1.Source
-			objPos1 = mobjVoronoiDiagram.Item(objSourceNode)
+			objPos1 = mobjVoronoiDiagram.NodeProp(objSourceNode)
 			lngRetVal1 = MGeometry.Orientation(objV1Pos, objV2Pos, objPos1)
 			objTargetNode = objEdge1.Target
-			objPos2 = mobjVoronoiDiagram.Item(objTargetNode)
+			objPos2 = mobjVoronoiDiagram.NodeProp(objTargetNode)
 			lngRetVal2 = MGeometry.Orientation(objV1Pos, objV2Pos, objPos2)
 			
 			' Orientation sign decides the side of V1->V2. Positive is the side cut away: an edge
@@ -661,7 +661,7 @@ HandleError:
 					Call mobjVoronoiDiagram.DeleteEdge(objTempEdge)
 					
 					objPoint = IntersectSegments(objV1Pos, objV2Pos, objPos1, objPos2, dblS, dblT)
-					mobjVoronoiDiagram.Item(objTargetNode) = objPoint
+					mobjVoronoiDiagram.NodeProp(objTargetNode) = objPoint
 					' Only crossings strictly between V1 and V2 are queued. The heap key S runs
 					' from 0 at V1 to 1 at V2, so RemoveMin yields them in order along the
 					' segment.
@@ -686,7 +686,7 @@ HandleError:
 					Call mobjVoronoiDiagram.DeleteEdge(objTempEdge)
 					
 					objPoint = IntersectSegments(objV1Pos, objV2Pos, objPos1, objPos2, dblS, dblT)
-					mobjVoronoiDiagram.Item(objTargetNode) = objPoint
+					mobjVoronoiDiagram.NodeProp(objTargetNode) = objPoint
 					If dblS > 0 And dblS < 1 Then Call objDependentQueue.Insert(objTargetNode, dblS)
 				Else
 					Call objActiveEdges.Remove(objEdge1)
@@ -1055,7 +1055,7 @@ HandleError:
 
             objNodeMap = New GmpNodeMap
             For Each objNode In mobjVoronoiDiagram.Nodes
-                objPoint = mobjVoronoiDiagram.Item(objNode)
+                objPoint = mobjVoronoiDiagram.NodeProp(objNode)
                 ' Coordinates are converted to whole numbers for the chart.
                 objCircle = .CreateCircle(objStyleCircle, CInt(objPoint.x), CInt(objPoint.y), "", "")
                 objNodeMap.Item(objNode) = objCircle

@@ -215,7 +215,7 @@ ErrLabel:
             ' Real edges have no twin skeleton, so Nothing is returned for them.
             If mblnIsVirtual(Edge.Index) Then
                 objRealEdge = mobjRealOrTreeEdge(Edge.Index)
-                objNode = objRealEdge.Item(mobjTreeNode)
+                objNode = objRealEdge.Opposite(mobjTreeNode)
                 TwinSkeleton = mobjOwner.Skeleton(objNode)
             Else
                 TwinSkeleton = Nothing
@@ -236,7 +236,7 @@ ErrLabel:
 
             If mblnIsVirtual(Edge.Index) Then
                 objRealEdge = mobjRealOrTreeEdge(Edge.Index)
-                TwinTreeNode = objRealEdge.Item(mobjTreeNode)
+                TwinTreeNode = objRealEdge.Opposite(mobjTreeNode)
             Else
                 TwinTreeNode = Nothing
             End If

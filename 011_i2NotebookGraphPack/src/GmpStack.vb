@@ -740,7 +740,7 @@ ErrorHandler:
     objList1 = New GmpNodeList
     objList2 = New GmpNodeList
     objOddNode = objOddList.First
-    objPointOdd = objMST.NodeObject(objOddNode)
+    objPointOdd = objMST.NodeProp(objOddNode)
     objOddNode1 = objOddNode
     objPoint1 = objPointOdd
     blnOddInNeightborList = True
@@ -752,12 +752,12 @@ ErrorHandler:
       Call objOddList.Remove(objOddNode1)
       If (objOddList.Count = 0) Then
         objNeightbor = objOddNode
-        objPoint2 = objMST.NodeObject(objNeightbor)
+        objPoint2 = objMST.NodeProp(objNeightbor)
         dblDist = PointDist(objPoint1, objPoint2)
       Else
         objNeightbor = Nothing
         For Each objOddNode2 In objOddList
-          objPoint = objMST.NodeObject(objOddNode2)
+          objPoint = objMST.NodeProp(objOddNode2)
           dblDistCand = PointDist(objPoint1, objPoint)
           If (objNeightbor Is Nothing) Or (dblDistCand < dblDist) Then
             objNeightbor = objOddNode2
@@ -858,7 +858,7 @@ ErrorHandler:
 
     For Each objNode In objMST.Nodes
 
-      objPoint = objMST.NodeObject(objNode)
+      objPoint = objMST.NodeProp(objNode)
 
       ' Points are compared by reference, so the root must be the very object given to
       ' AddVisitPoint. A point that is only equal in value is not found, and the function then
@@ -897,13 +897,13 @@ ErrorHandler:
     Dim dblDist As Double
     Dim dblDistMin As Double
 
-    objRootPoint = objMST.NodeObject(objRootNode)
+    objRootPoint = objMST.NodeProp(objRootNode)
 
     SelectFirstEdge = Nothing
 
     For Each objEdge In objRootNode.UEdges
-      objNode = objEdge.Node(objRootNode)
-      objPoint = objMST.NodeObject(objNode)
+      objNode = objEdge.Opposite(objRootNode)
+      objPoint = objMST.NodeProp(objNode)
 
       dblDist = PointDist(objPoint, objRootPoint)
       ' The Nothing test seeds dblDistMin on the first edge. A root with no edges gives Nothing.
@@ -949,11 +949,11 @@ ErrorHandler:
     Call objPathSet.InitGraph(objMST, False)
 
     mlngPathCount = 1
-    mobjPathArray(0) = objMST.NodeObject(objRootNode)
-    objPathSet.Value(objRootNode) = True
+    mobjPathArray(0) = objMST.NodeProp(objRootNode)
+    objPathSet.Item(objRootNode) = True
 
     '/ state and direction of depth first search traversal of Euler tour
-    objCurrentNode = objCurrentEdge.Node(objRootNode)
+    objCurrentNode = objCurrentEdge.Opposite(objRootNode)
     objEulerTourEdge = objEulerTour.CyclicSucc(objCurrentEdge)
     ' The tour list is cyclic, but its direction relative to the start edge is not known. If the
     ' successor of the start edge touches the neighbour reached through the start edge, the tour
@@ -965,14 +965,14 @@ ErrorHandler:
     objEulerTourEdge = objCurrentEdge
     Do
       '/ go to next node on Euler tour
-      objCurrentNode = objEulerTourEdge.Node(objCurrentNode)
+      objCurrentNode = objEulerTourEdge.Opposite(objCurrentNode)
       '/  if we did not see it already ....
-      If Not (objPathSet.Value(objCurrentNode)) Then
+      If Not (objPathSet.Item(objCurrentNode)) Then
         '/ add it to Tour
-        mobjPathArray(mlngPathCount) = objMST.NodeObject(objCurrentNode)
+        mobjPathArray(mlngPathCount) = objMST.NodeProp(objCurrentNode)
         mlngPathCount = mlngPathCount + 1
         '/ mark as visited
-        objPathSet.Value(objCurrentNode) = True
+        objPathSet.Item(objCurrentNode) = True
       End If
       '/ select next Euler tour edge
       objEulerTourEdge = CType(IIf(blnForward, objEulerTour.CyclicSucc(objEulerTourEdge), objEulerTour.CyclicPred(objEulerTourEdge)), GmpEdge)
@@ -1013,8 +1013,8 @@ ErrorHandler:
     Call objDfsNum.InitGraph(objMST, -1)
 
     intDfsIndex = 0
-    objDfsNum.Value(objRootNode) = intDfsIndex
-    mobjPathArray(intDfsIndex) = objMST.NodeObject(objRootNode)
+    objDfsNum.Item(objRootNode) = intDfsIndex
+    mobjPathArray(intDfsIndex) = objMST.NodeProp(objRootNode)
 
     ' Each out-edge of the root is followed once, in cyclic order from the start edge, so the
     ' subtree nearest the root is walked first. No visited check is made at this level.
@@ -1055,8 +1055,8 @@ ErrorHandler:
 
     '/ ordered DFS on MST
     intDfsIndex = intDfsIndex + 1
-    mobjPathArray(intDfsIndex) = objMST.NodeObject(objNode)
-    objDfsNum.Value(objNode) = intDfsIndex
+    mobjPathArray(intDfsIndex) = objMST.NodeProp(objNode)
+    objDfsNum.Item(objNode) = intDfsIndex
     objEdgeBack = objDfsEdge.Reversal
 
     ' Neighbours are taken in the cyclic order of the out-edges, starting just after the edge
@@ -1067,7 +1067,7 @@ ErrorHandler:
       objNodeId = objEdge.Target
       ' -1 marks a node not yet numbered. Any other value is its preorder position in
       ' mobjPathArray.
-      If (CInt(objDfsNum.Value(objNodeId)) = (-1)) Then
+      If (CInt(objDfsNum.Item(objNodeId)) = (-1)) Then
         Call ExtractMstPathDfs(objMST, objEdge, intDfsIndex, objDfsNum)
       End If
 

@@ -39,7 +39,7 @@ Friend Module MVoronoi
 		
 		init = Nothing
 		For	Each E1 In D.Edges
-			If CInt(D.EdgeProp(E1)) = GmpEdgeLabel.GmpEdgeFw Then
+			If CInt(D.EdgeProp(E1)) = GmpGeometryManager.GmpDartType.Hull_Dart Then
 				init = E1
 				Exit For
 			End If

@@ -3,7 +3,7 @@
 ''' arguments in order. Initialise must run first. Until then the translator object is Nothing, so
 ''' Translate returns its input unchanged and SystemLanguage raises an error.
 ''' </summary>
-Friend Class i2Translator
+Public Class i2Translator
 	Private Const strCOMPONENT_NAME As String = "i2Translator"
 	
 	Private mobjIntlTranslator As Interop.i2IntlServer.CIntlTranslate

@@ -3,9 +3,9 @@ Option Explicit On
 ''' Peels a copy of a triangulated embedded graph from the outside in, one node or one run of
 ''' face vertices at a time, until only the base face remains. The sets found, read from the
 ''' base edge outward, give the canonical order. Results are read through Count and the default
-''' OrderSet property, indexed from 1.
+''' OrderSet property, indexed from 1; node by node through Node, Order and Rank.
 ''' </summary>
-Friend Class CTriCanonicalOrder
+Friend Class GdpTriCanonicalOrder
     Const strCOMPONENT_NAME As String = "CTriCanonicalOrder"
 
     Private mobjTheGraph As GraphPack.GmpGraph            ' points to input graph
@@ -26,6 +26,9 @@ Friend Class CTriCanonicalOrder
     Private mlngOutV As GraphPack.GmpEdgeMap              ' mlngOutV(fi) = number of output vertices on fi
     Private mlngOutE As GraphPack.GmpEdgeMap              ' mlngOutE(fi) = number of output edges on fi
     Private mobjFaceMap As GraphPack.GmpEdgeMap           ' maps a face to its representative edge
+    Private mobjNodeArray() As GraphPack.GmpNode          ' mobjNodeArray(i) = node at order position i
+    Private mobjOrder As GraphPack.GmpNodeMap             ' mobjOrder(v) = order position of v
+    Private mobjRank As GraphPack.GmpNodeMap              ' mobjRank(v) = index of the order set holding v
 
     ''' <summary>
     ''' Returns the graph last passed to ComputeOrder, not the working copy.
@@ -74,7 +77,54 @@ ErrHandler:
         End Get
     End Property
 
-    Public Function ComputeOrder(ByRef Graph As GraphPack.GmpGraph, ByRef BaseEdge As GraphPack.GmpEdge) As Boolean
+    Public ReadOnly Property Item(ByVal i As Integer) As GdpOrderSet
+        Get
+            Item = mobjOrderSetArray(i)
+        End Get
+    End Property
+
+    ''' <summary>The node at position i (from 1) when the sets are read one node after another.</summary>
+    Public ReadOnly Property Node(ByVal i As Integer) As GraphPack.GmpNode
+        Get
+            Node = mobjNodeArray(i)
+        End Get
+    End Property
+
+    ''' <summary>The position of Node in the order, as Node(i) gives it.</summary>
+    Public ReadOnly Property Order(ByVal Node As GraphPack.GmpNode) As Integer
+        Get
+            Order = CInt(mobjOrder(Node))
+        End Get
+    End Property
+
+    ''' <summary>The index of the order set that holds Node.</summary>
+    Public ReadOnly Property Rank(ByVal Node As GraphPack.GmpNode) As Integer
+        Get
+            Rank = CInt(mobjRank(Node))
+        End Get
+    End Property
+
+    ' Numbers the nodes set by set, in order.
+    Private Sub NumberNodes()
+        Dim k, j, lngPos As Integer
+        ReDim mobjNodeArray(mobjTheGraph.NodeCount)
+        mobjOrder = New GraphPack.GmpNodeMap
+        mobjRank = New GraphPack.GmpNodeMap
+        For k = 1 To mlngOrderSetCount
+            For j = 1 To mobjOrderSetArray(k).Length
+                lngPos = lngPos + 1
+                mobjNodeArray(lngPos) = mobjOrderSetArray(k)(j)
+                mobjOrder(mobjNodeArray(lngPos)) = lngPos
+                mobjRank(mobjNodeArray(lngPos)) = k
+            Next j
+        Next k
+    End Sub
+
+    ''' <summary>
+    ''' BaseRatio is taken for the layouts that pass one (the orthogonal layout's BaseRatio, 0 from
+    ''' the shift layout); the order does not depend on it.
+    ''' </summary>
+    Public Function ComputeOrder(ByRef Graph As GraphPack.GmpGraph, ByRef BaseEdge As GraphPack.GmpEdge, ByVal BaseRatio As Double) As Boolean
         On Error GoTo ErrHandler
         Dim objItem As Object
         Dim objNode As GraphPack.GmpNode
@@ -104,6 +154,7 @@ ErrHandler:
         ' loop stops early and Count stays 0.
         If mobjGraph.NodeCount = 0 Then
             MakeOrderingLeftMost()
+            NumberNodes()
             ComputeOrder = True
         Else
             ComputeOrder = False
@@ -672,7 +723,7 @@ ErrHandler:
                 mlngOrderSetCount = mlngOrderSetCount + 1
                 mobjOrderSetArray(mlngOrderSetCount) = objOrderSet
                 For i = objOrderSet.Length To 1 Step -1
-                    objStack.Push(objOrderSet.Item(i))
+                    objStack.Push(objOrderSet.Node(i))
                 Next i
             End If
         Loop

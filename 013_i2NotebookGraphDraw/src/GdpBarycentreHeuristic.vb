@@ -143,7 +143,7 @@ ErrLabel:
 		
 		For lngI = 1 To objThis.Length
 			
-			objNode = objThis.Item(lngI)
+			objNode = objThis.Node(lngI)
 			
 			objEdges = objThis.AdjEdges(objNode, FixedDir)
 			lngAdjPosCount = 0

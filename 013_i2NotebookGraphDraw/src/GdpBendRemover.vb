@@ -263,13 +263,13 @@ ErrHandler:
 		objVertex = mobjLayout.BendPoint(objEdge, lngBend)
 		
 		If lngBend = 1 Then
-			objLeft = mobjLayout.Point(objEdge.Source)
+			objLeft = mobjLayout.NodePoint(objEdge.Source)
 		Else
 			objLeft = mobjLayout.BendPoint(objEdge, lngBend - 1)
 		End If
 		
 		If lngBend = mobjLayout.BendCount(objEdge) Then
-			objRight = mobjLayout.Point(objEdge.Target)
+			objRight = mobjLayout.NodePoint(objEdge.Target)
 		Else
 			objRight = mobjLayout.BendPoint(objEdge, lngBend + 1)
 		End If
@@ -277,7 +277,7 @@ ErrHandler:
 		' The side the bend turns to decides the face checked: the face of this edge for a left
 		' turn, otherwise the face of its reversal. A and B are swapped so the walk along that
 		' face's boundary runs from A forward to B.
-		If TheGeometryManager.LeftTurn(objLeft, objVertex, objRight) Then
+		If GmpSingletons.TheGeometryManager().LeftTurn(objLeft, objVertex, objRight) Then
 			objCurEdge = objEdge
 			objBoundary = PointsOnFaceCycle(objCurEdge)
 			objA = objRight
@@ -316,7 +316,7 @@ ErrHandler:
 		objCurrentEdge = objFirstEdge
 		
 		Do 
-			objPoints.InsertLast(mobjLayout.Point(objCurrentEdge.Source))
+			objPoints.InsertLast(mobjLayout.NodePoint(objCurrentEdge.Source))
 			
 			For i = 1 To mobjLayout.BendCount(objCurrentEdge)
 				objPoints.InsertLast(mobjLayout.BendPoint(objCurrentEdge, i))
@@ -395,8 +395,8 @@ ErrHandler:
 		Dim lngOrientation1 As Integer
 		Dim lngOrientation2 As Integer
 		
-		lngOrientation1 = TheGeometryManager.Orientation(objQ1, objQ2, objP1)
-		lngOrientation2 = TheGeometryManager.Orientation(objQ1, objQ2, objP2)
+		lngOrientation1 = GmpSingletons.TheGeometryManager().Orientation(objQ1, objQ2, objP1)
+		lngOrientation2 = GmpSingletons.TheGeometryManager().Orientation(objQ1, objQ2, objP2)
 		
 		OnOppositeSides = Not (lngOrientation1 = lngOrientation2)
 		
@@ -590,7 +590,7 @@ ErrHandler:
 		
 		Do 
 			objNode = objCurEdge.Target
-			objPoint = mobjLayout.Point(objNode)
+			objPoint = mobjLayout.NodePoint(objNode)
 			
 			If objPoint IsNot objA And objPoint IsNot objB Then
 				If SegCutsExtent(objNode, objA, objB) Then Exit Function

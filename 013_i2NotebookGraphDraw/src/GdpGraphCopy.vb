@@ -446,7 +446,7 @@ SubSystemError:
         ' For an edge A->B, a new edge D->B is created from the new dummy node D. The given edge
         ' is then moved to end at D, giving A->D followed by D->B.
         objEdgeH = mobjGraphH.CreateEdge(objNodeH, objEdgeG.Target, Nothing)
-        mobjGraphH.MoveEdge2(objEdgeG, objEdgeG, objNodeH, GmpGraphManager.GmpListPos.enumGMP_BEFORE)
+        mobjGraphH.MoveEdge2(objEdgeG, objEdgeG, objNodeH, GmpGraphManager.GmpListPos.Before)
         ' A Nothing entry makes IsDummyNode True for the new node.
         mobjNodeInH_To_NodeInG(objNodeH.Index) = Nothing
         objChain = mobjEdgeInH_To_ChainInH(objEdgeG.Index)

@@ -303,7 +303,7 @@ ErrorHandler:
 
             LayerEdgeCount = 0
             For NodeId = 1 To NodeCount
-                CurrentNode = CurrentLayer.Item(NodeId)
+                CurrentNode = CurrentLayer.Node(NodeId)
                 LayerEdgeCount = LayerEdgeCount + CurrentNode.OutDegree
             Next NodeId
 
@@ -566,7 +566,7 @@ ErrorHandler:
             NodeCount = LayerObj.Length
 
             For NodeId = 1 To NodeCount
-                GraphNode = LayerObj.Item(NodeId)
+                GraphNode = LayerObj.Node(NodeId)
                 OldNodePos.Item(GraphNode) = NodeId
             Next NodeId
         Next Rank

@@ -434,9 +434,9 @@ HandleError:
         Dim objA, objC1, objC2 As GdpLayout
         Dim objGraph As GmpGraph
         For Each objGraph In objG.Graphs
-            objA = objG.Item(objGraph)
-            objC1 = objG1.Item(objGraph)
-            objC2 = objG2.Item(objGraph)
+            objA = objG.Layout(objGraph)
+            objC1 = objG1.Layout(objGraph)
+            objC2 = objG2.Layout(objGraph)
             InterpolateLayouts(dblW1, objC1, dblW2, objC2, objA)
         Next
 
@@ -459,9 +459,9 @@ HandleError:
         Dim objP, objP1, objP2 As GmpPoint
         Dim lngBendCount As Integer
         For Each objN In objG.Nodes
-            objP = objL.Item(objN)
-            objP1 = objL1.Item(objN)
-            objP2 = objL2.Item(objN)
+            objP = objL.NodePoint(objN)
+            objP1 = objL1.NodePoint(objN)
+            objP2 = objL2.NodePoint(objN)
 
             objP.x = dblW1 * objP1.x + dblW2 * objP2.x
             objP.y = dblW1 * objP1.y + dblW2 * objP2.y
@@ -497,8 +497,8 @@ HandleError:
 
         ' Make the sequence configurations conformal by adding or taking away dummy bends
         For Each objG In objG1.Graphs
-            objL1 = objG1.Item(objG)
-            objL2 = objG2.Item(objG)
+            objL1 = objG1.Layout(objG)
+            objL2 = objG2.Layout(objG)
             MakeConformalLayouts(objL1, objL2, objDBC2)
         Next
 
@@ -570,7 +570,7 @@ HandleError:
         lngEnd1Count = lngBendCount - lngEnd2Count
         ' New bends sit on the end node's position, so the link looks the same until the
         ' interpolation moves them.
-        objP = objLayout.Item(objEdge.Source)
+        objP = objLayout.NodePoint(objEdge.Source)
         For lngIndex = 1 To lngEnd1Count
             objLayout.AddBend(objEdge, 1, objP.x, objP.y)
             If blnAddCorners = True Then
@@ -582,7 +582,7 @@ HandleError:
                 objCorner.Move(CInt(objP.x), CInt(objP.y))
             End If
         Next
-        objP = objLayout.Item(objEdge.Target)
+        objP = objLayout.NodePoint(objEdge.Target)
         For lngIndex = 1 To lngEnd2Count
             objLayout.AddBend(objEdge, 0, objP.x, objP.y)
             If blnAddCorners = True Then
@@ -653,7 +653,7 @@ HandleError:
         Dim objG As GmpGraph
         For Each objE In objDBC2
             objG = objE.Graph
-            objLayout = objC2.Item(objG)
+            objLayout = objC2.Layout(objG)
             Me.StripBendsFromEdgeEnds(objLayout, objE, objDBC2.Item(objE), True)
         Next
 
@@ -682,12 +682,12 @@ HandleError:
         Dim lngBendCount As Integer
 
         For Each objG In objG1.Graphs
-            objL1 = objG1.Item(objG)
-            objL2 = objG2.Item(objG)
+            objL1 = objG1.Layout(objG)
+            objL2 = objG2.Layout(objG)
 
             For Each objN In objG.Nodes
-                objP1 = objL1.Item(objN)
-                objP2 = objL2.Item(objN)
+                objP1 = objL1.NodePoint(objN)
+                objP2 = objL2.NodePoint(objN)
                 ' CInt rounds halves to even, so 1.5 and 2.5 both become 2 and count as equal.
                 If CInt(objP1.x) <> CInt(objP2.x) Then
                     Exit Function

@@ -258,9 +258,9 @@ Errlabel:
                     ' The new pair joins the far ends of the two neighbouring edges, so removing
                     ' objNode no longer splits their blocks.
                     objEdge = mobjGraph.CreateEdge2(objEdgeIter1.Reversal, _
-                        objEdgeIter2.Target, GmpGraphManager.GmpListPos.glPOS_FIRST, Nothing)
+                        objEdgeIter2.Target, GmpGraphManager.GmpListPos.Before, Nothing)
                     objEdgeRev = mobjGraph.CreateEdge2(objEdgeIter2.Reversal, _
-                        objEdgeIter1.Target, GmpGraphManager.GmpListPos.glPOS_LAST, Nothing)
+                        objEdgeIter1.Target, GmpGraphManager.GmpListPos.After, Nothing)
                     mobjGraph.SetReversal(objEdge, objEdgeRev)
 
                     mobjNewEdges.InsertLast(objEdge)

@@ -179,7 +179,7 @@ ErrLabel:
         objAdjLayer = objFreeLayer.AdjLayer(FixedDir)
 
         For j = 1 To objFreeLayer.Length
-            objNode = objFreeLayer.Item(j)
+            objNode = objFreeLayer.Node(j)
 
             objEdges = objFreeLayer.AdjEdges(objNode, FixedDir)
             lngAdjCount = 0

@@ -568,14 +568,14 @@ Private Sub DoAssignCoordX()
     
     For i = 1 To lngNodeCount2
           
-      objNodeSource = objLayer.Item(i)
+      objNodeSource = objLayer.Node(i)
       lngIndexSource = alngTempNode(objNodeSource.Index)
               
       ' Consecutive nodes in a layer are joined with zero weight and a minimum separation of
       ' NodeRho. This keeps the layer order and stops nodes overlapping.
       If (i < lngNodeCount2) Then
 
-        objNodeTarget = objLayer.Item(i + 1)
+        objNodeTarget = objLayer.Node(i + 1)
         lngIndexTarget = alngTempNode(objNodeTarget.Index)
 
         lngArcIndex = lngArcIndex + 1
@@ -677,7 +677,7 @@ Private Sub DoAssignCoordY()
     
     For lngIndex = 1 To lngNodeCount
 
-      objNode = objLayer.Item(lngIndex)
+      objNode = objLayer.Node(lngIndex)
 
       lngTempDx12 = NodeHeight(objNode, 1)
       lngTempHeight2 = NodeHeight(objNode, 2)

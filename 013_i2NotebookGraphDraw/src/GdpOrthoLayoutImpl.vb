@@ -128,7 +128,7 @@ HandleError:
     Private mobjInPoint As i2.Notebook.GraphPack.GmpEdgeMap
     Private mobjOutPoint As i2.Notebook.GraphPack.GmpEdgeMap
 
-    Default Private Property InPoint(ByVal e As i2.Notebook.GraphPack.GmpEdge) As i2.Notebook.GraphPack.GmpPoint
+    Default Friend Property InPoint(ByVal e As i2.Notebook.GraphPack.GmpEdge) As i2.Notebook.GraphPack.GmpPoint
         Get
             On Error GoTo HandleError
             Dim objEdge As i2.Notebook.GraphPack.GmpEdge

@@ -341,7 +341,7 @@ ErrorHandler:
 		mobjNonPlanarEdges = New GmpEdgeList
 		
 		'First test with the standard planarity test
-		If TheGraphManager.PlanarHT2(mobjGraph, mblnEmbed, Nothing) Then
+		If GmpSingletons.TheGraphManager().PlanarHT2(mobjGraph, mblnEmbed, Nothing) Then
 			' The graph is already planar, so no edge is removed, the returned list stays empty
 			' and no heuristic time is counted.
 			mdblRunTime = 0.0#
@@ -496,6 +496,11 @@ ErrorHandler:
 					objEdgeMap.item(objEdge) = lngIterator
 				Next lngIncidentNodeInd
 			Next objNode
+			' The engine's rotation holds the kept edges only; the non-planar ones go last.
+			For Each objEdge In mobjNonPlanarEdges
+				lngIterator = lngIterator + 1
+				objEdgeMap.item(objEdge) = lngIterator
+			Next objEdge
 			mobjGraph.OrderEdges(objEdgeMap, False)
 		End If
 		FindPlanarSubBlock = True
@@ -636,12 +641,12 @@ ErrorHandler:
 		' With no edge returned, the bridge edge stays where RestoreEdge put it in the node's
 		' order.
 		If Not (objSegEdgeA Is Nothing) Then
-			mobjGraph.MoveEdge2(objEdgeAB, objSegEdgeA, objNodeB, GmpGraphManager.GmpListPos.lpAfter)
+			mobjGraph.MoveEdge2(objEdgeAB, objSegEdgeA, objNodeB, GmpGraphManager.GmpListPos.After)
 		End If
 		
 		mobjGraph.RestoreEdge(objEdgeBA)
 		If Not (objSegEdgeB Is Nothing) Then
-			mobjGraph.MoveEdge2(objEdgeBA, objSegEdgeB, objNodeA, GmpGraphManager.GmpListPos.lpAfter)
+			mobjGraph.MoveEdge2(objEdgeBA, objSegEdgeB, objNodeA, GmpGraphManager.GmpListPos.After)
 		End If
 		
 		' Restoring and moving the two edges separately can leave them unpaired, so they are

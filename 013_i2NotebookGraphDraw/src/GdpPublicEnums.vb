@@ -23,6 +23,17 @@ Public Class GdpPublicEnums
 		Upward = 1
 	End Enum
 
+	''' <summary>
+	''' Which half of a node's extent GdpLayout.NodeHeight and NodeWidth read: 1 the top (left)
+	''' half, 2 the bottom (right) half.
+	''' </summary>
+	Public Enum GdpCoordinate
+		enmTop = 1
+		enmBottom = 2
+		enmLeft = 1
+		enmRight = 2
+	End Enum
+
 	Public Enum GdpLayerJustification
 		Top
 		Middle

@@ -493,7 +493,7 @@ ErrorHandler:
             If (mobjGraph.NodeCount = 1) Then
 
                 '//set node to origin
-                objPoint = mobjLayout.Point(mobjGraph.Nodes.First)
+                objPoint = mobjLayout.NodePoint(mobjGraph.Nodes.First)
                 objPoint.x = 0
                 objPoint.y = 0
 
@@ -504,11 +504,11 @@ ErrorHandler:
                 ' With two nodes the first edge decides placement. Its source goes at the origin
                 ' and its target follows below or to the right.
                 objFirst = objFirstEdge.Source
-                objPoint = mobjLayout.Point(objFirst)
+                objPoint = mobjLayout.NodePoint(objFirst)
                 objPoint.x = 0
                 objPoint.y = 0
                 objSecond = objFirstEdge.Target
-                objPoint = mobjLayout.Point(objSecond)
+                objPoint = mobjLayout.NodePoint(objSecond)
 
                 '//work out final coordinates
                 If (menmOrientation = GdpPublicEnums.GdpHierarchyOrientation.TopToBottom) Or (menmOrientation = GdpPublicEnums.GdpHierarchyOrientation.BottomToTop) Then

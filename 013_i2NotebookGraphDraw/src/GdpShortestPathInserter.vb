@@ -218,7 +218,7 @@ End Sub
 Private Sub MakeDualMapD()
 On Error GoTo ErrorHandler
 
-	mobjGraphD = TheGraphManager().MakeDualMap(mobjGraphH, False)
+	mobjGraphD = GmpSingletons.TheGraphManager().MakeDualMap(mobjGraphH, False)
 	
 	Dim objEdgeInH As GmpEdge
 	Dim objEdgeInD As GmpEdge
@@ -433,7 +433,7 @@ On Error GoTo ErrorHandler
 
 	End If
 	
-	Call TheGraphManager().ShortestPath(mobjGraphD, objSourceInD, objLengthD, objPredEdgeD, objPredEdgeInD)
+	Call GmpSingletons.TheGraphManager().ShortestPath(mobjGraphD, objSourceInD, objLengthD, objPredEdgeD, objPredEdgeInD)
 	
 	objNodeInD = objTargetInD
 	
@@ -533,9 +533,9 @@ On Error GoTo ErrorHandler
 	objEdgeInD = CType(mobjEdgeInH_To_EdgeInD.Item(objEdgeInH), GmpEdge)
 	objNewReversalInH = objNewEdgeInH.Reversal
 	
-	objNewEdgeInD = mobjGraphD.CreateEdge2(objEdgeInD, objEdgeInD.Target, GmpGraphManager.GmpListPos.gmpBefore, objNewEdgeInH)
+	objNewEdgeInD = mobjGraphD.CreateEdge2(objEdgeInD, objEdgeInD.Target, GmpGraphManager.GmpListPos.Before, objNewEdgeInH)
 	mobjEdgeInH_To_EdgeInD.Item(objNewEdgeInH) = objNewEdgeInD
-	objReversalInD = mobjGraphD.CreateEdge2(objEdgeInD.Reversal, objEdgeInD.Source, GmpGraphManager.GmpListPos.gmpAfter, objNewReversalInH)
+	objReversalInD = mobjGraphD.CreateEdge2(objEdgeInD.Reversal, objEdgeInD.Source, GmpGraphManager.GmpListPos.After, objNewReversalInH)
 	mobjEdgeInH_To_EdgeInD.Item(objNewReversalInH) = objReversalInD
 	Call mobjGraphD.SetReversal(objNewEdgeInD, objReversalInD)
 
@@ -581,7 +581,7 @@ On Error GoTo ErrorHandler
 
 	objSplitNodeInD = mobjGraphD.CreateNode(objFaceInH)
 	mobjFaceInH_To_NodeInD.Item(objFaceInH) = objSplitNodeInD
-	objReversalInD = mobjGraphD.CreateEdge2(objPredInD, objSplitNodeInD, GmpGraphManager.GmpListPos.gmpBefore, objReversalInH)
+	objReversalInD = mobjGraphD.CreateEdge2(objPredInD, objSplitNodeInD, GmpGraphManager.GmpListPos.Before, objReversalInH)
 	mobjEdgeInH_To_EdgeInD.Item(objReversalInH) = objReversalInD
 	objNewEdgeInD = mobjGraphD.CreateEdge(objSplitNodeInD, objNodeInD, objNewEdgeInH)
 	mobjEdgeInH_To_EdgeInD.Item(objNewEdgeInH) = objNewEdgeInD
@@ -595,8 +595,8 @@ On Error GoTo ErrorHandler
 	Do While objEdgeOnBeginFaceCycleInD Is objSuccInD = False
 		objEdgeInD = objEdgeOnBeginFaceCycleInD
 		objNewEdgeInD_Rev = objEdgeInD.Reversal
-		Call mobjGraphD.MoveEdge2(objEdgeInD, objNewEdgeInD, objEdgeInD.Target, GmpGraphManager.GmpListPos.gmpAfter)
-		Call mobjGraphD.MoveEdge2(objNewEdgeInD_Rev, objNewEdgeInD_Rev, objSplitNodeInD, GmpGraphManager.GmpListPos.gmpAfter)
+		Call mobjGraphD.MoveEdge2(objEdgeInD, objNewEdgeInD, objEdgeInD.Target, GmpGraphManager.GmpListPos.After)
+		Call mobjGraphD.MoveEdge2(objNewEdgeInD_Rev, objNewEdgeInD_Rev, objSplitNodeInD, GmpGraphManager.GmpListPos.After)
 		Call mobjGraphD.SetReversal(objEdgeInD, objNewEdgeInD_Rev)
 		objEdgeOnBeginFaceCycleInD = objNodeInD.AdjEdges.CyclicSucc(objReversalInD)
 	Loop

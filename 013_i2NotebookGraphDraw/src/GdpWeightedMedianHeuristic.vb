@@ -143,7 +143,7 @@ ErrTrap:
 		FixedLayer = FreeLayer.AdjLayer(FixedDir)
 		
 		For lngNodeCount = 1 To FreeLayer.Length
-			objNode = FreeLayer.Item(lngNodeCount)
+			objNode = FreeLayer.Node(lngNodeCount)
 			objAdjEdges = FreeLayer.AdjEdges(objNode, FixedDir)
 			lngAdjCount = 0
 			

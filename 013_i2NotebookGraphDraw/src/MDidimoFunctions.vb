@@ -2,6 +2,7 @@ Option Compare Binary
 Option Explicit On
 
 Imports i2.Notebook.GraphPack
+Imports i2.Notebook.GraphDraw.GdpPublicEnums
 Imports Interop.GRAPHPACKUTILLib
 
 ''' <summary>
@@ -716,8 +717,8 @@ HandleError:
 		
 		' The two new edges join the sources of the first and third switches and are made each
 		' other's reversal.
-		objFirstSatEdge = objGraph.CreateEdge2(objSwitchEdge3, objSwitchEdge1.Source, GmpGraphManager.GmpListPos.LeftOf, Nothing)
-		objSecondSatEdge = objGraph.CreateEdge2(objSwitchEdge1, objSwitchEdge3.Source, GmpGraphManager.GmpListPos.LeftOf, Nothing)
+		objFirstSatEdge = objGraph.CreateEdge2(objSwitchEdge3, objSwitchEdge1.Source, GmpGraphManager.GmpListPos.After, Nothing)
+		objSecondSatEdge = objGraph.CreateEdge2(objSwitchEdge1, objSwitchEdge3.Source, GmpGraphManager.GmpListPos.After, Nothing)
 		' make them reversals
 		objGraph.SetReversal(objFirstSatEdge, objSecondSatEdge)
 		
@@ -763,11 +764,11 @@ HandleError:
 		Dim objFirstSatEdge, objSecondSatEdge As GmpEdge
 		Dim objInsertionList, objEdgeList As GmpEdgeList
 		
-		objFirstSatEdge = objGraph.CreateEdge2(objSwitchEdge1, objSwitchEdge3.Source, GmpGraphManager.GmpListPos.LeftOf, Nothing)
+		objFirstSatEdge = objGraph.CreateEdge2(objSwitchEdge1, objSwitchEdge3.Source, GmpGraphManager.GmpListPos.After, Nothing)
 		objSecondSatEdge = objGraph.CreateEdge2( _
 			objSwitchEdge3, _
 			objSwitchEdge1.Source, _
-			GmpGraphManager.GmpListPos.LeftOf, _
+			GmpGraphManager.GmpListPos.After, _
 			Nothing)
 		' make them reversals
 		objGraph.SetReversal(objFirstSatEdge, objSecondSatEdge)
@@ -895,8 +896,8 @@ HandleError:
 			' The source of each collected sink switch gets an edge to the super sink, placed
 			' first in its above list. The reversal is appended to the super sink's below
 			' list.
-			objNewSinkEdge = objGraph.CreateEdge2(objEdge, objSinkNode, GmpGraphManager.GmpListPos.LeftOf, Nothing)
-			objNewSourceEdge = objGraph.CreateEdge2(objSink, objNode, GmpGraphManager.GmpListPos.RightOf, Nothing)
+			objNewSinkEdge = objGraph.CreateEdge2(objEdge, objSinkNode, GmpGraphManager.GmpListPos.After, Nothing)
+			objNewSourceEdge = objGraph.CreateEdge2(objSink, objNode, GmpGraphManager.GmpListPos.Before, Nothing)
 			' make them reversals
 			objGraph.SetReversal(objNewSinkEdge, objNewSourceEdge)
 			
@@ -915,8 +916,8 @@ HandleError:
 			objNode = objEdge.Source
 			' This mirrors the sink loop. The edge to the super source opens the node's below
 			' list, and its reversal is appended to the super source's above list.
-			objNewSourceEdge = objGraph.CreateEdge2(objEdge, objSourceNode, GmpGraphManager.GmpListPos.LeftOf, Nothing)
-			objNewSinkEdge = objGraph.CreateEdge2(objSource, objNode, GmpGraphManager.GmpListPos.LeftOf, Nothing)
+			objNewSourceEdge = objGraph.CreateEdge2(objEdge, objSourceNode, GmpGraphManager.GmpListPos.After, Nothing)
+			objNewSinkEdge = objGraph.CreateEdge2(objSource, objNode, GmpGraphManager.GmpListPos.After, Nothing)
 			' make them reversals
 			objGraph.SetReversal(objNewSourceEdge, objNewSinkEdge)
 			

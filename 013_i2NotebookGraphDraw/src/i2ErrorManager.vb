@@ -8,7 +8,7 @@ Imports Microsoft.VisualBasic.Compatibility
 ''' Maps error numbers to registered messages. It keeps one saved error whose call stack grows as
 ''' each error trap saves and raises it again.
 ''' </summary>
-Friend Class i2ErrorManager
+Public Class i2ErrorManager
 	
 	Const strCOMPONENT_NAME As String = "i2ErrorManager"
 	
@@ -216,7 +216,7 @@ Friend Class i2ErrorManager
 				
 			End If
 			
-			SavedErrParams = VB6.CopyArray(astrValue)
+			SavedErrParams = astrValue
 		End Get
 	End Property
 	

@@ -295,7 +295,7 @@ ErrorHandler:
 #Region " Public Functions "
 
   Public Sub PropertySheetHelp() Implements IPlanarInterface.PropertySheetHelp
-    PluginHelper().Application.Help(ButtonHelpId)
+    PluginHelper().Application.Help(HelpContextId)
   End Sub
 
 #End Region

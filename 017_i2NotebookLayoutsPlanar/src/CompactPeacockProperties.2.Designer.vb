@@ -14,6 +14,7 @@ Partial Class CompactPeacockProperties
 	End Sub
 
 	'Required by the Windows Form Designer
+	Private components As System.ComponentModel.IContainer
 
 	'NOTE: The following procedure is required by the Windows Form Designer
 	'It can be modified using the Windows Form Designer.  

@@ -11,6 +11,7 @@ Imports i2.NuGraph.Charts
 Imports i2.NuGraph.Layout
 Imports i2.NuGraph.Layout.Algorithms.Miscellaneous
 Imports i2.NuGraph.Representations
+Imports Interop.cyriRo
 
 ''' <summary>
 ''' Builds a graph and a starting layout from the chart when constructed, computes new positions
@@ -127,7 +128,7 @@ errHandler:
 
     ''' <summary>
     ''' NoConstraints gives an empty map. FixSelected maps selected vertices to True.
-    ''' StayInPlace maps unselected vertices to False. FixSpecificItems maps to True the
+    ''' FixUnselected maps unselected vertices to True. EntityAttribute maps to True the
     ''' vertices whose named attribute holds Boolean True.
     ''' </summary>
     Private Function LoadVertexConstraints() As Dictionary (Of ChartVertex, Boolean)
@@ -140,9 +141,9 @@ errHandler:
                 'do nothing
 
             Case PublicEnums.CompactPeacockConstraintOptions.FixSelected,
-                 PublicEnums.CompactPeacockConstraintOptions.StayInPlace
+                 PublicEnums.CompactPeacockConstraintOptions.FixUnselected
 
-                ' FixSelected and StayInPlace share this branch, and this flag tells them
+                ' FixSelected and FixUnselected share this branch, and this flag tells them
                 ' apart.
                 Dim isFix As Boolean =
                         mSettings.Constraints = PublicEnums.CompactPeacockConstraintOptions.FixSelected
@@ -151,10 +152,10 @@ errHandler:
                     If isSelected AndAlso isFix Then
                         result.Add(vertex, True)
                     ElseIf Not isSelected AndAlso Not isFix Then
-                        result.Add(vertex, False)
+                        result.Add(vertex, True)
                     End If
                 Next
-            Case PublicEnums.CompactPeacockConstraintOptions.FixSpecificItems
+            Case PublicEnums.CompactPeacockConstraintOptions.EntityAttribute
                 For Each vertex As ChartVertex In mChartGraph.Vertices
                     For Each attInstModel As AttributeInstanceModel In vertex.ChartEndModel.AttributeInstances
                         If mSettings.EntityAttributeName = attInstModel.AttributeClass.Name Then

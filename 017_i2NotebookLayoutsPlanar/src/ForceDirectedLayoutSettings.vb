@@ -14,7 +14,7 @@ Public Class ForceDirectedLayoutSettings
     Private mConstraints As PublicEnums.CompactPeacockConstraintOptions _
         = PublicEnums.CompactPeacockConstraintOptions.NoConstraints
     ''' <summary>
-    ''' Nothing by default. The engine only reads it for FixSpecificItems, where it is compared
+    ''' Nothing by default. The engine only reads it for EntityAttribute, where it is compared
     ''' with each attribute's class name.
     ''' </summary>
     Private mEntityAttributeName As String

@@ -20,14 +20,14 @@ Module MConvert
         ' A value not listed leaves the result at the zero value of GdpHierarchyOrientation and
         ' raises no error.
         Select Case lngValue
-            Case PublicEnums.LayoutOrientation.LH_O_Horizontal
-                ConvertOrientation = GdpPublicEnums.GdpHierarchyOrientation.GHO_Horizontal
-            Case PublicEnums.LayoutOrientation.LH_O_VerticalDown
-                ConvertOrientation = GdpPublicEnums.GdpHierarchyOrientation.GHO_VerticalDown
-            Case PublicEnums.LayoutOrientation.LH_O_VerticalUp
-                ConvertOrientation = GdpPublicEnums.GdpHierarchyOrientation.GHO_VerticalUp
-            Case PublicEnums.LayoutOrientation.LH_O_Radial
-                ConvertOrientation = GdpPublicEnums.GdpHierarchyOrientation.GHO_Radial
+            Case PublicEnums.LayoutOrientation.LeftToRight
+                ConvertOrientation = GdpPublicEnums.GdpHierarchyOrientation.LeftToRight
+            Case PublicEnums.LayoutOrientation.TopToBottom
+                ConvertOrientation = GdpPublicEnums.GdpHierarchyOrientation.TopToBottom
+            Case PublicEnums.LayoutOrientation.BottomToTop
+                ConvertOrientation = GdpPublicEnums.GdpHierarchyOrientation.BottomToTop
+            Case PublicEnums.LayoutOrientation.RightToLeft
+                ConvertOrientation = GdpPublicEnums.GdpHierarchyOrientation.RightToLeft
         End Select
 
         Exit Function
@@ -54,12 +54,12 @@ Err_Handler:
         ' A value not listed leaves the result at the zero value of GdpLayerJustification, with no
         ' error.
         Select Case lngValue
-            Case PublicEnums.LayerJustification.LN_LNJ_Top
-                ConvertJustification = GdpPublicEnums.GdpLayerJustification.GLJ_Top
-            Case PublicEnums.LayerJustification.LN_LNJ_Center
-                ConvertJustification = GdpPublicEnums.GdpLayerJustification.GLJ_Center
-            Case PublicEnums.LayerJustification.LN_LNJ_Bottom
-                ConvertJustification = GdpPublicEnums.GdpLayerJustification.GLJ_Bottom
+            Case PublicEnums.LayerJustification.Top
+                ConvertJustification = GdpPublicEnums.GdpLayerJustification.Top
+            Case PublicEnums.LayerJustification.Middle
+                ConvertJustification = GdpPublicEnums.GdpLayerJustification.Middle
+            Case PublicEnums.LayerJustification.Bottom
+                ConvertJustification = GdpPublicEnums.GdpLayerJustification.Bottom
         End Select
 
         Exit Function

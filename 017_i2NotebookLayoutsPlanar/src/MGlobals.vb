@@ -1,6 +1,7 @@
 Option Strict On
 Option Explicit On 
 Imports i2.Notebook.Layouts
+Imports i2.Notebook.GraphPack
 Imports System.Runtime.InteropServices
 Imports System.Diagnostics
 

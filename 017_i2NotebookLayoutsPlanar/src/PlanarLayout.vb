@@ -207,7 +207,7 @@ Public Class PlanarLayout
 
 
 #Region " Ii2 ChartScope  "
-    Public Property Chart() As CyriRo.LNChart Implements CyriRo.Ii2ChartScope.Chart
+    Public Property Chart() As CyriRo.LNChart
         Get
             Chart = mobjLNChart
         End Get
@@ -528,12 +528,12 @@ ErrHandler:
         'Start with no base edge
         FindBaseEdge = Nothing
 
-        'If user wants no boundary...
+        'If user wants an automatic boundary...
         Select Case menmBoundary
 
-            Case PublicEnums.OuterBoundary.NoBoundary
+            Case PublicEnums.OuterBoundary.Automatic
 
-                'Return with no base edge
+                'Return with no base edge: the layout picks its own
                 Exit Function
 
             Case PublicEnums.OuterBoundary.Selection

@@ -85,7 +85,7 @@ Namespace My.Resources
         End Property
         
         '<summary>
-        '  Looks up a localized string similar to Concentric.
+        '  Looks up a localized string similar to Planar.
         '</summary>
         Friend Shared ReadOnly Property UntranslatedPlanarComponentName() As String
             Get
@@ -99,6 +99,33 @@ Namespace My.Resources
         Friend Shared ReadOnly Property UntranslatedRankComponentName() As String
             Get
                 Return ResourceManager.GetString("UntranslatedRankComponentName", resourceCulture)
+            End Get
+        End Property
+        
+        '<summary>
+        '  Looks up a localized string similar to Minimize Crossed Links Layout.
+        '</summary>
+        Friend Shared ReadOnly Property PlanarMenuString() As String
+            Get
+                Return ResourceManager.GetString("PlanarMenuString", resourceCulture)
+            End Get
+        End Property
+        
+        '<summary>
+        '  Looks up a localized string similar to Rearrange the Chart Using Minimize Crossed Links Layout.
+        '</summary>
+        Friend Shared ReadOnly Property PlanarStatusBarString() As String
+            Get
+                Return ResourceManager.GetString("PlanarStatusBarString", resourceCulture)
+            End Get
+        End Property
+        
+        '<summary>
+        '  Looks up a localized string similar to Minimize Crossed Links Layout.
+        '</summary>
+        Friend Shared ReadOnly Property PlanarTooltipString() As String
+            Get
+                Return ResourceManager.GetString("PlanarTooltipString", resourceCulture)
             End Get
         End Property
     End Class
