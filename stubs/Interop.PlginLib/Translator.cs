@@ -52,7 +52,13 @@ namespace Interop.PlginLib
             }
         }
 
-        public string Translate(ref object Text) { return Convert.ToString(Text).Replace("\\n", "\r\n"); }
+        // A text may carry its context after "@#" ("&Width@#Dimension"); without a table only the text stays.
+        public string Translate(ref object Text)
+        {
+            string text = Convert.ToString(Text);
+            int at = text.IndexOf("@#");
+            return (at < 0 ? text : text.Substring(0, at)).Replace("\\n", "\r\n");
+        }
 
         public string UnTranslate(ref object Text) { return Convert.ToString(Text); }
 

@@ -57,7 +57,8 @@ namespace Interop.i2IntlServer
         public virtual void AddTable(string Table, ref object Exists) { Exists = false; }
         public virtual int GetLanguage() { return _language; }
         public virtual void SetLanguage(int Locale) { _language = Locale; }
-        public virtual string Translate(string Text) { return Text; }
+        // A text may carry its context after "@#" ("Copy@#verb"); without a table only the text stays.
+        public virtual string Translate(string Text) { int at = Text.IndexOf("@#"); return at < 0 ? Text : Text.Substring(0, at); }
         public virtual string UnTranslate(string Text) { return Text; }
         public virtual string GetSystemLanguage() { return CultureInfo.InstalledUICulture.EnglishName; }
 

@@ -134,19 +134,27 @@ namespace i2.iLink.Http.Tests
     /// <summary>A self-signed certificate with its private key, made with Mono's certificate builder.</summary>
     public static X509Certificate2 CreateCertificate(string subject, string issuer)
     {
-      RSA key = new RSACryptoServiceProvider(2048);
-      Mono.Security.X509.X509CertificateBuilder builder = new Mono.Security.X509.X509CertificateBuilder(3);
-      builder.SerialNumber = new byte[] { 1, 2, 3, 4 };
-      builder.SubjectName = "CN=" + subject;
-      builder.IssuerName = "CN=" + issuer;
-      builder.NotBefore = DateTime.Now.AddDays(-1);
-      builder.NotAfter = DateTime.Now.AddDays(1);
-      builder.SubjectPublicKey = key;
-      Mono.Security.X509.PKCS12 pkcs12 = new Mono.Security.X509.PKCS12();
-      pkcs12.Password = "test";
-      pkcs12.AddCertificate(new Mono.Security.X509.X509Certificate(builder.Sign(key)));
-      pkcs12.AddPkcs8ShroudedKeyBag(key);
-      return new X509Certificate2(pkcs12.GetBytes(), "test");
+      X509Certificate2 certificate;
+      do
+      {
+        RSA key = new RSACryptoServiceProvider(2048);
+        Mono.Security.X509.X509CertificateBuilder builder = new Mono.Security.X509.X509CertificateBuilder(3);
+        builder.SerialNumber = new byte[] { 1, 2, 3, 4 };
+        builder.SubjectName = "CN=" + subject;
+        builder.IssuerName = "CN=" + issuer;
+        builder.NotBefore = DateTime.Now.AddDays(-1);
+        builder.NotAfter = DateTime.Now.AddDays(1);
+        builder.SubjectPublicKey = key;
+        Mono.Security.X509.PKCS12 pkcs12 = new Mono.Security.X509.PKCS12();
+        pkcs12.Password = "test";
+        pkcs12.AddCertificate(new Mono.Security.X509.X509Certificate(builder.Sign(key)));
+        pkcs12.AddPkcs8ShroudedKeyBag(key);
+        certificate = new X509Certificate2(pkcs12.GetBytes(), "test");
+      }
+      // Mono drops the private key of about one such PKCS#12 in 130 (a key number with a leading
+      // zero byte); a server given that certificate fails its TLS handshake, so a new key is made.
+      while (!certificate.HasPrivateKey);
+      return certificate;
     }
   }
 }
