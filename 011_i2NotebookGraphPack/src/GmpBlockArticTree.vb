@@ -330,10 +330,11 @@ ErrLabel:
         Call TheErrorManager.DisplaySavedErrAsException()
     End Sub
     ''' <summary>
-    ''' Releases the maps, blocks and articulations when the object is collected.
+    ''' TearDown broke the reference cycles between blocks and articulations, which the garbage
+    ''' collector frees by itself; at finalization the lists and their items may already be
+    ''' finalized, so it does not run from here.
     ''' </summary>
     Protected Overrides Sub Finalize()
-        Class_Terminate_Renamed()
         MyBase.Finalize()
     End Sub
     
