@@ -346,34 +346,28 @@ ErrLabel:
     Private Sub SortArticBlocks(ByVal objArtic As GmpArtic, ByVal objCompareNodes As CustomCompare, ByVal blnCompareDirect As Boolean, ByVal blnReverse As Boolean)
         '
         'Orders the blocks of an articulation node by the comparison function: each block
-        'is represented by its least node - among the articulation's neighbours in the block
-        'when blnCompareDirect, else among all the block's nodes but the articulation.
-        'Without a comparison function the order stays as it is.
+        'is represented by its least node among the articulation's neighbours in the block.
+        'Nodes are compared themselves when blnCompareDirect, else through the nodes they
+        'copy (their node data). Without a comparison function the order stays as it is.
         '
         Dim objKeys As New Dictionary(Of GmpBlock, GmpNode)
         Dim objBlock As GmpBlock
         Dim objEdge As GmpEdge
         Dim objNode As GmpNode
+        Dim fnCompare As CustomCompare = objCompareNodes
 
         If objCompareNodes Is Nothing Then Exit Sub
+        If Not blnCompareDirect Then fnCompare = Function(varA As Object, varB As Object) objCompareNodes(mobjGraph(CType(varA, GmpNode)), mobjGraph(CType(varB, GmpNode)))
         For Each objBlock In objArtic.Blocks
             objKeys(objBlock) = Nothing
-            If blnCompareDirect Then
-                For Each objEdge In objBlock.Edges
-                    If objEdge.Source Is objArtic.Node Or objEdge.Target Is objArtic.Node Then
-                        objNode = objEdge.Opposite(objArtic.Node)
-                        If objKeys(objBlock) Is Nothing OrElse objCompareNodes(objNode, objKeys(objBlock)) < 0 Then objKeys(objBlock) = objNode
-                    End If
-                Next objEdge
-            Else
-                For Each objNode In objBlock.Nodes
-                    If Not objNode Is objArtic.Node Then
-                        If objKeys(objBlock) Is Nothing OrElse objCompareNodes(objNode, objKeys(objBlock)) < 0 Then objKeys(objBlock) = objNode
-                    End If
-                Next objNode
-            End If
+            For Each objEdge In objBlock.Edges
+                If objEdge.Source Is objArtic.Node Or objEdge.Target Is objArtic.Node Then
+                    objNode = objEdge.Opposite(objArtic.Node)
+                    If objKeys(objBlock) Is Nothing OrElse fnCompare(objNode, objKeys(objBlock)) < 0 Then objKeys(objBlock) = objNode
+                End If
+            Next objEdge
         Next objBlock
-        objArtic.SortBlocks(Function(varBlockA As Object, varBlockB As Object) objCompareNodes(objKeys(varBlockA), objKeys(varBlockB)), blnReverse)
+        objArtic.SortBlocks(Function(varBlockA As Object, varBlockB As Object) fnCompare(objKeys(varBlockA), objKeys(varBlockB)), blnReverse)
     End Sub
     Private Function EmbedBlockArticTree(ByRef objCurrBlock As GmpBlock, ByRef objPrevArtic As GmpArtic, ByRef objEdgeEmbedMap As GmpEdgeMap, ByRef lngEdgeCount As Integer) As Boolean
         '
