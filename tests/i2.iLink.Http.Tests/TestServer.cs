@@ -60,6 +60,7 @@ namespace i2.iLink.Http.Tests
       }
       catch (SocketException) { }
       catch (ObjectDisposedException) { }
+      catch (InvalidOperationException) { } // stopped before this thread first listened
     }
 
     private void Serve(TcpClient client)
