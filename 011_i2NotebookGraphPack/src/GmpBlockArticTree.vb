@@ -315,28 +315,9 @@ ErrLabel:
     
     
     
-    'UPGRADE_NOTE: Class_Terminate was upgraded to Class_Terminate_Renamed. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="A9E4979A-37FA-4718-9994-97DD76ED70A7"'
-    Private Sub Class_Terminate_Renamed()
-        On Error GoTo ErrLabel
-        
-        Call TearDown()
-        
-        Exit Sub
-        
-ErrLabel: 
-        Call TheErrorManager.SaveError(Err, strCOMPONENT_NAME, "Class_Terminate")
-        ' Shown rather than re-raised, because no caller can catch an error raised during
-        ' finalization.
-        Call TheErrorManager.DisplaySavedErrAsException()
-    End Sub
-    ''' <summary>
-    ''' TearDown broke the reference cycles between blocks and articulations, which the garbage
-    ''' collector frees by itself; at finalization the lists and their items may already be
-    ''' finalized, so it does not run from here.
-    ''' </summary>
-    Protected Overrides Sub Finalize()
-        MyBase.Finalize()
-    End Sub
+    ' No finalizer runs TearDown: it broke the reference cycles between blocks and articulations,
+    ' which the garbage collector frees by itself, and at finalization the lists and their items
+    ' may already be finalized.
     
     Public Sub Initialise(ByRef Graph As GmpGraph)
         
