@@ -2,7 +2,6 @@ Option Strict Off
 Option Explicit On
 
 Imports i2.Notebook.GraphPack
-Imports i2.Notebook.GraphDraw.GdpPublicEnums
 
 ''' <summary>
 ''' Counts edge crossings between adjacent layers, and the change in crossings from swapping two

@@ -2,7 +2,6 @@ Option Compare Binary
 Option Explicit On
 
 Imports i2.Notebook.GraphPack
-Imports i2.Notebook.GraphDraw.GdpPublicEnums
 Imports Interop.GRAPHPACKUTILLib
 
 ''' <summary>

@@ -1,8 +1,6 @@
 Option Strict On
 Option Explicit On
 
-Imports i2.Notebook.GraphPack
-
 Friend Module MGlobals
 
     Public Structure POINTAPI

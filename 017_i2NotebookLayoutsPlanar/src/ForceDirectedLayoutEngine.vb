@@ -11,7 +11,6 @@ Imports i2.NuGraph.Charts
 Imports i2.NuGraph.Layout
 Imports i2.NuGraph.Layout.Algorithms.Miscellaneous
 Imports i2.NuGraph.Representations
-Imports Interop.cyriRo
 
 ''' <summary>
 ''' Builds a graph and a starting layout from the chart when constructed, computes new positions

@@ -1,7 +1,6 @@
 Option Strict On
 Option Explicit On 
 Imports i2.Notebook.Layouts
-Imports i2.Notebook.GraphPack
 Imports System.Runtime.InteropServices
 Imports System.Diagnostics
 
