@@ -1,5 +1,7 @@
+using System;
 using System.Drawing;
 using System.Linq;
+using System.Runtime.InteropServices;
 using System.Windows.Forms;
 using Interop.cyriRo;
 using Xunit;
@@ -43,6 +45,65 @@ namespace i2.Notebook.Support.Tests
 				Assert.Equal(new[] { "a", "b", "c" }, list.Items.Cast<ListViewItem>().Select(i => i.Text));
 				Assert.True(list.ShowsArrow(0));
 				Assert.False(list.ShowsArrow(1));
+			}
+		}
+
+		private sealed class HoveredListView : ThemedListView
+		{
+			public string TippedCell;
+
+			protected override string GetItemToolTipText(int row, int column)
+			{
+				TippedCell = row + "," + column;
+				return base.GetItemToolTipText(row, column);
+			}
+		}
+
+		[DllImport("libX11.so.6")]
+		private static extern IntPtr XOpenDisplay(string name);
+
+		[DllImport("libX11.so.6")]
+		private static extern IntPtr XDefaultRootWindow(IntPtr display);
+
+		[DllImport("libX11.so.6")]
+		private static extern int XWarpPointer(IntPtr display, IntPtr from, IntPtr to, int fromX, int fromY, uint fromWidth, uint fromHeight, int toX, int toY);
+
+		[DllImport("libX11.so.6")]
+		private static extern int XCloseDisplay(IntPtr display);
+
+		/// <summary>
+		/// Moves the X server's pointer to the centre of the rectangle, given in the control's client points.
+		/// </summary>
+		private static void MovePointer(Control control, Rectangle bounds)
+		{
+			Point to = control.PointToScreen(new Point(bounds.X + bounds.Width / 2, bounds.Y + bounds.Height / 2));
+			IntPtr display = XOpenDisplay(null);
+			XWarpPointer(display, IntPtr.Zero, XDefaultRootWindow(display), 0, 0, 0, 0, to.X, to.Y);
+			XCloseDisplay(display);
+		}
+
+		[Fact]
+		public void HoveringAListViewShowsTheTipOfACellWhoseTextIsCutAndNoneElse()
+		{
+			using (Form form = new Form { StartPosition = FormStartPosition.Manual, Location = new Point(200, 150), Size = new Size(300, 200) })
+			{
+				HoveredListView list = new HoveredListView { Dock = DockStyle.Fill, View = View.Details, ShowItemToolTips = true };
+				list.Columns.Add(new ListViewColumnHeader("Name"));
+				list.Columns.Add(new ListViewColumnHeader("Note") { Width = 40 });
+				list.Items.Add(new ListViewItem(new[] { "a", "short" }));
+				list.Items.Add(new ListViewItem(new[] { "b", "a note far too long for its column" }));
+				form.Controls.Add(list);
+				form.Show();
+				int moves = 0;
+				list.MouseMove += (sender, e) => moves++;
+
+				MovePointer(list, list.Items[0].SubItems[0].Bounds);
+				Assert.True(Ui.PumpUntil(() => moves > 0));
+				Assert.Null(list.TippedCell);
+
+				MovePointer(list, list.Items[1].SubItems[1].Bounds);
+				Assert.True(Ui.PumpUntil(() => list.TippedCell != null));
+				Assert.Equal("1,1", list.TippedCell);
 			}
 		}
 

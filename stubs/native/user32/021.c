@@ -2,8 +2,9 @@
  * call, for Mono on Linux. The windows belong to Mono, so there is no native surface to paint:
  * BeginPaint and GetDC hand out a device context that draws on a small off-screen surface (a GDI+
  * graphics of the running libgdiplus, which is what Graphics.FromHdc takes under Mono), freed by
- * EndPaint and ReleaseDC; the update rectangle is empty. The cursor is at the screen's origin, no
- * top-level window of the host's class exists (WinHelp is in notebook.c). */
+ * EndPaint and ReleaseDC; the update rectangle is empty. The cursor is where the X server has the
+ * pointer (libX11 loaded at run time, on a connection of its own to $DISPLAY), at the screen's origin
+ * when there is no display; no top-level window of the host's class exists (WinHelp is in notebook.c). */
 #include <stdint.h>
 #include <dlfcn.h>
 
@@ -13,6 +14,9 @@ typedef struct { int32_t x, y; } POINT;
 typedef int (*CreateBitmapFn)(int, int, int, int, void *, void **);
 typedef int (*ContextFn)(void *, void **);
 typedef int (*DeleteFn)(void *);
+typedef void *(*OpenDisplayFn)(const char *);
+typedef unsigned long (*RootWindowFn)(void *);
+typedef int (*QueryPointerFn)(void *, unsigned long, unsigned long *, unsigned long *, int *, int *, int *, int *, unsigned int *);
 
 #define MAX_SURFACES 64
 #define FORMAT_32BPP_ARGB 0x26200A
@@ -85,9 +89,18 @@ int32_t ReleaseDC(intptr_t hwnd, intptr_t hdc)
 
 int32_t GetCursorPos(POINT *point)
 {
-	point->x = 0;
-	point->y = 0;
-	return 1;
+	static void *lib, *display;
+	unsigned long root, child;
+	int x = 0, y = 0, winX, winY;
+	unsigned int mask;
+	if (!lib) lib = dlopen("libX11.so.6", RTLD_LAZY);
+	if (lib && !display) display = ((OpenDisplayFn)dlsym(lib, "XOpenDisplay"))(0);
+	if (display)
+		((QueryPointerFn)dlsym(lib, "XQueryPointer"))(display, ((RootWindowFn)dlsym(lib, "XDefaultRootWindow"))(display),
+			&root, &child, &x, &y, &winX, &winY, &mask);
+	point->x = x;
+	point->y = y;
+	return display != 0;
 }
 
 intptr_t FindWindowW(const uint16_t *className, const uint16_t *windowName)
