@@ -189,7 +189,7 @@ Err_Renamed:
             On Error GoTo Err_Renamed
 
             ' Only visible nodes are counted.
-            NodeCount = mobjNodeList.Count
+            If Not mobjNodeList Is Nothing Then NodeCount = mobjNodeList.Count
 
             Exit Property
 

@@ -137,6 +137,31 @@ Public Class GraphDrawTests
         Assert.InRange(Crossings(g, layout), 1, 3)
     End Sub
 
+    ' The shift layout on triconnected planar maps: every node on its own grid point, no links
+    ' crossing, and no message box (any that opens is closed and recorded).
+    <Theory>
+    <InlineData("K4")>
+    <InlineData("Cube")>
+    Sub ShiftLayoutDrawsATriconnectedPlanarMapOnDistinctPointsWithoutCrossings(ByVal name As String)
+        Dim g = GraphPackTests.Named(name, True)
+        Dim layout As New GdpLayout
+        layout.Initialise(g, False)
+        Dim boxes As New List(Of String)
+        Using timer As New Timer With {.Interval = 100}
+            AddHandler timer.Tick, Sub()
+                                       For Each box In Application.OpenForms.Cast(Of Form).Where(Function(f) f.GetType().Name = "MessageBoxForm").ToList()
+                                           boxes.Add(CStr(box.GetType().GetField("msgbox_text", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(box)))
+                                           box.Close()
+                                       Next
+                                   End Sub
+            timer.Start()
+            Call New GdpShiftLayout().DoLayout(g, layout)
+        End Using
+        Assert.Empty(boxes)
+        Assert.Equal(g.NodeCount, g.Nodes.Cast(Of GmpNode)().Select(Function(n) (layout.NodeX(n), layout.NodeY(n))).Distinct().Count())
+        Assert.Equal(0, Crossings(g, layout))
+    End Sub
+
     <Fact> Sub LinkLabelsGoWhereTheyAreFarthestFromTheOthers()
         ' The first label goes in the middle of the straight link A-B, at (0, 50). The bent link
         ' C-D has a long piece whose middle lies 40 from it and a short one 60 away: it takes the

@@ -26,6 +26,7 @@ Public Class GraphPackTests
         Select Case name
             Case "K4" : Return Build(4, "1-2 1-3 1-4 2-3 2-4 3-4", AsMap)
             Case "K5" : Return Build(5, "1-2 1-3 1-4 1-5 2-3 2-4 2-5 3-4 3-5 4-5", AsMap)
+            Case "Cube" : Return Build(8, "1-2 2-3 3-4 4-1 5-6 6-7 7-8 8-5 1-5 2-6 3-7 4-8", AsMap)
             Case "K33" : Return Build(6, "1-4 1-5 1-6 2-4 2-5 2-6 3-4 3-5 3-6", AsMap)
             Case "Tree" : Return Build(7, "1-2 1-3 2-4 2-5 3-6 3-7", AsMap)
             Case "Cycle" : Return Build(6, "1-2 2-3 3-4 4-5 5-6 6-1", AsMap)
