@@ -46,6 +46,9 @@ Friend Class Correction
 		
         'This call is required by the Windows Form Designer.
         InitializeComponent()
+        ' The text and list boxes take the form's handle as they are added, and Mono puts the hidden form on
+        ' screen when ShowInTaskbar then recreates that handle. ShowDialog makes it again.
+        DestroyHandle()
     End Sub
 
     Public Sub Finish()

@@ -63,8 +63,8 @@ namespace HostExample
         }
 
         /// <summary>Makes a plug-in by ProgId - the loaded class with that ProgId or full name, else CreateObject - and
-        /// hands it the application, locale, options key, connector and current chart. It is registered, so it is
-        /// handed each new current chart.</summary>
+        /// hands it the application, locale, options key (then tells it the options changed, so it reads them), connector
+        /// and current chart. It is registered, so it is handed each new current chart.</summary>
         public static object Create(string progId)
         {
             var type = AppDomain.CurrentDomain.GetAssemblies().SelectMany(Types).FirstOrDefault(t => t.IsClass &&
@@ -76,6 +76,7 @@ namespace HostExample
             // the host keeps its settings under its registry key, so the key is there for the plug-in's options
             Microsoft.Win32.Registry.CurrentUser.CreateSubKey(connector.RegistryKey).Dispose();
             (plugin as Ii2Options)?.InitialiseOptions(connector.RegistryKey);
+            (plugin as Ii2Options)?.OnOptionsChanged();
             (plugin as Ii2ConnectorScope)?.SetConnector(connector);
             (plugin as Ii2ChartScope)?.SetChart(App.CurrentChart);
             connector.AddComponent(plugin);
@@ -113,11 +114,16 @@ namespace HostExample
         }
 
         /// <summary>The plug-in's property pages (its GetPages CLSIDs, found among the loaded classes), each editing the
-        /// plug-in, in a window with OK, Cancel and Apply.</summary>
+        /// plug-in, in a window with OK, Cancel and Apply; a line saying so for a plug-in without pages.</summary>
         public static void ShowPages(object plugin)
         {
+            if (!(plugin is Ii2SpecifyPropertyPages specify))
+            {
+                Console.WriteLine("The plug-in has no property pages.");
+                return;
+            }
             var guids = new ChartEngine.GuidCollection();
-            ((Ii2SpecifyPropertyPages)plugin).GetPages(guids);
+            specify.GetPages(guids);
             var pages = Enumerable.Range(0, guids.Count)
                 .Select(i => (Ii2PropertyPage)Activator.CreateInstance(ChartEngine.Connector.FindClass(new Guid(guids[i])))).ToList();
             using (var form = new Form { Text = (plugin as Ii2Component)?.Name, ClientSize = new Size(560, 480), StartPosition = FormStartPosition.CenterScreen })

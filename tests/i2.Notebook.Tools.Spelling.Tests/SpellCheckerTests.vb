@@ -153,4 +153,13 @@ Public Class SpellCheckerTests
         Assert.Equal({"Vehicle", "John Smith", "A man in a black hat", "Meeting with Brown", "Seen at the station", "Mary Smith", "friends"},
                      {text, smith.Label, smith.Description, card.Summary, card.Text, CStr(brown.AttributeValue(brown.Attributes(0))), links.Current.Label})
     End Sub
+
+    ' The dialog's window (Mono's record of it) is not on screen once the plug-in is made: only while a word is corrected.
+    <Fact>
+    Public Sub TheDialogIsNotOnScreenBeforeAWordIsCorrected()
+        Dim plugin = Host.Create("SpellCheck.SpellChecker.7")
+        Dim dialog = CType(plugin.GetType().GetField("mfrmCorrection", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(plugin), Form)
+        Dim hwnd = GetType(Form).Assembly.GetType("System.Windows.Forms.Hwnd")
+        Assert.False(dialog.IsHandleCreated AndAlso CBool(hwnd.GetProperty("Mapped").GetValue(hwnd.GetMethod("ObjectFromHandle").Invoke(Nothing, {dialog.Handle}))))
+    End Sub
 End Class
