@@ -13,22 +13,20 @@ namespace i2.Notebook.Tests
     public class HelperTests
     {
         [Fact]
-        public void FormAndNestedControlsGetTheSystemFontKeepingTheirStyle()
+        public void FormAndNestedControlsGetTheDialogFontFamilyKeepingSizeStyleAndUnit()
         {
             using (Form form = new Form { Font = new Font("Arial", 8f) })
             {
-                Label heading = new Label { Font = new Font("Arial", 8f, FontStyle.Bold) };
+                Label heading = new Label { Font = new Font("Arial", 12f, FontStyle.Bold, GraphicsUnit.Pixel) };
                 GroupBox group = new GroupBox();
                 group.Controls.Add(heading);
                 form.Controls.Add(group);
 
                 CommonFunctions.SetContainerFontToSystemFont(form);
 
-                Font system = SystemFonts.MessageBoxFont;
-                Assert.Equal(system, form.Font);
-                Assert.Equal(system.Name, heading.Font.Name);
-                Assert.Equal(system.Size, heading.Font.Size);
-                Assert.True(heading.Font.Bold);
+                Assert.Equal(new Font("MS Shell Dlg 2", 8f), form.Font);
+                Assert.Equal(new Font("MS Shell Dlg 2", 12f, FontStyle.Bold, GraphicsUnit.Pixel), heading.Font);
+                Assert.Equal("MS Shell Dlg 2", heading.Font.OriginalFontName);
             }
         }
 

@@ -11,32 +11,35 @@ namespace i2.Notebook.Internal
     public static class CommonFunctions
     {
         /// <summary>
-        /// Gives the container and every control within it the system font, keeping each one's
-        /// style (bold, italic...).
+        /// Gives the container and every control within it the system font family, keeping each
+        /// one's size, style and unit.
         /// </summary>
         public static void SetContainerFontToSystemFont(Control container)
         {
-            container.Font = SystemFont(container.Font);
+            SetSystemFont(container);
             SetControlFontsToSystemFont(container.Controls);
         }
 
         /// <summary>
-        /// Gives each control of the collection, and the controls within them, the system font,
-        /// keeping each one's style.
+        /// Gives each control of the collection, and the controls within them, the system font
+        /// family, keeping each one's size, style and unit.
         /// </summary>
         public static void SetControlFontsToSystemFont(Control.ControlCollection controls)
         {
             foreach (Control control in controls)
             {
-                control.Font = SystemFont(control.Font);
+                SetSystemFont(control);
                 SetControlFontsToSystemFont(control.Controls);
             }
         }
 
-        private static Font SystemFont(Font current)
+        // As the chart reader's own helper: only the family changes, to "MS Shell Dlg 2", and a
+        // font equal to the current one is disposed rather than set.
+        private static void SetSystemFont(Control control)
         {
-            Font system = SystemFonts.MessageBoxFont;
-            return current.Style == system.Style ? system : new Font(system, current.Style);
+            Font current = control.Font;
+            Font font = new Font("MS Shell Dlg 2", current.Size, current.Style, current.Unit);
+            if (font.Equals(current)) font.Dispose(); else control.Font = font;
         }
 
         /// <summary>
