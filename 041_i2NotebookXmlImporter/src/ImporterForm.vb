@@ -36,6 +36,10 @@ Partial Friend Class ImporterForm
       End If
       ' This call is required by the Windows Form Designer.
       InitializeComponent()
+      ' Mono sizes an AutoSize group box from the bounds of its docked table, which follow the box, so
+      ' the two boxes would grow at every layout: they keep their designed heights.
+      Me.fraImport.AutoSize = False
+      Me.fraStyleSheet.AutoSize = False
 
       m_xmlFileName = xmlFileName
       m_xslFileName = xslFileName
