@@ -91,7 +91,8 @@ namespace Interop.PlginLib
         public double MetricToSoftPixel(double Value) { return Value / CmPerInch * SoftPixelsPerInch; }
         public double SoftPixelToUser(double Value) { return ImperialToUser(Value / SoftPixelsPerInch); }
 
-        public string Measurement(double Value) { return Value.ToString("0.###", culture); }
+        // A number in the locale's format with at most two decimals, as the host's pages take it.
+        public string Measurement(double Value) { return Value.ToString("0.##", culture); }
 
         // A number in the locale's format, optionally followed by the measure word.
         public bool FromMeasurementString(string Text, ref double Value)

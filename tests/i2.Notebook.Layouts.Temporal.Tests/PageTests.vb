@@ -1,5 +1,6 @@
 Imports System.Windows.Forms
 Imports HostExample
+Imports i2.Notebook.Layouts.Temporal.i2TemporalLayoutsEnums
 Imports Interop.cyriRo
 Imports Xunit
 
@@ -16,7 +17,7 @@ Public Class PageTests
     <InlineData("Temporal.OrderedLayout.7", "txtSeparateItemsBy", "0.2", "0.5", "ItemSeparation")>
     <InlineData("Temporal.ProportionalLayout.7", "txtWidthSpecifyWidth", "1.1", "3", "SpecifiedWidth")>
     <InlineData("Temporal.GroupedByTimeLayout.7", "txtGroupItemsWithin", "1", "3", "GroupItemsWithin")>
-    <InlineData("Temporal.ThemeLayout.7", "txtDistance", "0.592", "0.8", "Separation")>
+    <InlineData("Temporal.ThemeLayout.7", "txtDistance", "0.59", "0.8", "Separation")>
     <InlineData("Temporal.PrintLayout.7", "cboAlign", "None", "2", "PrintAlign")>
     Sub PageShowsAppliesAndPersistsASetting(progId As String, control As String, shown As String, value As String, setting As String)
         Timeline(0, 1, 2)
@@ -33,6 +34,18 @@ Public Class PageTests
         Host.RestoreSettings(restored, key)
         IO.File.Delete(IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData), "HostExample", key & ".settings"))
         Assert.Equal(CDbl(value), CDbl(CallByName(restored, setting, CallType.Get)))
+    End Sub
+
+    ''' <summary>The Theme page applies with the distance it shows at first: the order option chosen reaches the layout.
+    ''' (A distance refused would keep the sheet from closing; one it takes is entered before it closes.)</summary>
+    <Fact>
+    Sub ThemePageAppliesTheOrderOptionWithTheDefaultDistance()
+        Timeline(0, 1, 2)
+        Dim plugin = Host.Create("Temporal.ThemeLayout.7")
+        InSheet(plugin, Sub(sheet) CType(Named(sheet, "optThemeOrderReverse"), RadioButton).Checked = True,
+                        Sub(sheet) Click(sheet, "Apply"),
+                        Sub(sheet) Enter(sheet, "txtDistance", "1"))
+        Assert.Equal(i2tlThemeOrderEnum.i2tlThemeOrderReverse, CType(plugin.OrderOption, i2tlThemeOrderEnum))
     End Sub
 
     ''' <summary>Input the layout cannot take (not a number, out of range, items of a group further apart than
