@@ -473,6 +473,7 @@ Partial Public NotInheritable Class CXmlImporter
 
         End With
         'destroy the form
+        dialog.Dispose()
         dialog = Nothing
 
         'allow the form to go
@@ -1880,6 +1881,7 @@ Partial Public NotInheritable Class CXmlImporter
                     Dim xtr As New XmlTextReader(inputString)
                     xtr.XmlResolver = Nothing
                     inputDoc = New XPathDocument(xtr)
+                    xtr.Close()
                 Else
                     Dim sr As New StringReader(inputString)
                     Try

@@ -24,25 +24,28 @@ Public Class XmlImporterTests
     End Function
 
     ''' <summary>Runs Tools > Import XML: the dialog is given the file and options and OK, from a timer; returns the
-    ''' message the importer shows at the end (closed with OK).</summary>
+    ''' message the importer shows at the end (closed with OK). The dialogs shown are added to dialogs, if given.</summary>
     Private Shared Function RunDialog(importer As Object, file As String, Optional xsl As String = Nothing,
                                       Optional layout As Boolean = False, Optional newChart As Boolean = False,
-                                      Optional enhanced As Boolean = False) As String
+                                      Optional enhanced As Boolean = False, Optional dialogs As List(Of Form) = Nothing) As String
         Dim message As String = Nothing
         Dim timer As New Timer With {.Interval = 100}
         AddHandler timer.Tick,
             Sub()
-                Dim form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.Visible)
+                Dim form = Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(f) f.Visible)
                 If form Is Nothing Then Return
                 Dim find = Function(name As String) form.Controls.Find(name, True)(0)
                 If form.GetType().Name = "ImporterForm" Then
+                    dialogs?.Add(form)
                     find("txtXmlFileName").Text = file
                     CType(find("chkApplyConversion"), CheckBox).Checked = xsl IsNot Nothing
                     If xsl IsNot Nothing Then find("txtXslFileName").Text = xsl
                     CType(find("chkAutoLayout"), CheckBox).Checked = layout
                     CType(find("chkNewChart"), CheckBox).Checked = newChart
                     CType(find("chkValidation"), CheckBox).Checked = enhanced
-                    CType(find("cmdOK"), Button).PerformClick()
+                    ' OK is clicked from the message queue: in a message box it shows, the timer would not tick
+                    ' while this handler runs.
+                    form.BeginInvoke(New MethodInvoker(AddressOf CType(find("cmdOK"), Button).PerformClick))
                 ElseIf form.GetType().Name = "MessageBoxForm" Then
                     message = CStr(form.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(form))
                     form.Close()
@@ -85,6 +88,19 @@ Public Class XmlImporterTests
         Dim palette = chart.Palettes.Find("People and cars")
         Assert.NotNull(palette.EntityTypes.Find("Vehicle"))
         Assert.NotNull(palette.LinkTypes.Find("Associate"))
+    End Sub
+
+    <Fact>
+    Public Sub DialogReportsAMissingFileAndIsDestroyed()
+        Dim dialogs As New List(Of Form)
+        Dim missing = Sample("missing.xml")
+
+        Assert.Equal(missing & vbCrLf & "File not found." & vbCrLf & "Please verify the correct filename was given.",
+                     RunDialog(NewImporter(), missing, dialogs:=dialogs))
+
+        ' Left to the finalizer, the form took the host down (GDI+ InvalidParameter) as it let go of the message box.
+        Assert.True(Assert.Single(dialogs).IsDisposed)
+        Assert.Empty(Items())
     End Sub
 
     <Theory>
@@ -175,6 +191,18 @@ Public Class XmlImporterTests
         Assert.Equal({"Anna Berg", "Ben Cole", "knows"}, Items().Select(Function(i) i.Label))
         Host.App.Charts.Add("")
         importer.Import(bytes)
+        Assert.Equal({"Anna Berg", "Ben Cole", "knows"}, Items().Select(Function(i) i.Label))
+    End Sub
+
+    <Fact>
+    Public Sub AutomationTransformOfAFileWritesTheResultOverIt()
+        Dim importer = CType(NewImporter(), LNXmlImporter)
+        Dim file = Sample("people.transformed.xml")
+        IO.File.Copy(Sample("people.xml"), file, True)
+
+        Assert.Equal(file, importer.Transform(file, Sample("people.xsl")))
+
+        importer.Import(file)
         Assert.Equal({"Anna Berg", "Ben Cole", "knows"}, Items().Select(Function(i) i.Label))
     End Sub
 
