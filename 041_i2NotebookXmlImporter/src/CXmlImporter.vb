@@ -1467,9 +1467,9 @@ Partial Public NotInheritable Class CXmlImporter
                     'Perform the transform, optionally validating the input.
                     Transform(xpathInput, xpathStyleSheet, ms)
 
-                    Dim resultBuffer As Byte() = ms.GetBuffer()
+                    Dim resultBuffer As Byte() = ms.ToArray()
 
-                    result = Activator.CreateInstance(System.Type.GetTypeFromProgID("Msxml2.DOMDocument"))
+                    result = CreateObject("Msxml2.DOMDocument")
                     If TypeOf XmlInput Is IStream Then
                         Dim inStream As IStream = DirectCast(result, IStream)
                         With inStream

@@ -181,17 +181,25 @@ Public Class XmlImporterTests
     End Sub
 
     <Fact>
-    Public Sub AutomationTransformTurnsTextOrBytesIntoAChartTheImporterReads()
+    Public Sub AutomationTransformTurnsTextBytesOrADocumentIntoAChartTheImporterReads()
         Dim importer = CType(NewImporter(), LNXmlImporter)
         Dim xsl = IO.File.ReadAllText(Sample("people.xsl"))
         Dim text = CStr(importer.Transform(IO.File.ReadAllText(Sample("people.xml")), xsl))
         Dim bytes = CType(importer.Transform(IO.File.ReadAllBytes(Sample("people.xml")), xsl), Byte())
+        Dim document = importer.Transform(New ComStream(New MemoryStream(IO.File.ReadAllBytes(Sample("people.xml")))), xsl)
 
-        importer.Import(text)
-        Assert.Equal({"Anna Berg", "Ben Cole", "knows"}, Items().Select(Function(i) i.Label))
-        Host.App.Charts.Add("")
-        importer.Import(bytes)
-        Assert.Equal({"Anna Berg", "Ben Cole", "knows"}, Items().Select(Function(i) i.Label))
+        For Each result In {text, bytes, document}
+            Host.App.Charts.Add("")
+            importer.Import(result)
+            Assert.Equal({"Anna Berg", "Ben Cole", "knows"}, Items().Select(Function(i) i.Label))
+        Next
+
+        ' A result larger than the writer's buffer: the document holds its bytes and no more, as the byte array does.
+        Dim many = System.Text.Encoding.UTF8.GetBytes("<People>" + String.Concat(Enumerable.Range(0, 300).Select(Function(i) $"<Person Name=""{i}"" />")) + "</People>")
+        Dim expected = CType(importer.Transform(many, xsl), Byte())
+        Dim stat As ComTypes.STATSTG
+        CType(importer.Transform(New ComStream(New MemoryStream(many)), xsl), ComTypes.IStream).Stat(stat, 1)
+        Assert.Equal(CLng(expected.Length), stat.cbSize)
     End Sub
 
     <Fact>
