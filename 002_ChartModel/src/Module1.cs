@@ -2128,6 +2128,7 @@ internal unsafe partial class Module1
             // The log entry is written whether or not the count was raised. It carries whichever
             // stage message was set last.
             LogErrorWithException(GetHostHandleMessage((zw*)support), failure);
+            throw;
         }
         catch
         {
@@ -2138,6 +2139,7 @@ internal unsafe partial class Module1
                 HandleUnloadFailure(support, null);
             }
             LogErrorWithException(GetHostHandleMessage((zw*)support), null);
+            throw;
         }
     }
 
