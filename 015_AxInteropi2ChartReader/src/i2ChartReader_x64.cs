@@ -528,9 +528,9 @@ namespace AxInterop.i2ChartReader
                     case WM_KEYDOWN:
                         // The low bit of GetKeyState only reports the toggle state, so a result of
                         // 1 is not counted as the modifier being held.
-                        if (GetKeyState((int)Keys.ControlKey) > 1)
+                        if ((GetKeyState((int)Keys.ControlKey) & 0x8000) != 0)
                             synth_shift |= (int)Keys.Control;
-                        if (GetKeyState((int)Keys.ShiftKey) > 1)
+                        if ((GetKeyState((int)Keys.ShiftKey) & 0x8000) != 0)
                             synth_shift |= (int)Keys.Shift;
 
                         // Keys.Control and Keys.Shift sit above the key code bits, so OR-ing keeps
@@ -550,9 +550,9 @@ namespace AxInterop.i2ChartReader
                     case WM_KEYUP:
                         // Same modifier rebuild as for key down, so KeyUp handlers see the same
                         // combined Keys value.
-                        if (GetKeyState((int)Keys.ControlKey) > 1)
+                        if ((GetKeyState((int)Keys.ControlKey) & 0x8000) != 0)
                             synth_shift |= (int)Keys.Control;
-                        if (GetKeyState((int)Keys.ShiftKey) > 1)
+                        if ((GetKeyState((int)Keys.ShiftKey) & 0x8000) != 0)
                             synth_shift |= (int)Keys.Shift;
 
                         KeyEventArgs KU = new KeyEventArgs((Keys)(((int)m.WParam) | synth_shift));
