@@ -18,6 +18,7 @@ namespace i2.Notebook.Support.Tests
 		{
 			public readonly ManualResetEvent Gate = new ManualResetEvent(true);
 			public volatile bool Finished;
+			public bool Fails;
 			public int StepsDone;
 
 			public Guid Id { get; } = Guid.NewGuid();
@@ -33,6 +34,8 @@ namespace i2.Notebook.Support.Tests
 				{
 					Gate.WaitOne();
 					Worker.WaitIfPaused();
+					if (Fails)
+						throw new InvalidOperationException("step failed");
 					if (Worker.CancellationPending)
 					{
 						State = ProcessWorkerJobState.Cancelled;
@@ -138,6 +141,19 @@ namespace i2.Notebook.Support.Tests
 			Assert.True(Ui.PumpUntil(() => cleared.Finished));
 			Thread.Sleep(100);
 			Assert.False(submitter.HasCompleted(cleared));
+		}
+
+		[Fact]
+		public void FailedJobLeavesTheProcessingListAndIsReportedDone()
+		{
+			Submitter submitter = new Submitter();
+			StepJob job = new StepJob { Fails = true };
+			int processing = Manager.JobsProcessing, processed = Manager.JobsProcessed;
+			Manager.SubmitJob(submitter, Fake<LNChart>.Create(), job);
+
+			Assert.True(Ui.PumpUntil(() => submitter.HasCompleted(job)));
+			Assert.Equal(processing, Manager.JobsProcessing);
+			Assert.Equal(processed, Manager.JobsProcessed);
 		}
 
 		[Fact]

@@ -211,14 +211,17 @@ namespace i2.Notebook.Support.BackgroundProcessManager
         public void Pause(IProcessWorkerJobSubmitter requester)
         {
             // A submitter counts once, so repeated Pause calls from it need only one Resume.
-            if (mPauseRequests.Contains(requester) == false)
+            lock (mPauseRequests)
             {
-                mPauseRequests.Add(requester);
-                // If this is the first request for a pause, pause the event
-                if (mPauseRequests.Count == 1)
+                if (mPauseRequests.Contains(requester) == false)
                 {
-                    // Pause the event to block Tasks
-                    mPauseEvent.Reset();
+                    mPauseRequests.Add(requester);
+                    // If this is the first request for a pause, pause the event
+                    if (mPauseRequests.Count == 1)
+                    {
+                        // Pause the event to block Tasks
+                        mPauseEvent.Reset();
+                    }
                 }
             }
         }
@@ -230,16 +233,19 @@ namespace i2.Notebook.Support.BackgroundProcessManager
         public void Resume(IProcessWorkerJobSubmitter requester)
         {
             // Resume from a submitter that has not paused does nothing.
-            if (mPauseRequests.Contains(requester))
+            lock (mPauseRequests)
             {
-                mPauseRequests.Remove(requester);
-                // If there are no more pause requests, resume ProcessManager 
-                // jobs by resetting the event to a signalled state.
-                if (mPauseRequests.Count == 0)
+                if (mPauseRequests.Contains(requester))
                 {
-                    // Set the event to signal Tasks can continue processing those Tasks
-                    // that were previously suspended
-                    mPauseEvent.Set();
+                    mPauseRequests.Remove(requester);
+                    // If there are no more pause requests, resume ProcessManager 
+                    // jobs by resetting the event to a signalled state.
+                    if (mPauseRequests.Count == 0)
+                    {
+                        // Set the event to signal Tasks can continue processing those Tasks
+                        // that were previously suspended
+                        mPauseEvent.Set();
+                    }
                 }
             }
         }
@@ -375,6 +381,7 @@ namespace i2.Notebook.Support.BackgroundProcessManager
         private void ProcessManagerRunWorkerCompleted(object sender, RunWorkerCompletedEventArgs e)
         {
             ProcessWorker pw = (ProcessWorker)sender;
+            Guid jobId = pw.JobId;
             // The worker is destroyed first. The outcome is still read from e afterwards.
             DestroyProcessWorker(pw);
 
@@ -383,8 +390,7 @@ namespace i2.Notebook.Support.BackgroundProcessManager
             {
                 // Get the Job number of the completed job
                 Guid id = (Guid)e.Result;
-                // Here e.Result holds the job id. For a cancelled or failed run no entry is
-                // touched and the submitter is not called.
+                // Here e.Result holds the job id. A cancelled or failed run is handled below.
                 ProcessWorkerJobInfo jobInfo = null;
 
                 // Get the processing job details, remove from the processing list
@@ -407,6 +413,17 @@ namespace i2.Notebook.Support.BackgroundProcessManager
                     }
                     // Call JobCompleted on the submitter, whether or not the job was cancelled
                     jobInfo.Submitter.JobCompleted(jobInfo.Job);
+                }
+            }
+            else
+            {
+                if (mJobsProcessing.ContainsKey(jobId))
+                {
+                    ProcessWorkerJobInfo failedInfo = mJobsProcessing[jobId];
+                    mJobsProcessing.Remove(jobId);
+                    OnJobRemoved(failedInfo);
+                    failedInfo.Submitter.JobCompleted(failedInfo.Job);
+                    failedInfo.Dispose();
                 }
             }
         }
