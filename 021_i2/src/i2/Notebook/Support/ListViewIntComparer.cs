@@ -39,8 +39,8 @@ namespace i2.Notebook.Support
 			// Both cells must parse, or the pair is compared as text. AllowDecimalPoint lets
 			// "1.00" parse as 1, but "1.5" fails and falls back to text; AllowThousands lets
 			// "1,000" parse as 1000 under a culture using comma separators.
-			if (int.TryParse(itemXText, NumberStyles.AllowDecimalPoint | NumberStyles.AllowThousands, CultureInfo.CurrentCulture, out intItemXText) &&
-				int.TryParse(itemYText, NumberStyles.AllowDecimalPoint | NumberStyles.AllowThousands, CultureInfo.CurrentCulture, out intItemYText))
+			if (int.TryParse(itemXText, NumberStyles.AllowLeadingSign | NumberStyles.AllowDecimalPoint | NumberStyles.AllowThousands, CultureInfo.CurrentCulture, out intItemXText) &&
+				int.TryParse(itemYText, NumberStyles.AllowLeadingSign | NumberStyles.AllowDecimalPoint | NumberStyles.AllowThousands, CultureInfo.CurrentCulture, out intItemYText))
 			{
 				// Two empty cells reach here, fail to parse, and are compared as text.
 				return order_multiplier * intItemXText.CompareTo(intItemYText);
