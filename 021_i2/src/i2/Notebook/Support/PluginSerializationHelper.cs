@@ -106,7 +106,30 @@ namespace i2.Notebook.Support
         private static System.Collections.Hashtable LoadHashtableFromStream(System.IO.Stream stream)
         {
             System.Runtime.Serialization.Formatters.Binary.BinaryFormatter formatter = new System.Runtime.Serialization.Formatters.Binary.BinaryFormatter();
+            formatter.Binder = new PropertyValueBinder();
             return (System.Collections.Hashtable)formatter.Deserialize(stream);
+        }
+
+        private sealed class PropertyValueBinder : System.Runtime.Serialization.SerializationBinder
+        {
+            public override System.Type BindToType(string assemblyName, string typeName)
+            {
+                System.Type type = System.Type.GetType(typeName + ", " + assemblyName, false);
+                System.Type element = type;
+                while (element != null && element.IsArray)
+                {
+                    element = element.GetElementType();
+                }
+
+                if (element == null || !(element.IsPrimitive || element.IsEnum || element == typeof(string) ||
+                    element == typeof(decimal) || element == typeof(System.DateTime) || element == typeof(System.TimeSpan) ||
+                    element == typeof(System.Guid) || element == typeof(object) || element == typeof(System.Collections.Hashtable)))
+                {
+                    throw new System.Runtime.Serialization.SerializationException("Type not permitted in plugin properties: " + typeName);
+                }
+
+                return type;
+            }
         }
 
         private static System.Runtime.Serialization.SerializationInfo LoadInfoFromStream(IPluginSerializationProvider provider, System.IO.Stream stream)
