@@ -32,6 +32,8 @@ namespace i2.Notebook.Support
 
             // add elements to list
             reader.Read();
+            reader.MoveToContent();
+            bool itemsEmpty = reader.IsEmptyElement;
             reader.ReadStartElement(ItemsStr);
             while (reader.NodeType != XmlNodeType.EndElement && reader.NodeType != XmlNodeType.None)
             {
@@ -52,6 +54,11 @@ namespace i2.Notebook.Support
 
                 reader.MoveToContent();
             }
+            if (!itemsEmpty)
+            {
+                reader.ReadEndElement();
+            }
+            reader.ReadEndElement();
         }
         public void WriteXml(XmlWriter writer)
         {
