@@ -407,6 +407,10 @@ namespace i2.Notebook.Support
                     maxY = Math.Max(maxY, points[i].Y);
                 }
                 Rectangle r = new Rectangle(minX, minY, maxX - minX, maxY - minY);
+                if ((r.Width == 0) || (r.Height == 0))
+                {
+                    return;
+                }
                 graphics.FillPolygon(Current.GetUILinearGradientBrush(r, topColour, bottomColour, angle), points);
             }
         }
