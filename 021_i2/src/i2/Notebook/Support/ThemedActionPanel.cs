@@ -27,7 +27,7 @@ namespace i2.Notebook.Support
             System.Reflection.PropertyInfo pi = ActionControl.Control.GetType().GetProperty("AutoSize");
             if (pi != null)
             {
-                if ((bool)pi.GetValue(ActionControl.Control, null) == false)
+                if ((bool)pi.GetValue(ActionControl.Control, null) == true)
                 {
                     pi.SetValue(ActionControl.Control, false, null);
                 }
