@@ -51,9 +51,9 @@ namespace i2.Notebook.Support
         {
             if (TaskBarTheming.IsThemed)
             {
-                ContextMenuStrip aContext = (e.ToolStrip as ContextMenuStrip);
+                ToolStripDropDownMenu aContext = (e.ToolStrip as ToolStripDropDownMenu);
                 int iImageAndCheckWidth = 
-                    (aContext.ShowImageMargin || aContext.ShowCheckMargin ? 
+                    (aContext != null && (aContext.ShowImageMargin || aContext.ShowCheckMargin) ? 
                     (SystemInformation.MenuHeight + 4) :
                     0);
                 e.Graphics.DrawLine(
