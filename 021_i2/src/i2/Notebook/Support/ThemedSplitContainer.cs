@@ -108,7 +108,7 @@ namespace i2.Notebook.Support
             int offset = handleSize + offsetDistance;
             if (r.Width >= offset)
             {
-                int xCenter = (int)Math.Ceiling(r.Width / 2.0);
+                int xCenter = r.X + (int)Math.Ceiling(r.Width / 2.0);
                 int currOffset = 0;
 
                 Brush darkBrush = TaskBarTheming.Current.GetUISolidBrush(foreColor);
