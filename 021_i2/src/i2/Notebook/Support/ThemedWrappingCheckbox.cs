@@ -76,7 +76,7 @@ namespace i2.Notebook.Support
         {
             Size textSize = Size.Empty;
 
-            if (UseCompatibleTextRendering)
+            if (!UseCompatibleTextRendering)
             {
                 Size boundsSize = new Size(int.MaxValue, int.MaxValue);
                 textSize = TextRenderer.MeasureText(this.Text, Font, boundsSize, TextFormatFlags.SingleLine);
@@ -116,7 +116,7 @@ namespace i2.Notebook.Support
                 Size adjustedProposal = new Size(Math.Max(this.Size.Width, proposedSize.Width), this.Size.Height) - chromeSize - new Size(3, 0);
                 Size wrappedTextSize = Size.Empty;
 
-                if (UseCompatibleTextRendering)
+                if (!UseCompatibleTextRendering)
                 {
                     wrappedTextSize = TextRenderer.MeasureText(this.Text, Font, adjustedProposal, TextFormatFlags.WordBreak);
                 }
