@@ -61,7 +61,7 @@ namespace i2.Notebook.Support
         private void CacheTextSize()
         {
             Size originalSize = Size.Empty;
-            if (UseCompatibleTextRendering)
+            if (!UseCompatibleTextRendering)
                 originalSize = TextRenderer.MeasureText(Text, Font, new Size(int.MaxValue, int.MaxValue), TextFormatFlags.SingleLine);
             else using (Graphics g = CreateGraphics())
                     using (StringFormat sf = new StringFormat(StringFormatFlags.NoWrap))
@@ -89,7 +89,7 @@ namespace i2.Notebook.Support
                 // further 3 pixels.
                 Size availableSize = new Size(Math.Max(Size.Width, proposedSize.Width), Size.Height) - borderSize - new Size(3, 0);
                 Size reqSize = Size.Empty;
-                if (UseCompatibleTextRendering)
+                if (!UseCompatibleTextRendering)
                     reqSize = TextRenderer.MeasureText(Text, Font, availableSize, TextFormatFlags.WordBreak);
                 else using (Graphics g = CreateGraphics())
                         using (StringFormat sf = new StringFormat())
