@@ -251,6 +251,10 @@ namespace i2.Windows.Forms
 
 			try
 			{
+				if(this.SelectedIndex == -1)
+				{
+					m_lastValidIndex = -1;
+				}
 				if(this.SelectedIndex >= 0 && this.SelectedIndex < m_items.Count)
 				{
 					this.EnsureSelectedItemIsValid();
@@ -617,15 +621,15 @@ namespace i2.Windows.Forms
 						clientRect.Bottom,
 						Win32.SetWindowPosFlags.NoZOrder);
 
-					// For the editable styles the edit is then placed at the border offset with
-					// its measured client size.
+					// For the editable styles the edit is then placed past the image, its
+					// measured client width reduced by the image width.
 					if(this.DropDownStyle != ComboBoxStyle.DropDownList)
 					{
 						Win32.User32.SetWindowPos(handle,
 							this.Handle,
-							x,
+							x + imageWidth,
 							y,
-							clientRect.Right,
+							clientRect.Right - imageWidth,
 							clientRect.Bottom,
 							Win32.SetWindowPosFlags.NoZOrder);
 					}
@@ -1478,11 +1482,14 @@ namespace i2.Windows.Forms
 									IntPtr.Zero,
 									m.LParam); 
 
-								ComboBoxItem item = m_owner.Items[index];
+								if((index >> 16 & 0xffff) == 0)
+								{
+									ComboBoxItem item = m_owner.Items[index & 0xffff];
 
-								// A click on a disabled item or title is dropped, so the selection
-								// does not change and the list stays open.
-								callBase = (item.Enabled && !item.IsTitle);
+									// A click on a disabled item or title is dropped, so the selection
+									// does not change and the list stays open.
+									callBase = (item.Enabled && !item.IsTitle);
+								}
 							}
 
 							break;

@@ -144,6 +144,12 @@ namespace i2.Windows.Forms.Tests
 				combo.SelectedIndex = 0;
 				Assert.Equal(1, combo.SelectedIndex);
 				Assert.Equal("Days", combo.Text);
+
+				int changes = 0;
+				combo.SelectedIndexChanged += delegate { changes++; };
+				combo.SelectedIndex = -1;
+				combo.SelectedIndex = 1;
+				Assert.Equal(2, changes);
 			}
 		}
 
