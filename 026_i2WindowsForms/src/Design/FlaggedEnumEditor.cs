@@ -56,9 +56,9 @@ namespace i2.Windows.Forms.Design
 					// unchecked the result is zero anyway.
 					if (flag != 0) //zero based names are not flagged enums...
 					{
-						// A name covering several bits shows as checked when any one of its bits
-						// is set.
-						bool flagged = (value & flag) != 0;
+						// A name covering several bits shows as checked only when all of its bits
+						// are set.
+						bool flagged = (value & flag) == flag;
 
 						lst.Items.Add(o, flagged);
 					}
