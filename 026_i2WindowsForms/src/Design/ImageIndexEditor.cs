@@ -142,7 +142,7 @@ namespace i2.Windows.Forms.Design
 					{
 						lst.SelectedIndex = lst.Items.Count - 1;
 					}
-					else
+					else if (image < lst.Items.Count - 1)
 					{
 						// List positions equal image indexes because the items were added in image
 						// order.
