@@ -214,8 +214,12 @@ namespace i2.Windows.Forms
             }
             else
             {
-              Bitmap bitmap = GraphicHelpers.ConvertToGrayscale( new Bitmap( mImageList.Images[ item.ImageIndex ] ) );
-              e.Graphics.DrawImage( bitmap, new Point( x, bounds.Top + ( bounds.Height - imageSize.Height ) / 2 ) );
+              using( Image source = mImageList.Images[ item.ImageIndex ] )
+              using( Bitmap copy = new Bitmap( source ) )
+              using( Bitmap bitmap = GraphicHelpers.ConvertToGrayscale( copy ) )
+              {
+                e.Graphics.DrawImage( bitmap, new Point( x, bounds.Top + ( bounds.Height - imageSize.Height ) / 2 ) );
+              }
             }
 
             x = rtl ? bounds.Left : x + imageSize.Width + 1;
@@ -247,6 +251,7 @@ namespace i2.Windows.Forms
               }
             }
           }
+          fontToDraw.Dispose();
         }
         else if( Items[ e.Index ] is string )
         {
@@ -358,7 +363,7 @@ namespace i2.Windows.Forms
 
             if( DropDownStyle == ComboBoxStyle.Simple )
             {
-              itemIndex += mLastSimpleOffset;
+              if( ret <= 0 ) itemIndex += mLastSimpleOffset;
               // Keeps the Simple-style index within the rows that fit in DropDownHeight past the
               // scroll offset.
               if( itemIndex > DropDownHeight / ItemHeight + mLastSimpleOffset )
