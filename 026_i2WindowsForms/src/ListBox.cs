@@ -604,6 +604,10 @@ namespace i2.Windows.Forms
 			bool callDefault = true;
 			try
 			{
+				if (SelectedIndex == -1)
+				{
+					m_lastValidIndex = -1;
+				}
 				if (SelectedIndex >= 0 && SelectedIndex < m_items.Count)
 				{	
 					EnsureSelectedItemIsValid();

@@ -123,6 +123,12 @@ namespace i2.Windows.Forms.Tests
 				box.SelectedIndex = 2;
 				Assert.Equal(1, box.SelectedIndex);
 				Assert.Equal("one", box.Text);
+
+				int changes = 0;
+				box.SelectedIndexChanged += delegate { changes++; };
+				box.SelectedIndex = -1;
+				box.SelectedIndex = 1;
+				Assert.Equal(2, changes);
 			}
 		}
 
