@@ -458,13 +458,7 @@ namespace i2.Windows.Forms
 						// index 2.
 						if (itemIndex < this.m_sortIndex)
 						{
-							if (m_sorting != SortOrder.None)
-								ClearHeaderSortIcon();
-
 							this.m_sortIndex--;
-
-							if (m_sorting != SortOrder.None)
-								SetHeaderSortIcon();
 						}
 						break;
 					#endregion
@@ -480,20 +474,25 @@ namespace i2.Windows.Forms
 							// index as it is.
 							if (columnIndex <= this.m_sortIndex && GetColumnHeaderCount() > 0)
 							{
-								if (m_sorting != SortOrder.None)
-									ClearHeaderSortIcon();
-
 								this.m_sortIndex++;
-
-								if (m_sorting != SortOrder.None)
-									SetHeaderSortIcon();
 							}
 						}
 						// Every inserted column's text passes through ProcessListViewColumnText
 						// before the base inserts it.
 						ListViewColumn columnItem = (ListViewColumn)m.GetLParam(typeof(ListViewColumn));
+						IntPtr senderText = columnItem.TextPtr;
+						columnItem.TextPtr = Marshal.StringToHGlobalUni(Marshal.PtrToStringUni(senderText));
 						ProcessListViewColumnText(ref columnItem);
 						Marshal.StructureToPtr(columnItem, m.LParam, false);
+						processed = false;
+						try { base.WndProc (ref m); }
+						catch (ArgumentOutOfRangeException) {}
+						finally
+						{
+							Marshal.FreeHGlobal(columnItem.TextPtr);
+							columnItem.TextPtr = senderText;
+							Marshal.StructureToPtr(columnItem, m.LParam, false);
+						}
 						break;
 					#endregion
 					#region WM_SETFOCUS
@@ -552,6 +551,7 @@ namespace i2.Windows.Forms
 							Win32.Comctl32.SendListViewMessage(listHandle, ListViewMessage.GetColumn, i, ref pitem);
 							ProcessListViewColumnText(ref pitem);
 							Win32.Comctl32.SendListViewMessage(listHandle, ListViewMessage.SetColumn, i, ref pitem);
+							Marshal.FreeHGlobal(pitem.TextPtr);
 						}
 						break;
 					#endregion WM_THEMECHANGED
