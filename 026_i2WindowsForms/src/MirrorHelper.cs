@@ -38,7 +38,7 @@ namespace i2.Windows.Forms
 				// ListView, TabControl, ToolBar and TreeView want to inherit their layout style 
 				// (i.e. not set WS_EX_NOINHERITLAYOUT) so that the native common controls mirror
 				// their control contents.
-				if (!(this.mControl is ListView || this.mControl is ToolBar || this.mControl is TreeView))
+				if (!(this.mControl is ListView || this.mControl is TabControl || this.mControl is ToolBar || this.mControl is TreeView))
 					createParams.ExStyle |= WS_EX_NOINHERITLAYOUT;
 
 				// collect list of child controls that we want to set RTL for
