@@ -61,7 +61,8 @@ namespace i2.Windows.Forms
 
 			// The number of strings actually filled is written through the pointer the caller
 			// supplies.
-			Marshal.WriteInt32(actualLength, i);
+			if (actualLength != IntPtr.Zero)
+				Marshal.WriteInt32(actualLength, i);
 
 			// Returns 0 only when the full request was filled. For example, with 3 strings left
 			// and 5 requested, it writes 3 and returns 1.
