@@ -380,6 +380,7 @@ namespace i2.Notebook.Support
                     dest.SetPixel(x, y, Color.FromArgb(gs, gs, gs));
                 }
             }
+            source.Dispose();
 
             dest.MakeTransparent();
             return dest;
