@@ -220,7 +220,7 @@ CatchAllError:
 
             On Error GoTo CatchAllError
 
-            Return CDbl(mdblMaxX - mdblMinX)
+            Return mdblMaxX - mdblMinX
 
             Exit Property
 
@@ -238,7 +238,7 @@ CatchAllError:
 
             On Error GoTo CatchAllError
 
-            Return CDbl(mdblMaxY - mdblMinY)
+            Return mdblMaxY - mdblMinY
 
             Exit Property
 
@@ -259,7 +259,7 @@ CatchAllError:
 
             On Error GoTo CatchAllError
 
-            Return CDbl((mdblMaxX + mdblMinX) / 2)
+            Return (mdblMaxX + mdblMinX) / 2
 
             Exit Property
 
@@ -277,7 +277,7 @@ CatchAllError:
 
             On Error GoTo CatchAllError
 
-            Return CDbl((mdblMaxY + mdblMinY) / 2)
+            Return (mdblMaxY + mdblMinY) / 2
 
             Exit Property
 
@@ -335,8 +335,8 @@ CatchAllError:
 
         On Error GoTo CatchAllError
 
-        Point.x = CDbl((mdblMinX + mdblMaxX) / 2)
-        Point.y = CDbl((mdblMinY + mdblMaxY) / 2)
+        Point.x = (mdblMinX + mdblMaxX) / 2
+        Point.y = (mdblMinY + mdblMaxY) / 2
 
         Exit Sub
 

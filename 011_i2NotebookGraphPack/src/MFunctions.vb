@@ -66,7 +66,7 @@ Friend Module MFunctions
 		' and the count 1 differs from NodeCount 3, so False is returned.
 		Do While objQueue.Count > 0
 			'Retrieve the item from the next node in the queue
-			objCurrNode = CType(objQueue.Pop(), GmpNode)
+			objCurrNode = objQueue.Pop()
 
 			'Increment the order counter
 			lngOrderNum = lngOrderNum + 1
@@ -404,7 +404,7 @@ ErrorHandler:
 		Do While objHeap.Count > 0
 
 			'Remove the min element from heap
-			S = CType(objHeap.RemoveMin(Nothing), GmpNode)
+			S = objHeap.RemoveMin(Nothing)
 
 			'Distance to S is the key of the deleted element
 			dblS = CDbl(Dist(S))

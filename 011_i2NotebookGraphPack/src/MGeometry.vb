@@ -29,8 +29,8 @@ Function Orientation(ByVal P As GmpPoint, ByVal Q As GmpPoint, ByVal R As GmpPoi
     ' Cross product of PQ and PR, worked in Double. Its sign is 1 for a left (counter-clockwise)
     ' turn, -1 for a right turn and 0 for collinear points. Example: P=(0,0), Q=(1,0), R=(0,1)
     ' gives 1 - 0, so 1.
-    Tmp1 = CDbl(Q.x - P.x) * (R.y - P.y)
-    Tmp2 = (Q.y - P.y) * CDbl(R.x - P.x)
+    Tmp1 = (Q.x - P.x) * (R.y - P.y)
+    Tmp2 = (Q.y - P.y) * (R.x - P.x)
 
     Orientation = Math.Sign(Tmp1 - Tmp2)
     Exit Function
@@ -326,8 +326,8 @@ Function PointDist(ByVal P As GmpPoint, ByVal Q As GmpPoint) As Double
     Dim D_x As Double
     Dim D_y As Double
 
-    D_x = CDbl(P.x - Q.x)
-    D_y = CDbl(P.y - Q.y)
+    D_x = P.x - Q.x
+    D_y = P.y - Q.y
 
     ' Example: (0,0) and (3,4) are 5 apart.
     PointDist = Math.Sqrt(D_x * D_x + D_y * D_y)

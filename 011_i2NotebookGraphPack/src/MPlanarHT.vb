@@ -1192,7 +1192,7 @@ ErrFailed:
 				' Edges left in RL that leave the parent of Nodek go before the tree edge into
 				' Nodek, and matching RR edges go after it, so they are ordered around the parent.
 				If RL.Last.Source Is objG(CType(objParent(Nodek), GmpNode)) Then
-					objT.InsertFirst(CType(RL.PopLast(), GmpEdge))
+					objT.InsertFirst(RL.PopLast())
 				Else
 					Exit Do
 				End If
@@ -1200,7 +1200,7 @@ ErrFailed:
 			objT.InsertLast(CType(objG.EdgeProp(CType(objTreeEdgeInto(Nodek), GmpEdge)), GmpEdge))
 			Do While (RR.Count > 0)
 				If RR.First.Source Is objG(CType(objParent(Nodek), GmpNode)) Then
-					objT.InsertLast(CType(RR.PopFirst(), GmpEdge))
+					objT.InsertLast(RR.PopFirst())
 				Else
 					Exit Do
 				End If
