@@ -121,7 +121,7 @@ ErrHandler:
             Else
 
                 Succ = Nothing
-                TheErrorManager.RaiseError(5034, strCOMPONENT_NAME)
+                TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_ARTIC_NOT_PRESENT_IN_ARTIC_LIST, strCOMPONENT_NAME)
             End If
             Exit Property
 ErrHandler:
@@ -145,7 +145,7 @@ ErrHandler:
             Else
 
                 Pred = Nothing
-                TheErrorManager.RaiseError(5034, strCOMPONENT_NAME)
+                TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_ARTIC_NOT_PRESENT_IN_ARTIC_LIST, strCOMPONENT_NAME)
             End If
             Exit Property
 ErrHandler:
@@ -171,7 +171,7 @@ ErrHandler:
             Else
 
                 CyclicSucc = Nothing
-                TheErrorManager.RaiseError(5034, strCOMPONENT_NAME)
+                TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_ARTIC_NOT_PRESENT_IN_ARTIC_LIST, strCOMPONENT_NAME)
             End If
             Exit Property
 ErrHandler:
@@ -197,7 +197,7 @@ ErrHandler:
             Else
 
                 CyclicPred = Nothing
-                TheErrorManager.RaiseError(5034, strCOMPONENT_NAME)
+                TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_ARTIC_NOT_PRESENT_IN_ARTIC_LIST, strCOMPONENT_NAME)
             End If
             Exit Property
 ErrHandler:
@@ -213,7 +213,7 @@ ErrHandler:
                 ' checked here first, so an absent artic raises 5034.
                 Rank = mobjArticList.Rank(Artic)
             Else
-                TheErrorManager.RaiseError(5034, strCOMPONENT_NAME)
+                TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_ARTIC_NOT_PRESENT_IN_ARTIC_LIST, strCOMPONENT_NAME)
             End If
             Exit Property
 ErrHandler:
@@ -295,7 +295,7 @@ ErrHandler:
         ' Contains is checked first, so a duplicate raises 5033 before either structure changes.
         ' Hashtable.Add would also throw, but only after the node had already been inserted.
         If Contains(Artic) Then
-            TheErrorManager.RaiseError(5033, strCOMPONENT_NAME)
+            TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_ARTIC_ALREADY_PRESENT_IN_ARTIC_LIST, strCOMPONENT_NAME)
         Else
             ' The node returned by the list is what goes into the table, so later lookups go
             ' straight to it.
@@ -312,7 +312,7 @@ ErrHandler:
         On Error GoTo ErrHandler
         Dim ListItem As GmpListItem
         If Contains(Artic) Then
-            TheErrorManager.RaiseError(5033, strCOMPONENT_NAME)
+            TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_ARTIC_ALREADY_PRESENT_IN_ARTIC_LIST, strCOMPONENT_NAME)
         Else
             ListItem = mobjArticList.InsertLast(Artic)
             mobjArticItems.Add(Artic.Key, ListItem)
@@ -330,9 +330,9 @@ ErrHandler:
         ' Artic is checked before Before. Passing the same artic for both raises 5033, the error
         ' for an artic that is already present.
         If Contains(Artic) Then
-            TheErrorManager.RaiseError(5033, strCOMPONENT_NAME)
+            TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_ARTIC_ALREADY_PRESENT_IN_ARTIC_LIST, strCOMPONENT_NAME)
         ElseIf Not Contains(Before) Then
-            TheErrorManager.RaiseError(5034, strCOMPONENT_NAME)
+            TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_ARTIC_NOT_PRESENT_IN_ARTIC_LIST, strCOMPONENT_NAME)
         Else
             ' The anchor is looked up through the table, so the new node is linked next to it
             ' without walking the list.
@@ -351,9 +351,9 @@ ErrHandler:
         Dim AfterItem As GmpListItem
         Dim ArticItem As GmpListItem
         If Contains(Artic) Then
-            TheErrorManager.RaiseError(5033, strCOMPONENT_NAME)
+            TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_ARTIC_ALREADY_PRESENT_IN_ARTIC_LIST, strCOMPONENT_NAME)
         ElseIf Not Contains(After) Then
-            TheErrorManager.RaiseError(5034, strCOMPONENT_NAME)
+            TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_ARTIC_NOT_PRESENT_IN_ARTIC_LIST, strCOMPONENT_NAME)
         Else
             AfterItem = mobjArticItems(After.Key)
             ArticItem = mobjArticList.InsertAfter(Artic, AfterItem)
@@ -369,7 +369,7 @@ ErrHandler:
         On Error GoTo ErrHandler
         Dim ArticItem As GmpListItem
         If Not Contains(Artic) Then
-            TheErrorManager.RaiseError(5034, strCOMPONENT_NAME)
+            TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_ARTIC_NOT_PRESENT_IN_ARTIC_LIST, strCOMPONENT_NAME)
         Else
             ArticItem = mobjArticItems(Artic.Key)
             mobjArticList.MoveFirst(ArticItem)
@@ -384,7 +384,7 @@ ErrHandler:
         On Error GoTo ErrHandler
         Dim ArticItem As GmpListItem
         If Not Contains(Artic) Then
-            TheErrorManager.RaiseError(5034, strCOMPONENT_NAME)
+            TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_ARTIC_NOT_PRESENT_IN_ARTIC_LIST, strCOMPONENT_NAME)
         Else
             ArticItem = mobjArticItems(Artic.Key)
             mobjArticList.MoveLast(ArticItem)
@@ -400,9 +400,9 @@ ErrHandler:
         Dim BeforeItem As GmpListItem
         Dim ArticItem As GmpListItem
         If Not Contains(Artic) Then
-            TheErrorManager.RaiseError(5034, strCOMPONENT_NAME)
+            TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_ARTIC_NOT_PRESENT_IN_ARTIC_LIST, strCOMPONENT_NAME)
         ElseIf Not Contains(Before) Then
-            TheErrorManager.RaiseError(5034, strCOMPONENT_NAME)
+            TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_ARTIC_NOT_PRESENT_IN_ARTIC_LIST, strCOMPONENT_NAME)
         Else
             ArticItem = mobjArticItems(Artic.Key)
             BeforeItem = mobjArticItems(Before.Key)
@@ -419,9 +419,9 @@ ErrHandler:
         Dim AfterItem As GmpListItem
         Dim ArticItem As GmpListItem
         If Not Contains(Artic) Then
-            TheErrorManager.RaiseError(5034, strCOMPONENT_NAME)
+            TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_ARTIC_NOT_PRESENT_IN_ARTIC_LIST, strCOMPONENT_NAME)
         ElseIf Not Contains(After) Then
-            TheErrorManager.RaiseError(5034, strCOMPONENT_NAME)
+            TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_ARTIC_NOT_PRESENT_IN_ARTIC_LIST, strCOMPONENT_NAME)
         Else
             ArticItem = mobjArticItems(Artic.Key)
             AfterItem = mobjArticItems(After.Key)
@@ -475,7 +475,7 @@ ErrHandler:
             mobjArticList.Remove(ArticItem)
             mobjArticItems.Remove(Artic.Key)
         Else
-            TheErrorManager.RaiseError(5034, strCOMPONENT_NAME)
+            TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_ARTIC_NOT_PRESENT_IN_ARTIC_LIST, strCOMPONENT_NAME)
         End If
         Exit Sub
 ErrHandler:
@@ -491,7 +491,7 @@ ErrHandler:
         ' Joining a list to itself would splice its own nodes and then try to index keys it
         ' already holds, so it is refused with 5035.
         If (ArticList Is Me) Then
-            TheErrorManager.RaiseError(5035, strCOMPONENT_NAME)
+            TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_CANNOT_SELF_JOIN_ARTIC_LISTS, strCOMPONENT_NAME)
         End If
         ' FillStop marks where this list's own nodes begin. After the splice, the walk from the
         ' new first node stops there, so only the nodes taken from the other list are added to the
@@ -505,7 +505,7 @@ ErrHandler:
             ' Keys must stay unique across both lists. An artic already indexed here raises 5033
             ' instead of getting a second table entry.
             If Me.Contains(Artic) Then
-                TheErrorManager.RaiseError(5033, strCOMPONENT_NAME)
+                TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_ARTIC_ALREADY_PRESENT_IN_ARTIC_LIST, strCOMPONENT_NAME)
             End If
             Me.mobjArticItems.Add(Artic.Key, ListItem)
             ListItem = ListItem.Succ
@@ -525,7 +525,7 @@ ErrHandler:
         Dim FillStop As GmpListItem
         Dim Artic As GmpArtic
         If (ArticList Is Me) Then
-            TheErrorManager.RaiseError(5035, strCOMPONENT_NAME)
+            TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_CANNOT_SELF_JOIN_ARTIC_LISTS, strCOMPONENT_NAME)
         End If
         ' FillStop marks the old last node. The walk below goes backwards through Pred from the
         ' new last node, so it visits only the nodes spliced on from the other list.
@@ -536,7 +536,7 @@ ErrHandler:
         Do Until (ListItem Is FillStop)
             Artic = ListItem.Data
             If Me.Contains(Artic) Then
-                TheErrorManager.RaiseError(5033, strCOMPONENT_NAME)
+                TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_ARTIC_ALREADY_PRESENT_IN_ARTIC_LIST, strCOMPONENT_NAME)
             End If
             Me.mobjArticItems.Add(Artic.Key, ListItem)
             ListItem = ListItem.Pred
@@ -553,7 +553,7 @@ ErrHandler:
     Public Function Split_Renamed(ByRef SplitArtic As GmpArtic, ByRef SplitPos As GmpGraphManager.GmpListPos) As GmpArticList
         On Error GoTo ErrHandler
         Split_Renamed = Nothing
-        TheErrorManager.RaiseError(5064, strCOMPONENT_NAME)
+        TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_NOT_IMPLEMENTED, strCOMPONENT_NAME)
         Exit Function
 ErrHandler:
         TheErrorManager.SaveError(Err, strCOMPONENT_NAME, "Split", False)
@@ -574,7 +574,7 @@ ErrHandler:
         Dim Item1 As GmpListItem
         Dim Item2 As GmpListItem
         If Not Contains(Artic1) Or Not Contains(Artic2) Then
-            TheErrorManager.RaiseError(5034, strCOMPONENT_NAME)
+            TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_ARTIC_NOT_PRESENT_IN_ARTIC_LIST, strCOMPONENT_NAME)
         Else
             Item1 = mobjArticItems(Artic1.Key)
             Item2 = mobjArticItems(Artic2.Key)

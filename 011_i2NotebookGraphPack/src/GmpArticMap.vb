@@ -84,7 +84,7 @@ ErrorHandler:
 				End If
 			Else
 				Item = Nothing
-				Call TheErrorManager.RaiseError(5036, strCOMPONENT_NAME)
+				Call TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_ARTIC_NOT_PRESENT_IN_ARTIC_MAP, strCOMPONENT_NAME)
 			End If
 			
 			Exit Property
@@ -252,7 +252,7 @@ ErrorHandler:
 		'if map contains objects, function to sort them by must
 		'be provided
 		If (CompareValues Is Nothing And mblnObjectValues) Then
-			Call TheErrorManager.RaiseError(5038, strCOMPONENT_NAME)
+			Call TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_CANNOT_COMPARE_VALUES_IN_ARTIC_MAP, strCOMPONENT_NAME)
 		End If
 		
 		'create array to store collection elements in
@@ -368,7 +368,7 @@ ErrorHandler:
 		If mobjMapValues.Count > 0 Then
 			' If the data type is different then raise an error.
 			If blnObjectData <> mblnObjectValues Then
-				Call TheErrorManager.RaiseError(5037, strCOMPONENT_NAME)
+				Call TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_INCONSISTENT_VALUE_TYPES_IN_ARTIC_MAP, strCOMPONENT_NAME)
 			End If
 		End If
 		

@@ -144,7 +144,7 @@ ErrCatch:
                 End If
             Else
                 Succ = Nothing
-                MGlobals.TheErrorManager().RaiseError(5028, strCOMPONENT_NAME)
+                MGlobals.TheErrorManager().RaiseError(GmpGraphManager.GmpGraphErrors.ERR_BLOCK_NOT_PRESENT_IN_BLOCK_LIST, strCOMPONENT_NAME)
             End If
             Exit Property
 
@@ -170,7 +170,7 @@ ErrCatch:
                 End If
             Else
                 Pred = Nothing
-                MGlobals.TheErrorManager().RaiseError(5028, strCOMPONENT_NAME)
+                MGlobals.TheErrorManager().RaiseError(GmpGraphManager.GmpGraphErrors.ERR_BLOCK_NOT_PRESENT_IN_BLOCK_LIST, strCOMPONENT_NAME)
             End If
             Exit Property
 
@@ -197,7 +197,7 @@ ErrCatch:
                 End If
             Else
                 CyclicSucc = Nothing
-                MGlobals.TheErrorManager().RaiseError(5028, strCOMPONENT_NAME)
+                MGlobals.TheErrorManager().RaiseError(GmpGraphManager.GmpGraphErrors.ERR_BLOCK_NOT_PRESENT_IN_BLOCK_LIST, strCOMPONENT_NAME)
             End If
             Exit Property
 
@@ -224,7 +224,7 @@ ErrCatch:
                 End If
             Else
                 CyclicPred = Nothing
-                MGlobals.TheErrorManager().RaiseError(5028, strCOMPONENT_NAME)
+                MGlobals.TheErrorManager().RaiseError(GmpGraphManager.GmpGraphErrors.ERR_BLOCK_NOT_PRESENT_IN_BLOCK_LIST, strCOMPONENT_NAME)
             End If
             Exit Property
 
@@ -242,7 +242,7 @@ ErrCatch:
             If (Me.Contains(Block)) Then
                 Rank = mobjBlockList.Rank(Block)
             Else
-                MGlobals.TheErrorManager().RaiseError(5028, strCOMPONENT_NAME)
+                MGlobals.TheErrorManager().RaiseError(GmpGraphManager.GmpGraphErrors.ERR_BLOCK_NOT_PRESENT_IN_BLOCK_LIST, strCOMPONENT_NAME)
             End If
             Exit Property
 
@@ -348,7 +348,7 @@ ErrCatch:
 
         ' Inserting a block already present raises 5027, and neither structure is changed.
         If (Me.Contains(Block)) Then
-            MGlobals.TheErrorManager().RaiseError(5027, strCOMPONENT_NAME)
+            MGlobals.TheErrorManager().RaiseError(GmpGraphManager.GmpGraphErrors.ERR_BLOCK_ALREADY_PRESENT_IN_BLOCK_LIST, strCOMPONENT_NAME)
             Exit Sub
         End If
 
@@ -368,7 +368,7 @@ ErrCatch:
         Dim mobjListItem As GmpListItem
 
         If (Me.Contains(Block)) Then
-            MGlobals.TheErrorManager().RaiseError(5027, strCOMPONENT_NAME)
+            MGlobals.TheErrorManager().RaiseError(GmpGraphManager.GmpGraphErrors.ERR_BLOCK_ALREADY_PRESENT_IN_BLOCK_LIST, strCOMPONENT_NAME)
             Exit Sub
         End If
 
@@ -388,13 +388,13 @@ ErrCatch:
         Dim mobjListItem As GmpListItem
 
         If (Me.Contains(Block)) Then
-            MGlobals.TheErrorManager().RaiseError(5027, strCOMPONENT_NAME)
+            MGlobals.TheErrorManager().RaiseError(GmpGraphManager.GmpGraphErrors.ERR_BLOCK_ALREADY_PRESENT_IN_BLOCK_LIST, strCOMPONENT_NAME)
             Exit Sub
         End If
         ' The anchor block must already be in the list (5028 otherwise). The new block must not be
         ' (5027).
         If (Not Me.Contains(Before)) Then
-            MGlobals.TheErrorManager().RaiseError(5028, strCOMPONENT_NAME)
+            MGlobals.TheErrorManager().RaiseError(GmpGraphManager.GmpGraphErrors.ERR_BLOCK_NOT_PRESENT_IN_BLOCK_LIST, strCOMPONENT_NAME)
             Exit Sub
         End If
 
@@ -415,11 +415,11 @@ ErrCatch:
         Dim mobjListItem As GmpListItem
 
         If (Me.Contains(Block)) Then
-            MGlobals.TheErrorManager().RaiseError(5027, strCOMPONENT_NAME)
+            MGlobals.TheErrorManager().RaiseError(GmpGraphManager.GmpGraphErrors.ERR_BLOCK_ALREADY_PRESENT_IN_BLOCK_LIST, strCOMPONENT_NAME)
             Exit Sub
         End If
         If (Not Me.Contains(After)) Then
-            MGlobals.TheErrorManager().RaiseError(5028, strCOMPONENT_NAME)
+            MGlobals.TheErrorManager().RaiseError(GmpGraphManager.GmpGraphErrors.ERR_BLOCK_NOT_PRESENT_IN_BLOCK_LIST, strCOMPONENT_NAME)
             Exit Sub
         End If
 
@@ -441,7 +441,7 @@ ErrCatch:
         ' Moves only relink the existing node, so the map entry for the block stays valid and is
         ' not touched.
         If (Not Me.Contains(Block)) Then
-            MGlobals.TheErrorManager().RaiseError(5028, strCOMPONENT_NAME)
+            MGlobals.TheErrorManager().RaiseError(GmpGraphManager.GmpGraphErrors.ERR_BLOCK_NOT_PRESENT_IN_BLOCK_LIST, strCOMPONENT_NAME)
             Exit Sub
         End If
 
@@ -459,7 +459,7 @@ ErrCatch:
         Dim mobjListItem As GmpListItem
 
         If (Not Me.Contains(Block)) Then
-            MGlobals.TheErrorManager().RaiseError(5028, strCOMPONENT_NAME)
+            MGlobals.TheErrorManager().RaiseError(GmpGraphManager.GmpGraphErrors.ERR_BLOCK_NOT_PRESENT_IN_BLOCK_LIST, strCOMPONENT_NAME)
             Exit Sub
         End If
 
@@ -479,11 +479,11 @@ ErrCatch:
 
         ' The block and its anchor must both be in the list. If either is missing, 5028 is raised.
         If (Not Me.Contains(Block)) Then
-            MGlobals.TheErrorManager().RaiseError(5028, strCOMPONENT_NAME)
+            MGlobals.TheErrorManager().RaiseError(GmpGraphManager.GmpGraphErrors.ERR_BLOCK_NOT_PRESENT_IN_BLOCK_LIST, strCOMPONENT_NAME)
             Exit Sub
         End If
         If (Not Me.Contains(Before)) Then
-            MGlobals.TheErrorManager().RaiseError(5028, strCOMPONENT_NAME)
+            MGlobals.TheErrorManager().RaiseError(GmpGraphManager.GmpGraphErrors.ERR_BLOCK_NOT_PRESENT_IN_BLOCK_LIST, strCOMPONENT_NAME)
             Exit Sub
         End If
 
@@ -504,11 +504,11 @@ ErrCatch:
         Dim mobjListItem As GmpListItem
 
         If (Not Me.Contains(Block)) Then
-            MGlobals.TheErrorManager().RaiseError(5028, strCOMPONENT_NAME)
+            MGlobals.TheErrorManager().RaiseError(GmpGraphManager.GmpGraphErrors.ERR_BLOCK_NOT_PRESENT_IN_BLOCK_LIST, strCOMPONENT_NAME)
             Exit Sub
         End If
         If (Not Me.Contains(After)) Then
-            MGlobals.TheErrorManager().RaiseError(5028, strCOMPONENT_NAME)
+            MGlobals.TheErrorManager().RaiseError(GmpGraphManager.GmpGraphErrors.ERR_BLOCK_NOT_PRESENT_IN_BLOCK_LIST, strCOMPONENT_NAME)
             Exit Sub
         End If
 
@@ -566,7 +566,7 @@ ErrCatch:
             mobjBlockList.Remove(mObjBlockListItem)
             mobjBlockItems.Remove(Block.Key)
         Else
-            MGlobals.TheErrorManager().RaiseError(5028, strCOMPONENT_NAME)
+            MGlobals.TheErrorManager().RaiseError(GmpGraphManager.GmpGraphErrors.ERR_BLOCK_NOT_PRESENT_IN_BLOCK_LIST, strCOMPONENT_NAME)
         End If
         Exit Sub
 
@@ -584,7 +584,7 @@ ErrCatch:
 
         ' Joining a list with itself raises 5029, because the list would be spliced onto itself.
         If (BlockList Is Me) Then
-            MGlobals.TheErrorManager().RaiseError(5029, strCOMPONENT_NAME)
+            MGlobals.TheErrorManager().RaiseError(GmpGraphManager.GmpGraphErrors.ERR_CANNOT_SELF_JOIN_BLOCK_LISTS, strCOMPONENT_NAME)
         End If
 
         'Store head of List1
@@ -601,7 +601,7 @@ ErrCatch:
             ' A key already in this list raises 5027. Hashtable.Add would also throw on a
             ' duplicate key, so the maps can never hold two entries for one key.
             If (Me.Contains(mobjBlock)) Then
-                MGlobals.TheErrorManager().RaiseError(5027, strCOMPONENT_NAME)
+                MGlobals.TheErrorManager().RaiseError(GmpGraphManager.GmpGraphErrors.ERR_BLOCK_ALREADY_PRESENT_IN_BLOCK_LIST, strCOMPONENT_NAME)
             End If
             mobjBlockItems.Add(mobjBlock.Key, mobjCurrentBlockItem)
             mobjCurrentBlockItem = mobjCurrentBlockItem.Succ
@@ -625,7 +625,7 @@ ErrCatch:
 
         ' Joining a list with itself raises 5029, as in JoinBefore.
         If (BlockList Is Me) Then
-            MGlobals.TheErrorManager().RaiseError(5029, strCOMPONENT_NAME)
+            MGlobals.TheErrorManager().RaiseError(GmpGraphManager.GmpGraphErrors.ERR_CANNOT_SELF_JOIN_BLOCK_LISTS, strCOMPONENT_NAME)
         End If
 
         'Store Tail of List1
@@ -639,7 +639,7 @@ ErrCatch:
         Do While mobjCurrentBlockItem IsNot mobjBlockListTail
             mobjBlock = mobjCurrentBlockItem.Data
             If (Me.Contains(mobjBlock)) Then
-                MGlobals.TheErrorManager().RaiseError(5027, strCOMPONENT_NAME)
+                MGlobals.TheErrorManager().RaiseError(GmpGraphManager.GmpGraphErrors.ERR_BLOCK_ALREADY_PRESENT_IN_BLOCK_LIST, strCOMPONENT_NAME)
             End If
             mobjBlockItems.Add(mobjBlock.Key, mobjCurrentBlockItem)
             mobjCurrentBlockItem = mobjCurrentBlockItem.Pred
@@ -657,7 +657,7 @@ ErrCatch:
     Public Function Split_Renamed(ByRef SplitBlock As GmpBlock, ByRef SplitPos As GmpGraphManager.GmpListPos) As GmpBlockList
         On Error GoTo ErrCatch
         Split_Renamed = Nothing
-        MGlobals.TheErrorManager().RaiseError(5064, strCOMPONENT_NAME)
+        MGlobals.TheErrorManager().RaiseError(GmpGraphManager.GmpGraphErrors.ERR_NOT_IMPLEMENTED, strCOMPONENT_NAME)
         Exit Function
 
 ErrCatch:
@@ -685,7 +685,7 @@ ErrCatch:
         ' Both blocks must be in the list. Or evaluates both Contains calls, and either failure
         ' raises 5028.
         If (Not Me.Contains(Block1) Or Not Me.Contains(Block2)) Then
-            MGlobals.TheErrorManager().RaiseError(5028, strCOMPONENT_NAME)
+            MGlobals.TheErrorManager().RaiseError(GmpGraphManager.GmpGraphErrors.ERR_BLOCK_NOT_PRESENT_IN_BLOCK_LIST, strCOMPONENT_NAME)
             Exit Sub
         End If
 

@@ -145,7 +145,7 @@ L0:
                 End If
             Else
                 Succ = Nothing
-                Call TheErrorManager().RaiseError(5016, strCOMPONENT_NAME)
+                Call TheErrorManager().RaiseError(GmpGraphManager.GmpGraphErrors.ERR_EDGE_NOT_PRESENT_IN_EDGE_LIST, strCOMPONENT_NAME)
             End If
             '
             Exit Property
@@ -172,7 +172,7 @@ L0:
                 End If
             Else
                 Pred = Nothing
-                Call TheErrorManager().RaiseError(5016, strCOMPONENT_NAME)
+                Call TheErrorManager().RaiseError(GmpGraphManager.GmpGraphErrors.ERR_EDGE_NOT_PRESENT_IN_EDGE_LIST, strCOMPONENT_NAME)
             End If
             '
             Exit Property
@@ -201,7 +201,7 @@ L0:
                 End If
             Else
                 CyclicSucc = Nothing
-                Call TheErrorManager().RaiseError(5016, strCOMPONENT_NAME)
+                Call TheErrorManager().RaiseError(GmpGraphManager.GmpGraphErrors.ERR_EDGE_NOT_PRESENT_IN_EDGE_LIST, strCOMPONENT_NAME)
             End If
             '
             Exit Property
@@ -228,7 +228,7 @@ L0:
                 End If
             Else
                 CyclicPred = Nothing
-                Call TheErrorManager().RaiseError(5016, strCOMPONENT_NAME)
+                Call TheErrorManager().RaiseError(GmpGraphManager.GmpGraphErrors.ERR_EDGE_NOT_PRESENT_IN_EDGE_LIST, strCOMPONENT_NAME)
             End If
             '
             Exit Property
@@ -248,7 +248,7 @@ L0:
                 ' and never reaches the list's Rank.
                 Rank = mobjEdgeList.Rank(Edge)
             Else
-                Call TheErrorManager().RaiseError(5016, strCOMPONENT_NAME)
+                Call TheErrorManager().RaiseError(GmpGraphManager.GmpGraphErrors.ERR_EDGE_NOT_PRESENT_IN_EDGE_LIST, strCOMPONENT_NAME)
             End If
             '
             Exit Property
@@ -361,7 +361,7 @@ L0:
         On Error GoTo L0
         '
         If Contains(Edge) Then
-            Call TheErrorManager().RaiseError(5015, strCOMPONENT_NAME)
+            Call TheErrorManager().RaiseError(GmpGraphManager.GmpGraphErrors.ERR_EDGE_ALREADY_PRESENT_IN_EDGE_LIST, strCOMPONENT_NAME)
             Exit Sub
         End If
         '
@@ -383,7 +383,7 @@ L0:
         On Error GoTo L0
         '
         If Contains(Edge) Then
-            Call TheErrorManager().RaiseError(5015, strCOMPONENT_NAME)
+            Call TheErrorManager().RaiseError(GmpGraphManager.GmpGraphErrors.ERR_EDGE_ALREADY_PRESENT_IN_EDGE_LIST, strCOMPONENT_NAME)
             Exit Sub
         End If
         '
@@ -403,12 +403,12 @@ L0:
         On Error GoTo L0
         '
         If Contains(Edge) Then
-            Call TheErrorManager().RaiseError(5015, strCOMPONENT_NAME)
+            Call TheErrorManager().RaiseError(GmpGraphManager.GmpGraphErrors.ERR_EDGE_ALREADY_PRESENT_IN_EDGE_LIST, strCOMPONENT_NAME)
             Exit Sub
         End If
         '
         If Not Contains(Before) Then
-            Call TheErrorManager().RaiseError(5016, strCOMPONENT_NAME)
+            Call TheErrorManager().RaiseError(GmpGraphManager.GmpGraphErrors.ERR_EDGE_NOT_PRESENT_IN_EDGE_LIST, strCOMPONENT_NAME)
             Exit Sub
         End If
         '
@@ -429,12 +429,12 @@ L0:
         On Error GoTo L0
         '
         If Contains(Edge) Then
-            Call TheErrorManager().RaiseError(5015, strCOMPONENT_NAME)
+            Call TheErrorManager().RaiseError(GmpGraphManager.GmpGraphErrors.ERR_EDGE_ALREADY_PRESENT_IN_EDGE_LIST, strCOMPONENT_NAME)
             Exit Sub
         End If
         '
         If Not Contains(After) Then
-            Call TheErrorManager().RaiseError(5016, strCOMPONENT_NAME)
+            Call TheErrorManager().RaiseError(GmpGraphManager.GmpGraphErrors.ERR_EDGE_NOT_PRESENT_IN_EDGE_LIST, strCOMPONENT_NAME)
             Exit Sub
         End If
 
@@ -455,7 +455,7 @@ L0:
         On Error GoTo L0
         '
         If Not Contains(Edge) Then
-            Call TheErrorManager().RaiseError(5016, strCOMPONENT_NAME)
+            Call TheErrorManager().RaiseError(GmpGraphManager.GmpGraphErrors.ERR_EDGE_NOT_PRESENT_IN_EDGE_LIST, strCOMPONENT_NAME)
             Exit Sub
         End If
         '
@@ -475,7 +475,7 @@ L0:
         On Error GoTo L0
         '
         If Not Contains(Edge) Then
-            Call TheErrorManager().RaiseError(5016, strCOMPONENT_NAME)
+            Call TheErrorManager().RaiseError(GmpGraphManager.GmpGraphErrors.ERR_EDGE_NOT_PRESENT_IN_EDGE_LIST, strCOMPONENT_NAME)
             Exit Sub
         End If
         '
@@ -495,12 +495,12 @@ L0:
         On Error GoTo L0
         '
         If Not Contains(Edge) Then
-            Call TheErrorManager().RaiseError(5016, strCOMPONENT_NAME)
+            Call TheErrorManager().RaiseError(GmpGraphManager.GmpGraphErrors.ERR_EDGE_NOT_PRESENT_IN_EDGE_LIST, strCOMPONENT_NAME)
             Exit Sub
         End If
         '
         If Not Contains(Before) Then
-            Call TheErrorManager().RaiseError(5016, strCOMPONENT_NAME)
+            Call TheErrorManager().RaiseError(GmpGraphManager.GmpGraphErrors.ERR_EDGE_NOT_PRESENT_IN_EDGE_LIST, strCOMPONENT_NAME)
             Exit Sub
         End If
         '
@@ -521,12 +521,12 @@ L0:
         On Error GoTo L0
         '
         If Not Contains(Edge) Then
-            Call TheErrorManager().RaiseError(5016, strCOMPONENT_NAME)
+            Call TheErrorManager().RaiseError(GmpGraphManager.GmpGraphErrors.ERR_EDGE_NOT_PRESENT_IN_EDGE_LIST, strCOMPONENT_NAME)
             Exit Sub
         End If
         '
         If Not Contains(After) Then
-            Call TheErrorManager().RaiseError(5016, strCOMPONENT_NAME)
+            Call TheErrorManager().RaiseError(GmpGraphManager.GmpGraphErrors.ERR_EDGE_NOT_PRESENT_IN_EDGE_LIST, strCOMPONENT_NAME)
             Exit Sub
         End If
         '
@@ -591,7 +591,7 @@ L0:
             Call mobjEdgeList.Remove(objListItem)
             mobjEdgeItems.Remove(Edge.Key)
         Else
-            Call TheErrorManager().RaiseError(5016, strCOMPONENT_NAME)
+            Call TheErrorManager().RaiseError(GmpGraphManager.GmpGraphErrors.ERR_EDGE_NOT_PRESENT_IN_EDGE_LIST, strCOMPONENT_NAME)
         End If
         '
         Exit Sub
@@ -607,7 +607,7 @@ L0:
         On Error GoTo L0
         '
         If EdgeList Is Me Then
-            Call TheErrorManager().RaiseError(5017, strCOMPONENT_NAME)
+            Call TheErrorManager().RaiseError(GmpGraphManager.GmpGraphErrors.ERR_CANNOT_SELF_JOIN_EDGE_LISTS, strCOMPONENT_NAME)
         End If
         '
         First = mobjEdgeList.First
@@ -623,7 +623,7 @@ L0:
             ' An added edge whose key this list already holds raises 5015. By this point the
             ' GmpList join has already happened.
             If Contains(objEdge) Then
-                Call TheErrorManager().RaiseError(5015, strCOMPONENT_NAME)
+                Call TheErrorManager().RaiseError(GmpGraphManager.GmpGraphErrors.ERR_EDGE_ALREADY_PRESENT_IN_EDGE_LIST, strCOMPONENT_NAME)
             End If
             mobjEdgeItems.Add(objEdge.Key, objListItem)
             objListItem = objListItem.Succ
@@ -644,7 +644,7 @@ L0:
         On Error GoTo L0
         '
         If EdgeList Is Me Then
-            Call TheErrorManager().RaiseError(5017, strCOMPONENT_NAME)
+            Call TheErrorManager().RaiseError(GmpGraphManager.GmpGraphErrors.ERR_CANNOT_SELF_JOIN_EDGE_LISTS, strCOMPONENT_NAME)
         End If
         '
         Last = mobjEdgeList.Last
@@ -657,7 +657,7 @@ L0:
         Do While Not objListItem Is Last
             objEdge = CType(objListItem.Data, GmpEdge)
             If Contains(objEdge) Then
-                Call TheErrorManager().RaiseError(5015, strCOMPONENT_NAME)
+                Call TheErrorManager().RaiseError(GmpGraphManager.GmpGraphErrors.ERR_EDGE_ALREADY_PRESENT_IN_EDGE_LIST, strCOMPONENT_NAME)
             End If
             mobjEdgeItems.Add(objEdge.Key, objListItem)
             objListItem = objListItem.Pred
@@ -676,7 +676,7 @@ L0:
         On Error GoTo L0
         '
         Split_Renamed = Nothing
-        Call TheErrorManager().RaiseError(5064, strCOMPONENT_NAME)
+        Call TheErrorManager().RaiseError(GmpGraphManager.GmpGraphErrors.ERR_NOT_IMPLEMENTED, strCOMPONENT_NAME)
         '
         Exit Function
 L0:
@@ -704,7 +704,7 @@ L0:
         On Error GoTo L0
         '
         If Not Contains(Edge1) Or Not Contains(Edge2) Then
-            Call TheErrorManager().RaiseError(5016, strCOMPONENT_NAME)
+            Call TheErrorManager().RaiseError(GmpGraphManager.GmpGraphErrors.ERR_EDGE_NOT_PRESENT_IN_EDGE_LIST, strCOMPONENT_NAME)
             Exit Sub
         End If
         '

@@ -88,7 +88,7 @@ ErrorHandler:
 			Else
 				Item = Nothing
 				' Reading an unmapped Edge raises error 5018 rather than returning Nothing.
-				TheErrorManager().RaiseError(5018, strCOMPONENT_NAME)
+				TheErrorManager().RaiseError(GmpGraphManager.GmpGraphErrors.ERR_EDGE_NOT_PRESENT_IN_EDGE_MAP, strCOMPONENT_NAME)
 			End If
 			
 			Exit Property
@@ -227,7 +227,7 @@ Dim objEdgeArray() As GmpEdge
 		
 		' Must provide custom comparison object if we're storing objects.
 		If CompareValues Is Nothing And mblnObjectValues Then
-			TheErrorManager.RaiseError(5020, strCOMPONENT_NAME)
+			TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_CANNOT_COMPARE_VALUES_IN_EDGE_MAP, strCOMPONENT_NAME)
 		End If
 		
 		' Put items into an array for the sort
@@ -320,7 +320,7 @@ Dim blnObjectValues As Boolean
 		' values. IsReference treats a String as a reference, so String values count as object
 		' values.
 		If mobjMapValues.Count > 0 AndAlso blnObjectValues <> mblnObjectValues Then
-			TheErrorManager.RaiseError(5019, strCOMPONENT_NAME)
+			TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_INCONSISTENT_VALUE_TYPES_IN_EDGE_MAP, strCOMPONENT_NAME)
 		End If
 		mblnObjectValues = blnObjectValues
 		

@@ -251,7 +251,7 @@ ErrorHandler:
 		
 		On Error GoTo ErrorHandler
 		
-		TheErrorManager().RaiseError(5064, strCOMPONENT_NAME)
+		TheErrorManager().RaiseError(GmpGraphManager.GmpGraphErrors.ERR_NOT_IMPLEMENTED, strCOMPONENT_NAME)
 		
 		Exit Sub
 ErrorHandler: 
@@ -267,7 +267,7 @@ ErrorHandler:
 		
 		On Error GoTo ErrorHandler
 		
-		TheErrorManager().RaiseError(5064, strCOMPONENT_NAME)
+		TheErrorManager().RaiseError(GmpGraphManager.GmpGraphErrors.ERR_NOT_IMPLEMENTED, strCOMPONENT_NAME)
 		
 		Exit Sub
 ErrorHandler: 
@@ -307,7 +307,7 @@ ErrorHandler:
 		' Edge to the output collection.
 		
 		CanonicalEdges = Nothing
-		TheErrorManager().RaiseError(5064, strCOMPONENT_NAME)
+		TheErrorManager().RaiseError(GmpGraphManager.GmpGraphErrors.ERR_NOT_IMPLEMENTED, strCOMPONENT_NAME)
 		
 		Exit Function
 ErrorHandler: 
@@ -324,7 +324,7 @@ ErrorHandler:
 		' See comment in method CanonicalEdges.
 		
 		BlockEdges = Nothing
-		TheErrorManager().RaiseError(5064, strCOMPONENT_NAME)
+		TheErrorManager().RaiseError(GmpGraphManager.GmpGraphErrors.ERR_NOT_IMPLEMENTED, strCOMPONENT_NAME)
 		
 		Exit Function
 ErrorHandler: 

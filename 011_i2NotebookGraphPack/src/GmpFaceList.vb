@@ -145,7 +145,7 @@ ErrorHandler:
                 End If
             Else
                 Succ = Nothing
-                Call TheErrorManager.RaiseError(5022, strCOMPONENT_NAME)
+                Call TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_FACE_NOT_PRESENT_IN_FACE_LIST, strCOMPONENT_NAME)
             End If
 
             Exit Property
@@ -173,7 +173,7 @@ ErrorHandler:
                 End If
             Else
                 Pred = Nothing
-                Call TheErrorManager.RaiseError(5022, strCOMPONENT_NAME)
+                Call TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_FACE_NOT_PRESENT_IN_FACE_LIST, strCOMPONENT_NAME)
             End If
 
             Exit Property
@@ -202,7 +202,7 @@ ErrorHandler:
                 End If
             Else
                 CyclicSucc = Nothing
-                Call TheErrorManager.RaiseError(5022, strCOMPONENT_NAME)
+                Call TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_FACE_NOT_PRESENT_IN_FACE_LIST, strCOMPONENT_NAME)
             End If
 
             Exit Property
@@ -230,7 +230,7 @@ ErrorHandler:
                 End If
             Else
                 CyclicPred = Nothing
-                Call TheErrorManager.RaiseError(5022, strCOMPONENT_NAME)
+                Call TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_FACE_NOT_PRESENT_IN_FACE_LIST, strCOMPONENT_NAME)
             End If
 
             Exit Property
@@ -249,7 +249,7 @@ ErrorHandler:
                 ' GmpList.Rank is given the face itself, not its list item.
                 Rank = mobjFaceList.Rank(Face)
             Else
-                Call TheErrorManager.RaiseError(5022, strCOMPONENT_NAME)
+                Call TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_FACE_NOT_PRESENT_IN_FACE_LIST, strCOMPONENT_NAME)
             End If
 
             Exit Property
@@ -364,7 +364,7 @@ ErrorHandler:
         ' Error 5021 is used when a face is already present and 5022 when a face is not in the
         ' list.
         If Contains(Face) Then
-            Call TheErrorManager.RaiseError(5021, strCOMPONENT_NAME)
+            Call TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_FACE_ALREADY_PRESENT_IN_FACE_LIST, strCOMPONENT_NAME)
             Exit Sub
         End If
 
@@ -384,7 +384,7 @@ ErrorHandler:
         On Error GoTo ErrorHandler
 
         If Contains(Face) Then
-            Call TheErrorManager.RaiseError(5021, strCOMPONENT_NAME)
+            Call TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_FACE_ALREADY_PRESENT_IN_FACE_LIST, strCOMPONENT_NAME)
             Exit Sub
         End If
 
@@ -406,11 +406,11 @@ ErrorHandler:
         ' The duplicate check on Face comes before the check on Before, so a call with both
         ' problems reports 5021.
         If Contains(Face) Then
-            Call TheErrorManager.RaiseError(5021, strCOMPONENT_NAME)
+            Call TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_FACE_ALREADY_PRESENT_IN_FACE_LIST, strCOMPONENT_NAME)
             Exit Sub
         End If
         If Not Contains(Before) Then
-            Call TheErrorManager.RaiseError(5022, strCOMPONENT_NAME)
+            Call TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_FACE_NOT_PRESENT_IN_FACE_LIST, strCOMPONENT_NAME)
             Exit Sub
         End If
 
@@ -432,11 +432,11 @@ ErrorHandler:
         On Error GoTo ErrorHandler
 
         If Contains(Face) Then
-            Call TheErrorManager.RaiseError(5021, strCOMPONENT_NAME)
+            Call TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_FACE_ALREADY_PRESENT_IN_FACE_LIST, strCOMPONENT_NAME)
             Exit Sub
         End If
         If Not Contains(After) Then
-            Call TheErrorManager.RaiseError(5022, strCOMPONENT_NAME)
+            Call TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_FACE_NOT_PRESENT_IN_FACE_LIST, strCOMPONENT_NAME)
             Exit Sub
         End If
 
@@ -459,7 +459,7 @@ ErrorHandler:
         On Error GoTo ErrorHandler
 
         If Not Contains(Face) Then
-            Call TheErrorManager.RaiseError(5022, strCOMPONENT_NAME)
+            Call TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_FACE_NOT_PRESENT_IN_FACE_LIST, strCOMPONENT_NAME)
             Exit Sub
         End If
 
@@ -479,7 +479,7 @@ ErrorHandler:
         On Error GoTo ErrorHandler
 
         If Not Contains(Face) Then
-            Call TheErrorManager.RaiseError(5022, strCOMPONENT_NAME)
+            Call TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_FACE_NOT_PRESENT_IN_FACE_LIST, strCOMPONENT_NAME)
             Exit Sub
         End If
 
@@ -499,11 +499,11 @@ ErrorHandler:
         On Error GoTo ErrorHandler
 
         If Not Contains(Face) Then
-            Call TheErrorManager.RaiseError(5022, strCOMPONENT_NAME)
+            Call TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_FACE_NOT_PRESENT_IN_FACE_LIST, strCOMPONENT_NAME)
             Exit Sub
         End If
         If Not Contains(Before) Then
-            Call TheErrorManager.RaiseError(5022, strCOMPONENT_NAME)
+            Call TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_FACE_NOT_PRESENT_IN_FACE_LIST, strCOMPONENT_NAME)
             Exit Sub
         End If
 
@@ -525,11 +525,11 @@ ErrorHandler:
         On Error GoTo ErrorHandler
 
         If Not Contains(Face) Then
-            Call TheErrorManager.RaiseError(5022, strCOMPONENT_NAME)
+            Call TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_FACE_NOT_PRESENT_IN_FACE_LIST, strCOMPONENT_NAME)
             Exit Sub
         End If
         If Not Contains(After) Then
-            Call TheErrorManager.RaiseError(5022, strCOMPONENT_NAME)
+            Call TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_FACE_NOT_PRESENT_IN_FACE_LIST, strCOMPONENT_NAME)
             Exit Sub
         End If
 
@@ -599,7 +599,7 @@ ErrorHandler:
             Call mobjFaceList.Remove(objRemove)
             Call mobjFaceItems.Remove(Face.Key)
         Else
-            Call TheErrorManager.RaiseError(5022, strCOMPONENT_NAME)
+            Call TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_FACE_NOT_PRESENT_IN_FACE_LIST, strCOMPONENT_NAME)
         End If
 
         Exit Sub
@@ -614,7 +614,7 @@ ErrorHandler:
 
         ' Joining a list to itself raises 5023.
         If FaceList Is Me Then
-            Call TheErrorManager.RaiseError(5023, strCOMPONENT_NAME)
+            Call TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_CANNOT_SELF_JOIN_FACE_LISTS, strCOMPONENT_NAME)
         End If
 
         Dim objItem As GmpListItem
@@ -630,7 +630,7 @@ ErrorHandler:
         Do Until objItem Is objFirst
             objFace = objItem.Data
             If Contains(objFace) Then
-                Call TheErrorManager.RaiseError(5021, strCOMPONENT_NAME)
+                Call TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_FACE_ALREADY_PRESENT_IN_FACE_LIST, strCOMPONENT_NAME)
             End If
             Call mobjFaceItems.Add(objFace.Key, objItem)
             objItem = objItem.Succ
@@ -651,7 +651,7 @@ ErrorHandler:
         On Error GoTo ErrorHandler
 
         If FaceList Is Me Then
-            Call TheErrorManager.RaiseError(5023, strCOMPONENT_NAME)
+            Call TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_CANNOT_SELF_JOIN_FACE_LISTS, strCOMPONENT_NAME)
         End If
 
         Dim objItem As GmpListItem
@@ -667,7 +667,7 @@ ErrorHandler:
         Do Until objItem Is objLast
             objFace = objItem.Data
             If Contains(objFace) Then
-                Call TheErrorManager.RaiseError(5021, strCOMPONENT_NAME)
+                Call TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_FACE_ALREADY_PRESENT_IN_FACE_LIST, strCOMPONENT_NAME)
             End If
             Call mobjFaceItems.Add(objFace.Key, objItem)
             objItem = objItem.Pred
@@ -686,7 +686,7 @@ ErrorHandler:
         '--- save in case of error
         On Error GoTo ErrorHandler
 
-        Call TheErrorManager.RaiseError(5064, strCOMPONENT_NAME)
+        Call TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_NOT_IMPLEMENTED, strCOMPONENT_NAME)
 
         Exit Function
 
@@ -715,7 +715,7 @@ ErrorHandler:
         ' Or evaluates both Contains calls, so a Nothing in either argument reaches the error
         ' handler.
         If Not Contains(Face1) Or Not Contains(Face2) Then
-            Call TheErrorManager.RaiseError(5022, strCOMPONENT_NAME)
+            Call TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_FACE_NOT_PRESENT_IN_FACE_LIST, strCOMPONENT_NAME)
             Exit Sub
         End If
 

@@ -74,7 +74,7 @@ ErrFailed:
                End If
             Else
                Item = Nothing
-               TheErrorManager.RaiseError(5024, strCOMPONENT_NAME)
+               TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_FACE_NOT_PRESENT_IN_FACE_MAP, strCOMPONENT_NAME)
             End If
 
             Exit Property
@@ -200,7 +200,7 @@ ErrFailed:
          ' Object values have no built-in ordering, so they require a comparer; otherwise error
          ' 5026 is raised.
          If (CompareValues Is Nothing And mblnObjectValues = True) Then
-            TheErrorManager.RaiseError(5026, strCOMPONENT_NAME)
+            TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_CANNOT_COMPARE_VALUES_IN_FACE_MAP, strCOMPONENT_NAME)
          End If
 
          ' An upper bound of lngSize gives lngSize + 1 slots. Slot 0 stays empty so indices match
@@ -288,7 +288,7 @@ ErrFailed:
          ' insert sets it afresh.
          If mobjMapValues.Count > 0 Then
             If blnIsObject <> mblnObjectValues Then
-               TheErrorManager.RaiseError(5025, strCOMPONENT_NAME)
+               TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_INCONSISTENT_VALUE_TYPES_IN_FACE_MAP, strCOMPONENT_NAME)
             End If
          End If
          mblnObjectValues = blnIsObject

@@ -911,7 +911,7 @@ Err_Renamed:
         If Not mobjNodeList.Contains(Node) Then
 
             '* Node is not in this graph
-            Call TheErrorManager.RaiseError(5049, strCOMPONENT_NAME)
+            Call TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_CANNOT_HIDE_NODE, strCOMPONENT_NAME)
 
             Exit Sub
 
@@ -997,7 +997,7 @@ Err_Renamed:
         If Not Me.IsHiddenNode(Node) Then
 
             '* Node is not in the hidden node list
-            Call TheErrorManager.RaiseError(5050, strCOMPONENT_NAME)
+            Call TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_CANNOT_RESTORE_NODE, strCOMPONENT_NAME)
 
             Exit Sub
 
@@ -1073,7 +1073,7 @@ Err_Renamed:
         If Not mblnDirected And Source Is Target Then
 
             '* No, can't insert self loops
-            Call TheErrorManager.RaiseError(5039, strCOMPONENT_NAME)
+            Call TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_CANNOT_CREATE_SELF_LOOP_IN_UNDIRECTED_GRAPH, strCOMPONENT_NAME)
 
         End If
 
@@ -1136,7 +1136,7 @@ Err_Renamed:
         If Not mblnDirected And objNode1 Is TargetNode Then
 
             '* No, can't insert self loops
-            Call TheErrorManager.RaiseError(5039, strCOMPONENT_NAME)
+            Call TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_CANNOT_CREATE_SELF_LOOP_IN_UNDIRECTED_GRAPH, strCOMPONENT_NAME)
 
         End If
 
@@ -1199,7 +1199,7 @@ Err_Renamed:
         If Not mblnDirected And SourceNode Is objNode2 Then
 
             '* No, can't insert self loops
-            Call TheErrorManager.RaiseError(5039, strCOMPONENT_NAME)
+            Call TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_CANNOT_CREATE_SELF_LOOP_IN_UNDIRECTED_GRAPH, strCOMPONENT_NAME)
 
         End If
 
@@ -1265,7 +1265,7 @@ Err_Renamed:
         If Not mblnDirected And objNode1 Is objNode2 Then
 
             '* No, can't insert self loops
-            Call TheErrorManager.RaiseError(5039, strCOMPONENT_NAME)
+            Call TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_CANNOT_CREATE_SELF_LOOP_IN_UNDIRECTED_GRAPH, strCOMPONENT_NAME)
 
         End If
 
@@ -1784,7 +1784,7 @@ Err_Renamed:
         If Not mblnDirected Then
 
             '* Cannot define edge reversals in an undirected graph
-            Call TheErrorManager.RaiseError(5040, strCOMPONENT_NAME)
+            Call TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_CANNOT_SET_REVERSALS_IN_UNDIRECTED_GRAPH, strCOMPONENT_NAME)
 
             Exit Sub
 
@@ -1805,7 +1805,7 @@ Err_Renamed:
         Else
 
             '* This is not an edge reversal
-            Call TheErrorManager.RaiseError(5041, strCOMPONENT_NAME)
+            Call TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_INCONSISTENT_REVERSAL_EDGES, strCOMPONENT_NAME)
 
             Exit Sub
 
@@ -1885,7 +1885,7 @@ Err_Renamed:
         If Not mobjEdgeList.Contains(Edge) Then
 
             '* Edge is not in this graph
-            Call TheErrorManager.RaiseError(5051, strCOMPONENT_NAME)
+            Call TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_CANNOT_HIDE_EDGE, strCOMPONENT_NAME)
 
             Exit Sub
 
@@ -1958,7 +1958,7 @@ Err_Renamed:
         If Not Me.IsHiddenEdge(Edge) Then
 
             '* Edge is not in the hidden edge list
-            Call TheErrorManager.RaiseError(5052, strCOMPONENT_NAME)
+            Call TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_CANNOT_RESTORE_EDGE, strCOMPONENT_NAME)
 
             Exit Sub
 
@@ -1968,7 +1968,7 @@ Err_Renamed:
         If Me.IsHiddenNode(Edge.Source) Or Me.IsHiddenNode(Edge.Target) Then
 
             '* An end node of the edge is hidden
-            Call TheErrorManager.RaiseError(5052, strCOMPONENT_NAME)
+            Call TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_CANNOT_RESTORE_EDGE, strCOMPONENT_NAME)
 
             Exit Sub
 
@@ -1978,7 +1978,7 @@ Err_Renamed:
         If Not mblnDirected And Edge.IsSelfLoop Then
 
             '* Self loops are not allowed in an undirected graph
-            Call TheErrorManager.RaiseError(5039, strCOMPONENT_NAME)
+            Call TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_CANNOT_CREATE_SELF_LOOP_IN_UNDIRECTED_GRAPH, strCOMPONENT_NAME)
 
             Exit Sub
 
@@ -2079,7 +2079,7 @@ Err_Renamed:
         If Not (IsMap(Me)) Then
 
             '* Graph is not a map
-            Call TheErrorManager.RaiseError(5042, strCOMPONENT_NAME)
+            Call TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_GRAPH_IS_NOT_A_MAP, strCOMPONENT_NAME)
 
         End If
 
@@ -2215,7 +2215,7 @@ Err_Renamed:
         '* Are the two edges in the same face ?
         If Not Me.SameFaceCycle(Edge1, Edge2) Then
             '* Split face cornot join edges in two different face cycles
-            Call TheErrorManager.RaiseError(5045, strCOMPONENT_NAME)
+            Call TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_INVALID_SPLIT_EDGES, strCOMPONENT_NAME)
 
         End If
 
@@ -2302,7 +2302,7 @@ Err_Renamed:
         mblnFaceLock = mblnFaceData
 
         '* Not implemented
-        Call TheErrorManager.RaiseError(5064, strCOMPONENT_NAME)
+        Call TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_NOT_IMPLEMENTED, strCOMPONENT_NAME)
 
         mblnFaceLock = False
 

@@ -260,7 +260,7 @@ ErrLabel:
             Else
                 'This item is not in this Graph list
                 Succ = Nothing
-                MGlobals.TheErrorManager.RaiseError(5002, strCOMPONENT_NAME)
+                MGlobals.TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_GRAPH_NOT_PRESENT_IN_GRAPH_LIST, strCOMPONENT_NAME)
             End If
 
             Exit Property
@@ -299,7 +299,7 @@ ErrLabel:
             Else
                 'This item is not in this Graph list
                 Pred = Nothing
-                MGlobals.TheErrorManager.RaiseError(5002, strCOMPONENT_NAME)
+                MGlobals.TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_GRAPH_NOT_PRESENT_IN_GRAPH_LIST, strCOMPONENT_NAME)
             End If
 
             Exit Property
@@ -338,7 +338,7 @@ ErrLabel:
             Else
                 'This item is not in this Graph list
                 CyclicSucc = Nothing
-                MGlobals.TheErrorManager.RaiseError(5002, strCOMPONENT_NAME)
+                MGlobals.TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_GRAPH_NOT_PRESENT_IN_GRAPH_LIST, strCOMPONENT_NAME)
             End If
 
             Exit Property
@@ -377,7 +377,7 @@ ErrLabel:
             Else
                 'This item is not in this Graph list
                 CyclicPred = Nothing
-                MGlobals.TheErrorManager.RaiseError(5002, strCOMPONENT_NAME)
+                MGlobals.TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_GRAPH_NOT_PRESENT_IN_GRAPH_LIST, strCOMPONENT_NAME)
             End If
 
             Exit Property
@@ -404,7 +404,7 @@ ErrLabel:
                 Rank = mobjGraphList.Rank(Graph)
             Else
                 'This item is not in this Graph list
-                MGlobals.TheErrorManager.RaiseError(5002, strCOMPONENT_NAME)
+                MGlobals.TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_GRAPH_NOT_PRESENT_IN_GRAPH_LIST, strCOMPONENT_NAME)
             End If
 
             Exit Property
@@ -448,7 +448,7 @@ ErrLabel:
             ' 5001 means the graph is already in the list. The check must come before
             ' Hashtable.Add, which would otherwise throw on the duplicate key after the list had
             ' already been changed.
-            MGlobals.TheErrorManager.RaiseError(5001, strCOMPONENT_NAME)
+            MGlobals.TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_GRAPH_ALREADY_PRESENT_IN_GRAPH_LIST, strCOMPONENT_NAME)
             Exit Sub
         End If
 
@@ -478,7 +478,7 @@ ErrLabel:
             ' 5001 means the graph is already in the list. The check must come before
             ' Hashtable.Add, which would otherwise throw on the duplicate key after the list had
             ' already been changed.
-            MGlobals.TheErrorManager.RaiseError(5001, strCOMPONENT_NAME)
+            MGlobals.TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_GRAPH_ALREADY_PRESENT_IN_GRAPH_LIST, strCOMPONENT_NAME)
             Exit Sub
         End If
 
@@ -506,13 +506,13 @@ ErrLabel:
         If Me.Contains(Graph) Then
             ' Graph is checked before Before. Passing the same graph as both, when it is in the
             ' list, therefore reports 5001, not 5002.
-            MGlobals.TheErrorManager.RaiseError(5001, strCOMPONENT_NAME)
+            MGlobals.TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_GRAPH_ALREADY_PRESENT_IN_GRAPH_LIST, strCOMPONENT_NAME)
             Exit Sub
         End If
 
         'Check that vBefore is in list
         If Not Me.Contains(Before) Then
-            MGlobals.TheErrorManager.RaiseError(5002, strCOMPONENT_NAME)
+            MGlobals.TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_GRAPH_NOT_PRESENT_IN_GRAPH_LIST, strCOMPONENT_NAME)
             Exit Sub
         Else
             ' The anchor's list item, not the graph, is what GmpList.InsertBefore needs.
@@ -547,13 +547,13 @@ ErrLabel:
         If Me.Contains(Graph) Then
             ' Graph is checked before After. Passing the same graph as both, when it is in the
             ' list, therefore reports 5001, not 5002.
-            MGlobals.TheErrorManager.RaiseError(5001, strCOMPONENT_NAME)
+            MGlobals.TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_GRAPH_ALREADY_PRESENT_IN_GRAPH_LIST, strCOMPONENT_NAME)
             Exit Sub
         End If
 
         'Check that vAfter is in list
         If Not Me.Contains(After) Then
-            MGlobals.TheErrorManager.RaiseError(5002, strCOMPONENT_NAME)
+            MGlobals.TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_GRAPH_NOT_PRESENT_IN_GRAPH_LIST, strCOMPONENT_NAME)
             Exit Sub
         Else
             ' The anchor's list item, not the graph, is what GmpList.InsertAfter needs.
@@ -589,7 +589,7 @@ ErrLabel:
 
         'Check that the Graph is already in the list
         If Not Me.Contains(Graph) Then
-            MGlobals.TheErrorManager.RaiseError(5002, strCOMPONENT_NAME)
+            MGlobals.TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_GRAPH_NOT_PRESENT_IN_GRAPH_LIST, strCOMPONENT_NAME)
             Exit Sub
         Else
             'look up the GmpListItem object assosiated with vGraph
@@ -621,7 +621,7 @@ ErrLabel:
 
         'Check that the Graph is already in the list
         If Not Me.Contains(Graph) Then
-            MGlobals.TheErrorManager.RaiseError(5002, strCOMPONENT_NAME)
+            MGlobals.TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_GRAPH_NOT_PRESENT_IN_GRAPH_LIST, strCOMPONENT_NAME)
             Exit Sub
         Else
             'look up the GmpListItem object assosiated with vGraph
@@ -654,13 +654,13 @@ ErrLabel:
 
         'Check that the Graph is already in the list
         If Not Me.Contains(Graph) Then
-            MGlobals.TheErrorManager.RaiseError(5002, strCOMPONENT_NAME)
+            MGlobals.TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_GRAPH_NOT_PRESENT_IN_GRAPH_LIST, strCOMPONENT_NAME)
             Exit Sub
         End If
 
         'Check that vBefore is in list
         If Not Me.Contains(Before) Then
-            MGlobals.TheErrorManager.RaiseError(5002, strCOMPONENT_NAME)
+            MGlobals.TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_GRAPH_NOT_PRESENT_IN_GRAPH_LIST, strCOMPONENT_NAME)
             Exit Sub
         End If
 
@@ -694,13 +694,13 @@ ErrLabel:
 
         'Check that the Graph is already in the list
         If Not Me.Contains(Graph) Then
-            MGlobals.TheErrorManager.RaiseError(5002, strCOMPONENT_NAME)
+            MGlobals.TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_GRAPH_NOT_PRESENT_IN_GRAPH_LIST, strCOMPONENT_NAME)
             Exit Sub
         End If
 
         'Check that vAfter is in list
         If Not Me.Contains(After) Then
-            MGlobals.TheErrorManager.RaiseError(5002, strCOMPONENT_NAME)
+            MGlobals.TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_GRAPH_NOT_PRESENT_IN_GRAPH_LIST, strCOMPONENT_NAME)
             Exit Sub
         End If
 
@@ -820,7 +820,7 @@ ErrLabel:
 
         Else
             'This item is not in this Graph list
-            MGlobals.TheErrorManager.RaiseError(5002, strCOMPONENT_NAME)
+            MGlobals.TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_GRAPH_NOT_PRESENT_IN_GRAPH_LIST, strCOMPONENT_NAME)
         End If
 
         Exit Sub
@@ -855,7 +855,7 @@ ErrLabel:
         If GraphList Is Me Then
             ' Joining a list to itself is rejected (5003), because the final Reset on the donor
             ' would then empty this list as well.
-            MGlobals.TheErrorManager.RaiseError(5003, strCOMPONENT_NAME)
+            MGlobals.TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_CANNOT_SELF_JOIN_GRAPH_LISTS, strCOMPONENT_NAME)
         End If
 
         'find the new last item
@@ -881,7 +881,7 @@ ErrLabel:
             If Me.Contains(objGraph) Then
                 ' This test also sees keys added earlier in this loop, so two donor graphs with
                 ' the same key are caught.
-                MGlobals.TheErrorManager.RaiseError(5001, strCOMPONENT_NAME)
+                MGlobals.TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_GRAPH_ALREADY_PRESENT_IN_GRAPH_LIST, strCOMPONENT_NAME)
             End If
 
             'add the item to the hash table
@@ -922,7 +922,7 @@ ErrLabel:
         If GraphList Is Me Then
             ' Joining a list to itself is rejected (5003), because the final Reset on the donor
             ' would then empty this list as well.
-            MGlobals.TheErrorManager.RaiseError(5003, strCOMPONENT_NAME)
+            MGlobals.TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_CANNOT_SELF_JOIN_GRAPH_LISTS, strCOMPONENT_NAME)
         End If
 
         'find the new last item
@@ -946,7 +946,7 @@ ErrLabel:
             'check that the Graph isn't already in this list
             'Raises error numbers defined in the Enumerators section
             If Me.Contains(objGraph) Then
-                MGlobals.TheErrorManager.RaiseError(5001, strCOMPONENT_NAME)
+                MGlobals.TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_GRAPH_ALREADY_PRESENT_IN_GRAPH_LIST, strCOMPONENT_NAME)
             End If
 
             'add the item to the hash table
@@ -976,7 +976,7 @@ ErrLabel:
         'Raise a "wrong method call" error if Split is called
         'Raises error numbers defined in the Enumerators section
         Split_Renamed = Nothing
-        MGlobals.TheErrorManager.RaiseError(5064, strCOMPONENT_NAME)
+        MGlobals.TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_NOT_IMPLEMENTED, strCOMPONENT_NAME)
         Exit Function
 ErrLabel:
         'Save error information and raise the error
@@ -1016,7 +1016,7 @@ ErrLabel:
         'Check that the Graph is already in the list
         'Check that vGraph2 is already in the list
         If Not Me.Contains(Graph1) Or Not Me.Contains(Graph2) Then
-            MGlobals.TheErrorManager.RaiseError(5002, strCOMPONENT_NAME)
+            MGlobals.TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_GRAPH_NOT_PRESENT_IN_GRAPH_LIST, strCOMPONENT_NAME)
             Exit Sub
         End If
 

@@ -82,7 +82,7 @@ hError:
                 End If
             Else
                 Item = Nothing
-                MGlobals.TheErrorManager.RaiseError(5004, strCOMPONENT_NAME)
+                MGlobals.TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_GRAPH_NOT_PRESENT_IN_GRAPH_MAP, strCOMPONENT_NAME)
             End If
 
             Exit Property
@@ -203,7 +203,7 @@ hError:
         ' Object values cannot be compared without CompareValues, so sorting them raises error
         ' 5006.
         If CompareValues Is Nothing And mblnObjectValues Then
-            MGlobals.TheErrorManager.RaiseError(5006, strCOMPONENT_NAME)
+            MGlobals.TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_CANNOT_COMPARE_VALUES_IN_GRAPH_MAP, strCOMPONENT_NAME)
         End If
 
         ' The array runs from 0 to intCount and slot 0 stays unused, to match the 1-based
@@ -299,7 +299,7 @@ hError:
         ' Only a non-empty map enforces the kind. The first value added to an empty map sets it.
         If mobjMapValues.Count > 0 Then
             If blnObjectValues <> mblnObjectValues Then
-                MGlobals.TheErrorManager.RaiseError(5005, strCOMPONENT_NAME)
+                MGlobals.TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_INCONSISTENT_VALUE_TYPES_IN_GRAPH_MAP, strCOMPONENT_NAME)
             End If
         End If
         mblnObjectValues = blnObjectValues

@@ -198,7 +198,7 @@ ErrorHandler:
 		' An empty heap raises 5060 instead of returning Nothing.
 		If mobjMinItem Is Nothing Then
 			FindMinItem = Nothing
-			MGlobals.TheErrorManager.RaiseError(5060, strCOMPONENT_NAME)
+			MGlobals.TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_EMPTY_HEAP, strCOMPONENT_NAME)
 			Exit Function
 		Else
 			FindMinItem = mobjMinItem
@@ -218,7 +218,7 @@ ErrorHandler:
 		Const strPROCEDURE_NAME As String = "FindMin"
 		
 		If mobjMinItem Is Nothing Then
-			MGlobals.TheErrorManager.RaiseError(5060, strCOMPONENT_NAME)
+			MGlobals.TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_EMPTY_HEAP, strCOMPONENT_NAME)
 		End If
 		
 		If IsReference(mobjMinItem.Data) Then FindMin = mobjMinItem.Data Else FindMin = mobjMinItem.Data
@@ -262,7 +262,7 @@ ErrorHandler:
 		Dim arrA(MaxRankBound) As GmpHeapItem
 		
 		If mobjMinItem Is Nothing Then
-			MGlobals.TheErrorManager.RaiseError(5060, strCOMPONENT_NAME)
+			MGlobals.TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_EMPTY_HEAP, strCOMPONENT_NAME)
 		End If
 		
 		If IsReference(mobjMinItem.Data) Then RemoveMin = mobjMinItem.Data Else RemoveMin = mobjMinItem.Data
@@ -412,7 +412,7 @@ ErrorHandler:
 		
 		' Raises 5059 only when the new priority is greater. An equal priority is accepted.
 		If ComparePriorities(NewPriority, HeapItem.Priority) > 0 Then
-			MGlobals.TheErrorManager.RaiseError(5059, strCOMPONENT_NAME)
+			MGlobals.TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_HEAP_PRIORITY_TOO_LARGE, strCOMPONENT_NAME)
 		End If
 		
 		If IsReference(NewPriority) Then HeapItem.Priority = NewPriority Else HeapItem.Priority = NewPriority

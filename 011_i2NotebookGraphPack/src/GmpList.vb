@@ -164,7 +164,7 @@ ErrLabel:
       ' An empty list is reported as 5058.
       If (mobjFirstItem Is Nothing) Then
         ReadFirst = Nothing
-        TheErrorManager.RaiseError(5058, strCOMPONENT_NAME)
+        TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_EMPTY_LIST, strCOMPONENT_NAME)
       ElseIf (IsReference(mobjFirstItem.Data)) Then
         Return mobjFirstItem.Data
       Else
@@ -197,7 +197,7 @@ ErrLabel:
       ' An empty list is reported as 5058.
       If (mobjLastItem Is Nothing) Then
         ReadLast = Nothing
-        TheErrorManager.RaiseError(5058, strCOMPONENT_NAME)
+        TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_EMPTY_LIST, strCOMPONENT_NAME)
       ElseIf (IsReference(mobjLastItem.Data)) Then
         Return mobjLastItem.Data
       Else
@@ -302,7 +302,7 @@ ErrLabel:
                 End If
             Else
                 objTmpListItem = Nothing
-                TheErrorManager.RaiseError(5057, strCOMPONENT_NAME)
+                TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_INVALID_LIST_POSITION, strCOMPONENT_NAME)
             End If
         End If
         Item = objTmpListItem
@@ -861,7 +861,7 @@ ErrLabel:
       ' Joining a list to itself is rejected with 5056, because splicing would link the list's
       ' last item to its own first.
       If ((List Is Me)) Then
-        TheErrorManager.RaiseError(5056, strCOMPONENT_NAME)
+        TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_CANNOT_SELF_JOIN_LISTS, strCOMPONENT_NAME)
       End If
   
       If (List.Count > 0) Then
@@ -882,7 +882,7 @@ ErrLabel:
             mobjFirstItem = List.First
             mlngCount = mlngCount + List.Count
           Else
-            TheErrorManager.RaiseError(5054, strCOMPONENT_NAME)
+            TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_INCONSISTENT_VALUE_TYPES_IN_LIST, strCOMPONENT_NAME)
           End If
         End If
   
@@ -915,7 +915,7 @@ ErrLabel:
     On Error GoTo ErrLabel
   
       If ((List Is Me)) Then
-        TheErrorManager.RaiseError(5056, strCOMPONENT_NAME)
+        TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_CANNOT_SELF_JOIN_LISTS, strCOMPONENT_NAME)
       End If
   
       If (List.Count > 0) Then
@@ -936,7 +936,7 @@ ErrLabel:
             mobjLastItem = List.Last
             mlngCount = mlngCount + List.Count
           Else
-            TheErrorManager.RaiseError(5054, strCOMPONENT_NAME)
+            TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_INCONSISTENT_VALUE_TYPES_IN_LIST, strCOMPONENT_NAME)
           End If
         End If
   
@@ -972,7 +972,7 @@ ErrLabel:
     On Error GoTo ErrLabel
   
       Split_Renamed = Nothing
-      TheErrorManager.RaiseError(5064, strCOMPONENT_NAME)
+      TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_NOT_IMPLEMENTED, strCOMPONENT_NAME)
   Exit Function
   
 ErrLabel:
@@ -1077,7 +1077,7 @@ ErrLabel:
     ' the other kind is rejected with 5054. The check runs before any item is created or linked.
     If (mlngCount > 0) Then
       If (blnIsObject <> mblnObjectValues) Then
-        TheErrorManager.RaiseError(5054, strCOMPONENT_NAME)
+        TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_INCONSISTENT_VALUE_TYPES_IN_LIST, strCOMPONENT_NAME)
       End If
     End If
   
@@ -1382,7 +1382,7 @@ ErrLabel:
       ' Object lists need a comparer and are refused with 5055; value lists can be sorted without
       ' one.
       If ((CompareValues Is Nothing) And mblnObjectValues) Then
-        TheErrorManager.RaiseError(5055, strCOMPONENT_NAME)
+        TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_CANNOT_COMPARE_VALUES_IN_LIST, strCOMPONENT_NAME)
       End If
   
       Dim i As Integer

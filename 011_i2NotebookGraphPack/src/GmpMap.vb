@@ -50,7 +50,7 @@ ErrorHandler:
                 Item = Nothing
                 ' A missing key raises error 5061 instead of returning Nothing, so call Contains
                 ' first when a key may be absent.
-                Call TheErrorManager().RaiseError(5061, strCOMPONENT_NAME)
+                Call TheErrorManager().RaiseError(GmpGraphManager.GmpGraphErrors.ERR_KEY_NOT_PRESENT_IN_MAP, strCOMPONENT_NAME)
             End If
 
             Exit Property
@@ -129,7 +129,7 @@ ErrorHandler:
         ' the kind can change.
         If (mobjMap.Count > 0) Then
             If (blnIsObjValue <> mblnObjectValues) Then
-                Call TheErrorManager().RaiseError(5062, strCOMPONENT_NAME)
+                Call TheErrorManager().RaiseError(GmpGraphManager.GmpGraphErrors.ERR_INCONSISTENT_VALUE_TYPES_IN_MAP, strCOMPONENT_NAME)
             End If
         End If
         mblnObjectValues = blnIsObjValue

@@ -61,7 +61,7 @@ ErrorHandler:
                 Priority = Nothing
                 ' A node that is not held raises 5014, so callers must check Contains first if the
                 ' node may be absent.
-                Call TheErrorManager.RaiseError(5014, strCOMPONENT_NAME)
+                Call TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_NODE_NOT_PRESENT_IN_NODE_HEAP, strCOMPONENT_NAME)
             End If
 
             Exit Property
@@ -169,7 +169,7 @@ ErrorHandler:
         Else
             Succ = Nothing
             ' A node that is not held raises 5014 rather than returning Nothing.
-            Call TheErrorManager.RaiseError(5014, strCOMPONENT_NAME)
+            Call TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_NODE_NOT_PRESENT_IN_NODE_HEAP, strCOMPONENT_NAME)
         End If
         Exit Function
 ErrorHandler:
@@ -198,7 +198,7 @@ ErrorHandler:
         Else
             FindMin = Nothing
             ' On an empty heap this raises 5013, while First returns Nothing instead.
-            Call TheErrorManager.RaiseError(5013, strCOMPONENT_NAME)
+            Call TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_EMPTY_NODE_HEAP, strCOMPONENT_NAME)
         End If
 
         Exit Function
@@ -218,7 +218,7 @@ ErrorHandler:
         Else
             RemoveMin = Nothing
             ' On an empty heap this raises 5013 and nothing is removed.
-            Call TheErrorManager.RaiseError(5013, strCOMPONENT_NAME)
+            Call TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_EMPTY_NODE_HEAP, strCOMPONENT_NAME)
         End If
         Exit Function
 
@@ -237,7 +237,7 @@ ErrorHandler:
             ' way to reach it.
             mobjNodeItems.Remove(Node.Key)
         Else
-            Call TheErrorManager.RaiseError(5014, strCOMPONENT_NAME)
+            Call TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_NODE_NOT_PRESENT_IN_NODE_HEAP, strCOMPONENT_NAME)
         End If
         Exit Sub
 
@@ -255,7 +255,7 @@ ErrorHandler:
             ' direction, use ChangePriority.
             mobjNodeHeap.DecreasePriority(objItem, NewPriority)
         Else
-            Call TheErrorManager.RaiseError(5014, strCOMPONENT_NAME)
+            Call TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_NODE_NOT_PRESENT_IN_NODE_HEAP, strCOMPONENT_NAME)
         End If
         Exit Sub
 

@@ -122,7 +122,7 @@ LErrorHandler:
                 End If
             Else
                 Succ = Nothing
-                TheErrorManager.RaiseError(5008, strCOMPONENT_NAME)
+                TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_NODE_NOT_PRESENT_IN_NODE_LIST, strCOMPONENT_NAME)
             End If
             Exit Property
 LErrorHandler:
@@ -147,7 +147,7 @@ LErrorHandler:
                 End If
             Else
                 Pred = Nothing
-                TheErrorManager.RaiseError(5008, strCOMPONENT_NAME)
+                TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_NODE_NOT_PRESENT_IN_NODE_LIST, strCOMPONENT_NAME)
             End If
             Exit Property
 LErrorHandler:
@@ -173,7 +173,7 @@ LErrorHandler:
                 End If
             Else
                 CyclicSucc = Nothing
-                TheErrorManager.RaiseError(5008, strCOMPONENT_NAME)
+                TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_NODE_NOT_PRESENT_IN_NODE_LIST, strCOMPONENT_NAME)
             End If
             Exit Property
 LErrorHandler:
@@ -197,7 +197,7 @@ LErrorHandler:
                 End If
             Else
                 CyclicPred = Nothing
-                TheErrorManager.RaiseError(5008, strCOMPONENT_NAME)
+                TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_NODE_NOT_PRESENT_IN_NODE_LIST, strCOMPONENT_NAME)
             End If
             Exit Property
 LErrorHandler:
@@ -215,7 +215,7 @@ LErrorHandler:
             If Contains(Node) Then
                 Rank = mobjNodeList.Rank(Node)
             Else
-                TheErrorManager.RaiseError(5008, strCOMPONENT_NAME)
+                TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_NODE_NOT_PRESENT_IN_NODE_LIST, strCOMPONENT_NAME)
             End If
             Exit Property
 LErrorHandler:
@@ -306,7 +306,7 @@ LErrorHandler:
         ' duplicate key, which would leave the node linked into the list but missing from the
         ' index. A duplicate is reported as error 5007.
         If Contains(Node) Then
-            TheErrorManager.RaiseError(5007, strCOMPONENT_NAME)
+            TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_NODE_ALREADY_PRESENT_IN_NODE_LIST, strCOMPONENT_NAME)
         Else
             objNodeListItem = mobjNodeList.InsertFirst(Node)
             mobjNodeItems.Add(Node.Key, objNodeListItem)
@@ -321,7 +321,7 @@ LErrorHandler:
         On Error GoTo LErrorHandler
         Dim objNodeListItem As GmpListItem
         If Contains(Node) Then
-            TheErrorManager.RaiseError(5007, strCOMPONENT_NAME)
+            TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_NODE_ALREADY_PRESENT_IN_NODE_LIST, strCOMPONENT_NAME)
         Else
             objNodeListItem = mobjNodeList.InsertLast(Node)
             mobjNodeItems.Add(Node.Key, objNodeListItem)
@@ -338,9 +338,9 @@ LErrorHandler:
         Dim objNodeListItem As GmpListItem
         ' Node must not be in the list yet (5007), and Before must already be in it (5008).
         If Contains(Node) Then
-            TheErrorManager.RaiseError(5007, strCOMPONENT_NAME)
+            TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_NODE_ALREADY_PRESENT_IN_NODE_LIST, strCOMPONENT_NAME)
         ElseIf Not Contains(Before) Then
-            TheErrorManager.RaiseError(5008, strCOMPONENT_NAME)
+            TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_NODE_NOT_PRESENT_IN_NODE_LIST, strCOMPONENT_NAME)
         Else
             objBeforeListItem = CType(mobjNodeItems(Before.Key), GmpListItem)
             objNodeListItem = mobjNodeList.InsertBefore(Node, objBeforeListItem)
@@ -358,9 +358,9 @@ LErrorHandler:
         Dim objNodeListItem As GmpListItem
         ' Node must not be in the list yet (5007), and After must already be in it (5008).
         If Contains(Node) Then
-            TheErrorManager.RaiseError(5007, strCOMPONENT_NAME)
+            TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_NODE_ALREADY_PRESENT_IN_NODE_LIST, strCOMPONENT_NAME)
         ElseIf Not Contains(After) Then
-            TheErrorManager.RaiseError(5008, strCOMPONENT_NAME)
+            TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_NODE_NOT_PRESENT_IN_NODE_LIST, strCOMPONENT_NAME)
         Else
             objAfterListItem = CType(mobjNodeItems(After.Key), GmpListItem)
             objNodeListItem = mobjNodeList.InsertAfter(Node, objAfterListItem)
@@ -377,7 +377,7 @@ LErrorHandler:
         Dim objNodeListItem As GmpListItem
         ' Moving only relinks the existing item, so the key index needs no change.
         If Not Contains(Node) Then
-            TheErrorManager.RaiseError(5008, strCOMPONENT_NAME)
+            TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_NODE_NOT_PRESENT_IN_NODE_LIST, strCOMPONENT_NAME)
         Else
             objNodeListItem = CType(mobjNodeItems(Node.Key), GmpListItem)
             mobjNodeList.MoveFirst(objNodeListItem)
@@ -392,7 +392,7 @@ LErrorHandler:
         On Error GoTo LErrorHandler
         Dim objNodeListItem As GmpListItem
         If Not Contains(Node) Then
-            TheErrorManager.RaiseError(5008, strCOMPONENT_NAME)
+            TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_NODE_NOT_PRESENT_IN_NODE_LIST, strCOMPONENT_NAME)
         Else
             objNodeListItem = CType(mobjNodeItems(Node.Key), GmpListItem)
             mobjNodeList.MoveLast(objNodeListItem)
@@ -408,9 +408,9 @@ LErrorHandler:
         Dim objBeforeListItem As GmpListItem
         Dim objNodeListItem As GmpListItem
         If Not Contains(Node) Then
-            TheErrorManager.RaiseError(5008, strCOMPONENT_NAME)
+            TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_NODE_NOT_PRESENT_IN_NODE_LIST, strCOMPONENT_NAME)
         ElseIf Not Contains(Before) Then
-            TheErrorManager.RaiseError(5008, strCOMPONENT_NAME)
+            TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_NODE_NOT_PRESENT_IN_NODE_LIST, strCOMPONENT_NAME)
         Else
             objNodeListItem = CType(mobjNodeItems(Node.Key), GmpListItem)
             objBeforeListItem = CType(mobjNodeItems(Before.Key), GmpListItem)
@@ -427,9 +427,9 @@ LErrorHandler:
         Dim objAfterListItem As GmpListItem
         Dim objNodeListItem As GmpListItem
         If Not Contains(Node) Then
-            TheErrorManager.RaiseError(5008, strCOMPONENT_NAME)
+            TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_NODE_NOT_PRESENT_IN_NODE_LIST, strCOMPONENT_NAME)
         ElseIf Not Contains(After) Then
-            TheErrorManager.RaiseError(5008, strCOMPONENT_NAME)
+            TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_NODE_NOT_PRESENT_IN_NODE_LIST, strCOMPONENT_NAME)
         Else
             objNodeListItem = CType(mobjNodeItems(Node.Key), GmpListItem)
             objAfterListItem = CType(mobjNodeItems(After.Key), GmpListItem)
@@ -482,7 +482,7 @@ LErrorHandler:
             mobjNodeList.Remove(objNodeListItem)
             mobjNodeItems.Remove(Node.Key)
         Else
-            TheErrorManager.RaiseError(5008, strCOMPONENT_NAME)
+            TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_NODE_NOT_PRESENT_IN_NODE_LIST, strCOMPONENT_NAME)
         End If
         Exit Sub
 LErrorHandler:
@@ -498,7 +498,7 @@ LErrorHandler:
         Dim objJoinPos As GmpListItem
         ' Joining a list to itself is reported as error 5009.
         If NodeList Is Me Then
-            TheErrorManager.RaiseError(5009, strCOMPONENT_NAME)
+            TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_CANNOT_SELF_JOIN_NODE_LISTS, strCOMPONENT_NAME)
         End If
         ' Remember the old head so the loop below can tell the joined items from the original
         ' ones. If this list was empty, this is Nothing and the loop runs to the end of the list.
@@ -512,7 +512,7 @@ LErrorHandler:
             ' Each joined node is checked against the keys already indexed, including those added
             ' earlier in this loop. A key already present is reported as error 5007.
             If Contains(objNode) Then
-                TheErrorManager.RaiseError(5007, strCOMPONENT_NAME)
+                TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_NODE_ALREADY_PRESENT_IN_NODE_LIST, strCOMPONENT_NAME)
             End If
             mobjNodeItems.Add(objNode.Key, objNodeListItem)
             objNodeListItem = objNodeListItem.Succ
@@ -533,7 +533,7 @@ LErrorHandler:
         Dim objJoinPos As GmpListItem
 
         If NodeList Is Me Then
-            TheErrorManager.RaiseError(5009, strCOMPONENT_NAME)
+            TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_CANNOT_SELF_JOIN_NODE_LISTS, strCOMPONENT_NAME)
         End If
         ' Same as JoinBefore, but the walk runs backwards from the new tail to the old tail. For
         ' an empty list it runs back to the head.
@@ -543,7 +543,7 @@ LErrorHandler:
         Do Until objNodeListItem Is objJoinPos
             objNode = CType(objNodeListItem.Data, GmpNode)
             If Contains(objNode) Then
-                TheErrorManager.RaiseError(5007, strCOMPONENT_NAME)
+                TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_NODE_ALREADY_PRESENT_IN_NODE_LIST, strCOMPONENT_NAME)
             End If
             mobjNodeItems.Add(objNode.Key, objNodeListItem)
             objNodeListItem = objNodeListItem.Pred
@@ -557,7 +557,7 @@ LErrorHandler:
     End Sub
     Public Function Split_Renamed(ByRef SplitNode As GmpNode, ByRef SplitPos As GmpGraphManager.GmpListPos) As GmpNodeList
         On Error GoTo LErrorHandler
-        TheErrorManager.RaiseError(5064, strCOMPONENT_NAME)
+        TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_NOT_IMPLEMENTED, strCOMPONENT_NAME)
         Exit Function
 LErrorHandler:
         TheErrorManager.SaveError(Err, strCOMPONENT_NAME, "Split")
@@ -584,7 +584,7 @@ LErrorHandler:
         ' Or does not short-circuit, so Contains runs for both nodes. A Nothing node fails inside
         ' Contains and goes to the handler.
         If Not Contains(Node1) Or Not Contains(Node2) Then
-            TheErrorManager.RaiseError(5008, strCOMPONENT_NAME)
+            TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_NODE_NOT_PRESENT_IN_NODE_LIST, strCOMPONENT_NAME)
         Else
             objNodeListItem1 = CType(mobjNodeItems(Node1.Key), GmpListItem)
             objNodeListItem2 = CType(mobjNodeItems(Node2.Key), GmpListItem)

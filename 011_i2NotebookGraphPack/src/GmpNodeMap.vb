@@ -68,7 +68,7 @@ ErrorHandler:
             If Contains(Node) Then
                 Item = mobjMapValues(Node.Key)
             Else
-                TheErrorManager.RaiseError(5010, strCOMPONENT_NAME)
+                TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_NODE_NOT_PRESENT_IN_NODE_MAP, strCOMPONENT_NAME)
                 Item = varValue
             End If
 
@@ -211,7 +211,7 @@ ErrorHandler:
             Exit Sub
         ElseIf (CompareValues Is Nothing) And mblnObjectValues Then
             ' Object values can only be sorted with a CompareValues function.
-            TheErrorManager.RaiseError(5012, strCOMPONENT_NAME)
+            TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_CANNOT_COMPARE_VALUES_IN_NODE_MAP, strCOMPONENT_NAME)
         End If
 
         'copy nodes from map to array
@@ -306,7 +306,7 @@ ErrorHandler:
         ' the Integer 0, a later object reference raises 5011.
         If (mobjMapValues.Count > 0) Then
             If blnData <> mblnObjectValues Then
-                TheErrorManager.RaiseError(5011, strCOMPONENT_NAME)
+                TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_INCONSISTENT_VALUE_TYPES_IN_NODE_MAP, strCOMPONENT_NAME)
             End If
         End If
 

@@ -229,7 +229,7 @@ ErrorHandler:
     Public Sub SplitBlocks(ByRef Nodes As GmpNodeList)
         On Error GoTo ErrorHandler
 
-        TheErrorManager.RaiseError(5064, strCOMPONENT_NAME)
+        TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_NOT_IMPLEMENTED, strCOMPONENT_NAME)
 
         Exit Sub
 
@@ -242,7 +242,7 @@ ErrorHandler:
     Public Sub MakeCanonical(ByRef Node As GmpNode)
         On Error GoTo ErrorHandler
 
-        TheErrorManager.RaiseError(5064, strCOMPONENT_NAME)
+        TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_NOT_IMPLEMENTED, strCOMPONENT_NAME)
 
         Exit Sub
 
@@ -269,7 +269,7 @@ ErrorHandler:
     Public Function CanonicalNodes() As GmpNodeList
         On Error GoTo ErrorHandler
 
-        TheErrorManager.RaiseError(5064, strCOMPONENT_NAME)
+        TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_NOT_IMPLEMENTED, strCOMPONENT_NAME)
         CanonicalNodes = Nothing
 
         Exit Function
@@ -283,7 +283,7 @@ ErrorHandler:
     Public Function BlockNodes(ByRef Node As GmpNode) As GmpNodeList
         On Error GoTo ErrorHandler
 
-        TheErrorManager.RaiseError(5064, strCOMPONENT_NAME)
+        TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_NOT_IMPLEMENTED, strCOMPONENT_NAME)
         BlockNodes = Nothing
 
         Exit Function

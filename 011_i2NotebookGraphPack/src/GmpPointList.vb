@@ -134,7 +134,7 @@ ErrorHandler:
                 End If
             Else
                 Succ = Nothing
-                Call TheErrorManager.RaiseError(6004, strCOMPONENT_NAME)
+                Call TheErrorManager.RaiseError(GmpGeometryManager.GmpGeometryErrors.ERR_POINT_NOT_PRESENT_IN_POINT_LIST, strCOMPONENT_NAME)
             End If
 
             Exit Property
@@ -160,7 +160,7 @@ ErrorHandler:
                 End If
             Else
                 Pred = Nothing
-                Call TheErrorManager.RaiseError(6004, strCOMPONENT_NAME)
+                Call TheErrorManager.RaiseError(GmpGeometryManager.GmpGeometryErrors.ERR_POINT_NOT_PRESENT_IN_POINT_LIST, strCOMPONENT_NAME)
             End If
 
             Exit Property
@@ -188,7 +188,7 @@ ErrorHandler:
                 End If
             Else
                 CyclicSucc = Nothing
-                Call TheErrorManager.RaiseError(6004, strCOMPONENT_NAME)
+                Call TheErrorManager.RaiseError(GmpGeometryManager.GmpGeometryErrors.ERR_POINT_NOT_PRESENT_IN_POINT_LIST, strCOMPONENT_NAME)
             End If
 
             Exit Property
@@ -214,7 +214,7 @@ ErrorHandler:
                 End If
             Else
                 CyclicPred = Nothing
-                Call TheErrorManager.RaiseError(6004, strCOMPONENT_NAME)
+                Call TheErrorManager.RaiseError(GmpGeometryManager.GmpGeometryErrors.ERR_POINT_NOT_PRESENT_IN_POINT_LIST, strCOMPONENT_NAME)
             End If
 
             Exit Property
@@ -232,7 +232,7 @@ ErrorHandler:
             If Me.Contains(Point) Then
                 Rank = mobjPointList.Rank(Point)
             Else
-                Call TheErrorManager.RaiseError(6004, strCOMPONENT_NAME)
+                Call TheErrorManager.RaiseError(GmpGeometryManager.GmpGeometryErrors.ERR_POINT_NOT_PRESENT_IN_POINT_LIST, strCOMPONENT_NAME)
             End If
 
             Exit Property
@@ -313,7 +313,7 @@ ErrorHandler:
 
         Dim pobjItem As GmpListItem
         If Contains(Point) Then
-            Call TheErrorManager.RaiseError(6003, strCOMPONENT_NAME)
+            Call TheErrorManager.RaiseError(GmpGeometryManager.GmpGeometryErrors.ERR_POINT_ALREADY_PRESENT_IN_POINT_LIST, strCOMPONENT_NAME)
         Else
             ' The list insert comes first because the hashtable stores the GmpListItem it returns.
             pobjItem = mobjPointList.InsertFirst(Point)
@@ -331,7 +331,7 @@ ErrorHandler:
 
         Dim pobjItem As GmpListItem
         If Contains(Point) Then
-            Call TheErrorManager.RaiseError(6003, strCOMPONENT_NAME)
+            Call TheErrorManager.RaiseError(GmpGeometryManager.GmpGeometryErrors.ERR_POINT_ALREADY_PRESENT_IN_POINT_LIST, strCOMPONENT_NAME)
         Else
             pobjItem = mobjPointList.InsertLast(Point)
             mobjPointItems.Add(Point.Key(), pobjItem)
@@ -351,9 +351,9 @@ ErrorHandler:
 
         ' A new point must not be present (6003), and the anchor point must be present (6004).
         If Contains(Point) Then
-            Call TheErrorManager.RaiseError(6003, strCOMPONENT_NAME)
+            Call TheErrorManager.RaiseError(GmpGeometryManager.GmpGeometryErrors.ERR_POINT_ALREADY_PRESENT_IN_POINT_LIST, strCOMPONENT_NAME)
         ElseIf Not Contains(Before) Then
-            Call TheErrorManager.RaiseError(6004, strCOMPONENT_NAME)
+            Call TheErrorManager.RaiseError(GmpGeometryManager.GmpGeometryErrors.ERR_POINT_NOT_PRESENT_IN_POINT_LIST, strCOMPONENT_NAME)
         Else
             pobjItemBefore = mobjPointItems.Item(Before.Key())
             pobjItem = mobjPointList.InsertBefore(Point, pobjItemBefore)
@@ -373,9 +373,9 @@ ErrorHandler:
         Dim pobjItem As GmpListItem
 
         If Contains(Point) Then
-            Call TheErrorManager.RaiseError(6003, strCOMPONENT_NAME)
+            Call TheErrorManager.RaiseError(GmpGeometryManager.GmpGeometryErrors.ERR_POINT_ALREADY_PRESENT_IN_POINT_LIST, strCOMPONENT_NAME)
         ElseIf Not Contains(After) Then
-            Call TheErrorManager.RaiseError(6004, strCOMPONENT_NAME)
+            Call TheErrorManager.RaiseError(GmpGeometryManager.GmpGeometryErrors.ERR_POINT_NOT_PRESENT_IN_POINT_LIST, strCOMPONENT_NAME)
         Else
             pobjItemAfter = mobjPointItems.Item(After.Key())
             pobjItem = mobjPointList.InsertAfter(Point, pobjItemAfter)
@@ -394,7 +394,7 @@ ErrorHandler:
         Dim pobjItem As GmpListItem
 
         If Not Contains(Point) Then
-            Call TheErrorManager.RaiseError(6004, strCOMPONENT_NAME)
+            Call TheErrorManager.RaiseError(GmpGeometryManager.GmpGeometryErrors.ERR_POINT_NOT_PRESENT_IN_POINT_LIST, strCOMPONENT_NAME)
         Else
             pobjItem = mobjPointItems.Item(Point.Key())
             mobjPointList.MoveFirst(pobjItem)
@@ -412,7 +412,7 @@ ErrorHandler:
         Dim pobjItem As GmpListItem
 
         If Not Contains(Point) Then
-            Call TheErrorManager.RaiseError(6004, strCOMPONENT_NAME)
+            Call TheErrorManager.RaiseError(GmpGeometryManager.GmpGeometryErrors.ERR_POINT_NOT_PRESENT_IN_POINT_LIST, strCOMPONENT_NAME)
         Else
             pobjItem = mobjPointItems.Item(Point.Key())
             mobjPointList.MoveLast(pobjItem)
@@ -431,9 +431,9 @@ ErrorHandler:
         Dim pobjItemBefore As GmpListItem
 
         If Not Contains(Point) Then
-            Call TheErrorManager.RaiseError(6004, strCOMPONENT_NAME)
+            Call TheErrorManager.RaiseError(GmpGeometryManager.GmpGeometryErrors.ERR_POINT_NOT_PRESENT_IN_POINT_LIST, strCOMPONENT_NAME)
         ElseIf Not Contains(Before) Then
-            Call TheErrorManager.RaiseError(6004, strCOMPONENT_NAME)
+            Call TheErrorManager.RaiseError(GmpGeometryManager.GmpGeometryErrors.ERR_POINT_NOT_PRESENT_IN_POINT_LIST, strCOMPONENT_NAME)
         Else
             ' Moving relinks the existing items, so the hashtable entries stay valid and are not
             ' touched.
@@ -455,9 +455,9 @@ ErrorHandler:
         Dim pobjItemAfter As GmpListItem
 
         If Not Contains(Point) Then
-            Call TheErrorManager.RaiseError(6004, strCOMPONENT_NAME)
+            Call TheErrorManager.RaiseError(GmpGeometryManager.GmpGeometryErrors.ERR_POINT_NOT_PRESENT_IN_POINT_LIST, strCOMPONENT_NAME)
         ElseIf Not Contains(After) Then
-            Call TheErrorManager.RaiseError(6004, strCOMPONENT_NAME)
+            Call TheErrorManager.RaiseError(GmpGeometryManager.GmpGeometryErrors.ERR_POINT_NOT_PRESENT_IN_POINT_LIST, strCOMPONENT_NAME)
         Else
             pobjItem = mobjPointItems.Item(Point.Key())
             pobjItemAfter = mobjPointItems.Item(After.Key())
@@ -515,7 +515,7 @@ ErrorHandler:
             mobjPointList.Remove(pobjItem)
             mobjPointItems.Remove(Point.Key())
         Else
-            Call TheErrorManager.RaiseError(6004, strCOMPONENT_NAME)
+            Call TheErrorManager.RaiseError(GmpGeometryManager.GmpGeometryErrors.ERR_POINT_NOT_PRESENT_IN_POINT_LIST, strCOMPONENT_NAME)
         End If
 
         Exit Sub
@@ -536,7 +536,7 @@ ErrorHandler:
         'Suppose we join a list with itself (this list)
         'Then the goup immediately below will start raising errors (If Contains)
         If PointList Is Me Then
-            Call TheErrorManager.RaiseError(6005, strCOMPONENT_NAME)
+            Call TheErrorManager.RaiseError(GmpGeometryManager.GmpGeometryErrors.ERR_CANNOT_SELF_JOIN_POINT_LISTS, strCOMPONENT_NAME)
         End If
 
         pobjFirstItem = mobjPointList.First()
@@ -551,7 +551,7 @@ ErrorHandler:
             ' A key already present raises 6003 inside the loop. Items before it are already
             ' linked and registered by then.
             If Contains(pobjItemToInsert) Then
-                Call TheErrorManager.RaiseError(6003, strCOMPONENT_NAME)
+                Call TheErrorManager.RaiseError(GmpGeometryManager.GmpGeometryErrors.ERR_POINT_ALREADY_PRESENT_IN_POINT_LIST, strCOMPONENT_NAME)
             End If
             mobjPointItems.Add(pobjItemToInsert.Key, pobjItem)
             pobjItem = pobjItem.Succ()
@@ -578,7 +578,7 @@ ErrorHandler:
         'Suppose we join a list with itself (this list)
         'Then the goup immediately below will start raising errors (If Contains)
         If PointList Is Me Then
-            Call TheErrorManager.RaiseError(6005, strCOMPONENT_NAME)
+            Call TheErrorManager.RaiseError(GmpGeometryManager.GmpGeometryErrors.ERR_CANNOT_SELF_JOIN_POINT_LISTS, strCOMPONENT_NAME)
         End If
 
         ' Same scheme as JoinBefore, mirrored: the old tail is remembered so the backward walk
@@ -593,7 +593,7 @@ ErrorHandler:
         While Not (pobjItem Is pobjFirstItem)
             pobjItemToInsert = pobjItem.Data
             If Contains(pobjItemToInsert) Then
-                Call TheErrorManager.RaiseError(6003, strCOMPONENT_NAME)
+                Call TheErrorManager.RaiseError(GmpGeometryManager.GmpGeometryErrors.ERR_POINT_ALREADY_PRESENT_IN_POINT_LIST, strCOMPONENT_NAME)
             End If
             mobjPointItems.Add(pobjItemToInsert.Key, pobjItem)
             pobjItem = pobjItem.Pred()
@@ -611,7 +611,7 @@ ErrorHandler:
     Public Function Split_Renamed(ByRef SplitPoint As GmpPoint, ByRef SplitPos As GmpGraphManager.GmpListPos) As GmpPointList
         On Error GoTo ErrorHandler
 
-        Call TheErrorManager.RaiseError(5064, strCOMPONENT_NAME)
+        Call TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_NOT_IMPLEMENTED, strCOMPONENT_NAME)
 
         Exit Function
 ErrorHandler:
@@ -639,7 +639,7 @@ ErrorHandler:
 
         ' Both end points must be members, or 6004 is raised before anything is reversed.
         If Not Contains(Point1) Or Not Contains(Point2) Then
-            Call TheErrorManager.RaiseError(6004, strCOMPONENT_NAME)
+            Call TheErrorManager.RaiseError(GmpGeometryManager.GmpGeometryErrors.ERR_POINT_NOT_PRESENT_IN_POINT_LIST, strCOMPONENT_NAME)
         Else
             pobjItem1 = mobjPointItems.Item(Point1.Key())
             pobjItem2 = mobjPointItems.Item(Point2.Key())

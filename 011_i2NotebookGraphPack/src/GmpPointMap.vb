@@ -66,7 +66,7 @@ ErrorHandler:
 				Item = mobjMapValues(Point.Key)
 			Else
 				Item = Nothing
-				TheErrorManager().RaiseError(6006, strCOMPONENT_NAME)
+				TheErrorManager().RaiseError(GmpGeometryManager.GmpGeometryErrors.ERR_POINT_NOT_PRESENT_IN_POINT_MAP, strCOMPONENT_NAME)
 			End If
 			Exit Property
 ErrorHandler:
@@ -161,7 +161,7 @@ ErrorHandler:
 		' Reference values have no built-in order, so they need a comparer; 6008 is raised
 		' otherwise.
 		If CompareValues Is Nothing And mblnObjectValues Then
-			TheErrorManager().RaiseError(6008, strCOMPONENT_NAME)
+			TheErrorManager().RaiseError(GmpGeometryManager.GmpGeometryErrors.ERR_CANNOT_COMPARE_VALUES_IN_POINT_MAP, strCOMPONENT_NAME)
 		End If
 
 		' Index 0 is unused so the array lines up with the 1-based Collection; e.g. 3 entries give
@@ -239,7 +239,7 @@ ErrorHandler:
 		' of the other kind raises 6007.
 		If mobjMapValues.Count > 0 Then
 			If lastVal <> mblnObjectValues Then
-				TheErrorManager().RaiseError(6007, strCOMPONENT_NAME)
+				TheErrorManager().RaiseError(GmpGeometryManager.GmpGeometryErrors.ERR_INCONSISTENT_VALUE_TYPES_IN_POINT_MAP, strCOMPONENT_NAME)
 			End If
 		End If
 

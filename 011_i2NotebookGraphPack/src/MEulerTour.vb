@@ -56,7 +56,7 @@ Const strCOMPONENT_NAME As String = "MEulerTour"
             ' raises 5048.
             If objCurNode.Degree Mod 2 Then
                 MsgBox("Raise odd degree node exception")
-                TheErrorManager.RaiseError(5048, strCOMPONENT_NAME)
+                TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_INVALID_ODD_DEGREE_NODE, strCOMPONENT_NAME)
 
             End If
 
@@ -116,7 +116,7 @@ Const strCOMPONENT_NAME As String = "MEulerTour"
         ' A tour shorter than the edge count means some edges could not be reached from the start
         ' node, and 5047 is raised.
         If objTour.Count < Graph.EdgeCount Then
-            TheErrorManager.RaiseError(5047, strCOMPONENT_NAME)
+            TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_GRAPH_IS_NOT_CONNECTED, strCOMPONENT_NAME)
         End If
 
         Return objTour

@@ -155,7 +155,7 @@ ErrorHandler:
 		objVisited.InitGraph(Graph, 1)
 
 		'check input
-		If S Is T Then MGlobals.TheErrorManager.RaiseError(5043, strCOMPONENT_NAME)
+		If S Is T Then MGlobals.TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_COINCIDENT_ST_NODES, strCOMPONENT_NAME)
 
 		'Create an edge from T to S
 		edgST = Graph.CreateEdge(T, S, Nothing)

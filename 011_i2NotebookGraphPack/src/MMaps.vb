@@ -189,7 +189,7 @@ Sub TriangulateMap(ByRef Graph As GmpGraph, ByRef NewEdges As GmpEdgeList)
 
   ' After linking, every edge must have a reversal, or error 5042 is raised.
   If Not MakeMap(Graph) Then
-    TheErrorManager.RaiseError(5042, strCOMPONENT_NAME)
+    TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_GRAPH_IS_NOT_A_MAP, strCOMPONENT_NAME)
   End If
 
   Dim Edge        As GmpEdge
@@ -341,7 +341,7 @@ Function Genus(ByRef Graph As GmpGraph) As Integer
   Dim Node    As GmpNode
 
   If Not IsMap(Graph) Then
-    TheErrorManager.RaiseError(5042, strCOMPONENT_NAME)
+    TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_GRAPH_IS_NOT_A_MAP, strCOMPONENT_NAME)
   End If
   
   NumN = Graph.NodeCount

@@ -160,7 +160,7 @@ ErrFailed:
 		
 		' Validate the path spec if given
 		If Not IsValidPathSpec(Path) Then
-			TheErrorManager().RaiseError(5044, strCOMPONENT_NAME)
+			TheErrorManager().RaiseError(GmpGraphManager.GmpGraphErrors.ERR_INVALID_PATH_SPECIFICATION, strCOMPONENT_NAME)
 		End If
 		
 		Dim blnIsMap As Boolean
@@ -168,7 +168,7 @@ ErrFailed:
 		
 		' An embedding needs MMaps.MakeMap to report Gin as a map. Otherwise error 5042 is raised.
 		If Embed And Not blnIsMap Then
-			TheErrorManager().RaiseError(5042, strCOMPONENT_NAME)
+			TheErrorManager().RaiseError(GmpGraphManager.GmpGraphErrors.ERR_GRAPH_IS_NOT_A_MAP, strCOMPONENT_NAME)
 		End If
 		
 		Dim G As GmpGraph
@@ -1236,7 +1236,7 @@ ErrFailed:
 		
 		' Validate the path spec if given
 		If Not IsValidPathSpec(Path) Then
-			TheErrorManager().RaiseError(5044, strCOMPONENT_NAME)
+			TheErrorManager().RaiseError(GmpGraphManager.GmpGraphErrors.ERR_INVALID_PATH_SPECIFICATION, strCOMPONENT_NAME)
 		End If
 		
 		Dim G As GmpGraph
