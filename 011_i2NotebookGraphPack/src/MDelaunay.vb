@@ -150,7 +150,7 @@ ErrHandler:
         For Each objEdge In objGraph.Edges
             ' Tests the stored type as an integer, so this depends on the numeric enum value.
             ' DelaunayFlipping marks cocircular pairs Non_Diagram_Dart.
-            If CInt(objGraph.EdgeProp(objEdge)) = 1 Then
+            If CInt(objGraph.EdgeProp(objEdge)) = GmpGeometryManager.GmpDartType.Non_Diagram_Dart Then
                 objEdgeList.InsertLast(objEdge)
             End If
         Next
@@ -216,7 +216,7 @@ ErrHandler:
             objEdge = objEdgeList.PopFirst
             objBEdge = objEdge.Reversal
             ' Pairs where either dart has type 2 are never flipped or reclassified.
-            If CInt(TriGraph.EdgeProp(objEdge)) <> 2 And CInt(TriGraph.EdgeProp(objBEdge)) <> 2 Then
+            If CInt(TriGraph.EdgeProp(objEdge)) <> GmpGeometryManager.GmpDartType.Hull_Dart And CInt(TriGraph.EdgeProp(objBEdge)) <> GmpGeometryManager.GmpDartType.Hull_Dart Then
                 ' Resets the pair first, so a pair marked cocircular earlier is judged again.
                 TriGraph.EdgeProp(objEdge) = GmpGeometryManager.GmpDartType.Diagram_Dart
                 TriGraph.EdgeProp(objBEdge) = GmpGeometryManager.GmpDartType.Diagram_Dart
