@@ -726,7 +726,7 @@ ErrFailed:
 		objAlpha.InitGraph(objG, 0)
 		' Alpha 0 marks an edge with no chain label yet. The first edge gets label 1, which
 		' Embedding compares against lngT.
-		objAlpha(objE0) = 1
+		objAlpha(objE0) = PlanarLeft
 
 		' Test for planarity
 		TestPlanarity = StronglyPlanar(objE0, objG, objAtt, objAlpha, objDfsNum, objParent)
@@ -1057,7 +1057,7 @@ ErrFailed:
 		objE0 = objG.Nodes.First.AdjEdges.First
 		
 		' Expand all edges of ObjG in order to construct a planar embedding
-		Embedding(objE0, 1, objG, objAlpha, objDfsNum, objT, objA, lngEdgeCount, objSortNum, objTreeEdgeInto, objParent)
+		Embedding(objE0, PlanarLeft, objG, objAlpha, objDfsNum, objT, objA, lngEdgeCount, objSortNum, objTreeEdgeInto, objParent)
 
 		' Edges still in objT and objA after the recursion are numbered after all those numbered
 		' inside Embedding.
@@ -1160,7 +1160,7 @@ ErrFailed:
 					If CInt(objDfsNum(Nodek)) < CInt(objDfsNum(EdgeLoop.Target)) Then
 						' S is 1 when the tree edge carries the same Alpha label as this segment,
 						' else 2. It tells the recursive call which side the subsegment lies on.
-						S = IIf(lngT = CInt(objAlpha(EdgeLoop)), 1, 2)
+						S = IIf(lngT = CInt(objAlpha(EdgeLoop)), PlanarLeft, PlanarRight)
 						Embedding(EdgeLoop, S, objG, objAlpha, objDfsNum, L, R, lngCurNum, objSortNum, objTreeEdgeInto, objParent)
 					Else
 						RGE = objG.EdgeProp(EdgeLoop)
