@@ -546,13 +546,13 @@ SubSystemError:
             'points from those in the copy.  the fact that an
             'edge in the copy graph may not conform in direction to that
             'in the original must be taken into account.
-            ' 109678 add bend points for all edges in original graph
+            ' add bend points for all edges in original graph
             .RemoveAllBends()
 
             For Each objEdgeG In mobjGraphG.Edges
                 'add the bend points of each edge in the chain in the copy.
 
-                ' 109678 index is 1 if edge is in the wrong direction
+                ' index is 1 if edge is in the wrong direction
                 i = CInt(IIf(Me.IsReversed(objEdgeG), 1, 0))
                 objChain = Me.CopyChain(objEdgeG)
                 ' Bends are added in chain order. The chain is reversed along with its edges, so
