@@ -146,12 +146,11 @@ ErrorLabel:
         Dim objCurrEdge As GmpEdge
         Dim objMaxFaceEdge As GmpEdge
         Dim objMaxFaceLen, FaceLen As Integer
-        Dim currentNode As GmpNode = Node
 
         objMaxFaceEdge = Nothing
         objMaxFaceLen = 0
 
-        For Each objCurrEdge In currentNode.AdjEdges
+        For Each objCurrEdge In Node.AdjEdges
             FaceLen = FaceCycleLength(objCurrEdge)
             If FaceLen > objMaxFaceLen Then
                 objMaxFaceEdge = objCurrEdge
@@ -195,17 +194,15 @@ ErrorLabel:
         Dim curdegree, curfacelen, maxdegree, maxfacelen As Integer
         Dim CurrEdge, CurrEdge1, MaxFaceEdge As GmpEdge
         Dim MaxFaceDegEdge As GmpEdge = Nothing
-        Dim g As GmpGraph
         Dim FaceVisited As GmpEdgeMap
 
-        g = Graph
         FaceVisited = New GmpEdgeMap
-        FaceVisited.InitGraph(g, False)
+        FaceVisited.InitGraph(Graph, False)
 
         MaxFaceEdge = Nothing
         maxfacelen = 0
 
-        For Each CurrEdge In g.Edges
+        For Each CurrEdge In Graph.Edges
 
             ' this face was already traversed
             If Not FaceVisited.Item(CurrEdge) Then
