@@ -1118,7 +1118,7 @@ PROC_ERR:
 		lngY = objLNEnd_Renamed.Y
 		Call objLNEnd_Renamed.GetExtent(lngX1, lngY1, lngX2, lngY2)
 		
-		If (objLNEnd_Renamed.ItemType And 35) = 35 Then
+		If (objLNEnd_Renamed.ItemType And Interop.cyriRo.ChartItemTypeMask.ChartItemIcon) = Interop.cyriRo.ChartItemTypeMask.ChartItemIcon Then
 			objPoint.x = lngX
 			objPoint.y = lngY
 			' Here (X, Y) is the centre. With X = 100, X1 = 80 and X2 = 50, the halves are 20 and
@@ -1127,7 +1127,7 @@ PROC_ERR:
 			mdblNodeWidth(lngIndex, 2) = lngX2 - mdblNodeWidth(lngIndex, 1)
 			mdblNodeHeight(lngIndex, 1) = lngY - lngY1
 			mdblNodeHeight(lngIndex, 2) = lngY2 - mdblNodeHeight(lngIndex, 1)
-		ElseIf (objLNEnd_Renamed.ItemType And 67) = 67 Then 
+		ElseIf (objLNEnd_Renamed.ItemType And Interop.cyriRo.ChartItemTypeMask.ChartItemBox) = Interop.cyriRo.ChartItemTypeMask.ChartItemBox Then 
 			
 			' Here (X, Y) is the top-left corner, and the centre sits half the size in from it.
 			' CInt rounds halves to even, so a width of 25 splits into 12 and 13.
@@ -1139,7 +1139,7 @@ PROC_ERR:
 			mdblNodeHeight(lngIndex, 2) = lngY2 - mdblNodeHeight(lngIndex, 1)
 			objPoint.y = lngY + mdblNodeHeight(lngIndex, 1)
 			
-		ElseIf (objLNEnd_Renamed.ItemType And 2051) = 2051 Then 
+		ElseIf (objLNEnd_Renamed.ItemType And Interop.cyriRo.ChartItemTypeMask.ChartItemEvent) = Interop.cyriRo.ChartItemTypeMask.ChartItemEvent Then 
 			
 			' Here X is the centre and Y is the top edge.
 			objPoint.x = lngX
@@ -1151,7 +1151,7 @@ PROC_ERR:
 			mdblNodeHeight(lngIndex, 2) = lngY2 - mdblNodeHeight(lngIndex, 1)
 			objPoint.y = lngY + mdblNodeHeight(lngIndex, 1)
 			
-		ElseIf (objLNEnd_Renamed.ItemType And 515) = 515 Then 
+		ElseIf (objLNEnd_Renamed.ItemType And Interop.cyriRo.ChartItemTypeMask.ChartItemOLE) = Interop.cyriRo.ChartItemTypeMask.ChartItemOLE Then 
 			
 			objPoint.x = lngX
 			
@@ -1300,13 +1300,13 @@ PROC_ERR:
 		
 		' Each branch reverses the matching branch of LoadChartNode, turning the stored centre
 		' back into the reference point that was read there.
-		If (objLNEnd_Renamed.ItemType And 35) = 35 Then
+		If (objLNEnd_Renamed.ItemType And Interop.cyriRo.ChartItemTypeMask.ChartItemIcon) = Interop.cyriRo.ChartItemTypeMask.ChartItemIcon Then
 			Call objLNEnd_Renamed.Move(CInt(objPoint.x), CInt(objPoint.y))
-		ElseIf (objLNEnd_Renamed.ItemType And 67) = 67 Then 
+		ElseIf (objLNEnd_Renamed.ItemType And Interop.cyriRo.ChartItemTypeMask.ChartItemBox) = Interop.cyriRo.ChartItemTypeMask.ChartItemBox Then 
 			Call objLNEnd_Renamed.Move(CInt(objPoint.x - mdblNodeWidth(lngIndex, 1)), CInt(objPoint.y - mdblNodeHeight(lngIndex, 1)))
-		ElseIf (objLNEnd_Renamed.ItemType And 2051) = 2051 Then 
+		ElseIf (objLNEnd_Renamed.ItemType And Interop.cyriRo.ChartItemTypeMask.ChartItemEvent) = Interop.cyriRo.ChartItemTypeMask.ChartItemEvent Then 
 			Call objLNEnd_Renamed.Move(CInt(objPoint.x), CInt(objPoint.y - mdblNodeHeight(lngIndex, 1)))
-		ElseIf (objLNEnd_Renamed.ItemType And 515) = 515 Then 
+		ElseIf (objLNEnd_Renamed.ItemType And Interop.cyriRo.ChartItemTypeMask.ChartItemOLE) = Interop.cyriRo.ChartItemTypeMask.ChartItemOLE Then 
 			Call objLNEnd_Renamed.Move(CInt(objPoint.x), CInt(objPoint.y + mdblNodeHeight(lngIndex, 2)))
 		Else 
 			Call objLNEnd_Renamed.Move(CInt(objPoint.x), CInt(objPoint.y))
