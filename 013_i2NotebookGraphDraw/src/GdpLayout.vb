@@ -727,8 +727,8 @@ PROC_ERR:
 		Dim Y1 As Double
 		Dim Y2 As Double
 		Dim lngEdgeIndex As Integer
-		Dim M As Double
-		Dim N As Double
+		Dim minX As Double
+		Dim minY As Double
 		Dim maxX As Double
 		Dim maxY As Double
 		Dim dblBendX As Double
@@ -739,24 +739,24 @@ PROC_ERR:
 		Dim objPoint As GmpPoint
 		
 		' The box is seeded from the first node's centre, so an empty graph yields a zero-size box
-		' at 0,0. M and N hold the minimum x and y.
+		' at 0,0. minX and minY hold the minimum x and y.
 		If mobjGraph.Nodes.Count = 0 Then
-			M = 0
-			N = 0
+			minX = 0
+			minY = 0
 		Else 
 			objPoint = mobjNodePoint(mobjGraph.Nodes.First.Index)
-			M = objPoint.x
-			N = objPoint.y
+			minX = objPoint.x
+			minY = objPoint.y
 		End If
 		
-		maxX = M
-		maxY = N
+		maxX = minX
+		maxY = minY
 		
 		For	Each objNode In mobjGraph.Nodes
 			Call NodeExtent(objNode, X1, X2, Y1, Y2)
-			If X1 < M Then M = X1
+			If X1 < minX Then minX = X1
 			If X2 > maxX Then maxX = X2
-			If Y1 < N Then N = Y1
+			If Y1 < minY Then minY = Y1
 			If Y2 > maxY Then maxY = Y2
 		Next 
 		
@@ -768,14 +768,14 @@ PROC_ERR:
 					dblBendX = objPoint.x
 					' ElseIf is enough here because the minimum never exceeds the maximum, so one
 					' coordinate cannot be both a new minimum and a new maximum.
-					If dblBendX < M Then
-						M = dblBendX
+					If dblBendX < minX Then
+						minX = dblBendX
 					ElseIf dblBendX > maxX Then 
 						maxX = dblBendX
 					End If
 					dblBendY = objPoint.y
-					If dblBendY < N Then
-						N = dblBendY
+					If dblBendY < minY Then
+						minY = dblBendY
 					ElseIf dblBendY > maxY Then 
 						maxY = dblBendY
 					End If
@@ -784,7 +784,7 @@ PROC_ERR:
 		Next 
 		
 		BoundingBox = New GmpRect
-		Call BoundingBox.Initialise(M, maxX, N, maxY)
+		Call BoundingBox.Initialise(minX, maxX, minY, maxY)
 		
 PROC_EXIT:
 		Exit Function
