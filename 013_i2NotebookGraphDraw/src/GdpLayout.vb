@@ -990,10 +990,10 @@ PROC_ERR:
 		Dim dblD As Double
 		Dim normSqr As Double
 		
-		dblA = CDbl(objQ.x - objP.x)
-		dblB = CDbl(objQ.y - objP.y)
-		dblC = CDbl(objR.x - objP.x)
-		dblD = CDbl(objR.y - objP.y)
+		dblA = objQ.x - objP.x
+		dblB = objQ.y - objP.y
+		dblC = objR.x - objP.x
+		dblD = objR.y - objP.y
 		dblDet = System.Math.Abs(dblA * dblD - dblC * dblB)
 		normSqr = dblC * dblC + dblD * dblD
 		

@@ -37,9 +37,9 @@ Friend Module MRandom
         ' Zero marks an unseeded generator, so the first call starts from SeedVal.
         If iLast = 0 Then iLast = SeedVal
         iHi = CInt(iLast / Q)
-        iLow1 = CInt(iLast Mod Q)
-        iHiLo = CInt(Multiplier * iLow1 - R * iHi)
-        If iHiLo > 0 Then iLast = iHiLo Else iLast = CInt(iHiLo + M)
+        iLow1 = iLast Mod Q
+        iHiLo = Multiplier * iLow1 - R * iHi
+        If iHiLo > 0 Then iLast = iHiLo Else iLast = iHiLo + M
 
         Random = iLast
         ' The default arguments skip the mapping and return the raw state.
@@ -47,8 +47,8 @@ Friend Module MRandom
             ' Maps into the inclusive range, and swapped bounds are allowed: Random(1, 6) with
             ' state 20 gives 1 + 20 Mod 6 = 3. The span must fit in an Integer, or the arithmetic
             ' overflows.
-            If iMin < iMax Then Random = CInt(iMin + iLast Mod (iMax - iMin + 1)) _
-                        Else Random = CInt(iMax + iLast Mod (iMin - iMax + 1))
+            If iMin < iMax Then Random = iMin + iLast Mod (iMax - iMin + 1) _
+                        Else Random = iMax + iLast Mod (iMin - iMax + 1)
         End If
     End Function
     Public Function RandomReal() As Single
