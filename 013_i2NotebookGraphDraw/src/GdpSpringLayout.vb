@@ -516,18 +516,18 @@ ErrLabel:
 
         Dim dblD(2) As Double
         Dim objEdge As GmpEdge
-        Dim lngY As Integer
-        Dim lngX As Integer
+        Dim lngSource As Integer
+        Dim lngTarget As Integer
         Dim dblLength As Double
         Dim dblFactor As Double
         Dim dblForce As Double
 
         For Each objEdge In mobjSpringEdges
-            lngY = objEdge.Source.Index
-            lngX = objEdge.Target.Index
+            lngSource = objEdge.Source.Index
+            lngTarget = objEdge.Target.Index
 
-            dblD(1) = mdblNodePosition(lngX, 1) - mdblNodePosition(lngY, 1)
-            dblD(2) = mdblNodePosition(lngX, 2) - mdblNodePosition(lngY, 2)
+            dblD(1) = mdblNodePosition(lngTarget, 1) - mdblNodePosition(lngSource, 1)
+            dblD(2) = mdblNodePosition(lngTarget, 2) - mdblNodePosition(lngSource, 2)
             dblLength = MVector.VecNorm(dblD)
 
             ' When both ends sit on one point the distance is zero. VecRandom's vector with a
@@ -545,12 +545,12 @@ ErrLabel:
             dblForce = dblFactor * dblD(1)
             ' Equal and opposite. The source is pulled toward the target and the target toward the
             ' source.
-            mdblNodeForce(lngY, 1) = mdblNodeForce(lngY, 1) + dblForce
-            mdblNodeForce(lngX, 1) = mdblNodeForce(lngX, 1) - dblForce
+            mdblNodeForce(lngSource, 1) = mdblNodeForce(lngSource, 1) + dblForce
+            mdblNodeForce(lngTarget, 1) = mdblNodeForce(lngTarget, 1) - dblForce
 
             dblForce = dblFactor * dblD(2)
-            mdblNodeForce(lngY, 2) = mdblNodeForce(lngY, 2) + dblForce
-            mdblNodeForce(lngX, 2) = mdblNodeForce(lngX, 2) - dblForce
+            mdblNodeForce(lngSource, 2) = mdblNodeForce(lngSource, 2) + dblForce
+            mdblNodeForce(lngTarget, 2) = mdblNodeForce(lngTarget, 2) - dblForce
         Next objEdge
 
         Exit Sub
