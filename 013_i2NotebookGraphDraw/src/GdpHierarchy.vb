@@ -129,8 +129,8 @@ ErrorHandler:
         Dim MaxIndex As Integer
         Dim EdgeRank As Integer
         Dim RankBank As Integer
-        Dim RBR1 As Integer
         Dim TargetRank As Integer
+        Dim SourceRank As Integer
         Dim DummyCount As Integer
         Dim GraphEdge As GmpEdge
         Dim GraphNodeList() As GmpNodeList
@@ -154,23 +154,23 @@ ErrorHandler:
         For Each GraphEdge In mobjGraph.Edges
             If mobjGraphCopy.ContainsEdge(GraphEdge) Then
                 GraphNode1 = GraphEdge.Source
-                TargetRank = objNodeRanks.Item(GraphNode1)
+                SourceRank = objNodeRanks.Item(GraphNode1)
                 GraphNode2 = GraphEdge.Target
-                RBR1 = objNodeRanks.Item(GraphNode2)
+                TargetRank = objNodeRanks.Item(GraphNode2)
 
-                If TargetRank < RBR1 Then
+                If SourceRank < TargetRank Then
                     ' An edge spanning ranks r1 < r2 needs r2 - r1 - 1 dummy nodes, one per
                     ' layer strictly between. For example, ranks 2 and 5 need 2 dummies, on
                     ' ranks 3 and 4. Adjacent or equal ranks add none.
-                    DummyCount = DummyCount + RBR1 - TargetRank - 1
-                    mlngMaxRank = IIf(RBR1 > mlngMaxRank, RBR1, mlngMaxRank)
-                ElseIf TargetRank > RBR1 Then
-                    DummyCount = DummyCount + TargetRank - RBR1 - 1
+                    DummyCount = DummyCount + TargetRank - SourceRank - 1
                     mlngMaxRank = IIf(TargetRank > mlngMaxRank, TargetRank, mlngMaxRank)
+                ElseIf SourceRank > TargetRank Then
+                    DummyCount = DummyCount + SourceRank - TargetRank - 1
+                    mlngMaxRank = IIf(SourceRank > mlngMaxRank, SourceRank, mlngMaxRank)
                 Else
                     ' Same-rank edges add no dummies but can still raise the maximum rank. The
                     ' maximum rank is taken from edge endpoints only.
-                    mlngMaxRank = IIf(TargetRank > mlngMaxRank, TargetRank, mlngMaxRank)
+                    mlngMaxRank = IIf(SourceRank > mlngMaxRank, SourceRank, mlngMaxRank)
                 End If
             End If
         Next
@@ -220,19 +220,19 @@ ErrorHandler:
 
             If mobjGraphCopy.ContainsEdge(GraphEdge) Then
                 GraphNode1 = GraphEdge.Source
-                TargetRank = objNodeRanks.Item(GraphNode1)
+                SourceRank = objNodeRanks.Item(GraphNode1)
                 GraphNode2 = GraphEdge.Target
-                RBR1 = objNodeRanks.Item(GraphNode2)
+                TargetRank = objNodeRanks.Item(GraphNode2)
 
                 ' Edges whose source rank is not below the target rank are reversed in the
                 ' copy. For equal ranks EdgeRank is above RankBank, so no dummies are added.
-                If TargetRank < RBR1 Then
-                    EdgeRank = TargetRank + 1
-                    RankBank = RBR1 - 1
+                If SourceRank < TargetRank Then
+                    EdgeRank = SourceRank + 1
+                    RankBank = TargetRank - 1
                 Else
                     mobjGraphCopy.ReverseEdge(GraphEdge)
-                    EdgeRank = RBR1 + 1
-                    RankBank = TargetRank - 1
+                    EdgeRank = TargetRank + 1
+                    RankBank = SourceRank - 1
                 End If
 
                 ' The chain is read after any reversal, so it reflects the edge's new
