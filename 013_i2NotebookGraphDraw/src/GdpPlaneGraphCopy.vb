@@ -405,23 +405,19 @@ ErrorHandler:
 		Dim objEdgeInH As GmpEdge
 		Dim lngBend As Integer
 		Dim objChainInH As GmpEdgeList
-		Dim GL As GdpLayout
-		Dim GH As GdpLayout
 		Dim ptNodePosInH As GmpPoint
 		Dim ptBendPosInH As GmpPoint
 		
 		' First transform node positions
-		GL = OriginalLayout
-		GH = CopyLayout
 		For Each objNodeInG In mobjGraphG.Nodes
 			objNodeInH = CopyNode(objNodeInG)
-			ptNodePosInH = GH(objNodeInH)
-			GL.NodeX(objNodeInG) = ptNodePosInH.x
-			GL.NodeY(objNodeInG) = ptNodePosInH.y
+			ptNodePosInH = CopyLayout(objNodeInH)
+			OriginalLayout.NodeX(objNodeInG) = ptNodePosInH.x
+			OriginalLayout.NodeY(objNodeInG) = ptNodePosInH.y
 		Next
 		
 		' Old bends are cleared first so repeated calls do not pile them up.
-		Call GL.RemoveAllBends()
+		Call OriginalLayout.RemoveAllBends()
 		
 		' Now add all the bends to the original layout
 		For Each objEdgeInG In mobjGraphG.Edges
@@ -430,15 +426,15 @@ ErrorHandler:
 			If objEdgeInG.Index < objEdgeInG.Reversal.Index Then
 				objChainInH = CopyChain(objEdgeInG)
 				For Each objEdgeInH In objChainInH
-					For lngBend = 1 To GH.BendCount(objEdgeInH)
-						ptBendPosInH = GH.BendPoint(objEdgeInH, lngBend)
-						GL.AddBend(objEdgeInG, 0, ptBendPosInH.x, ptBendPosInH.y)
+					For lngBend = 1 To CopyLayout.BendCount(objEdgeInH)
+						ptBendPosInH = CopyLayout.BendPoint(objEdgeInH, lngBend)
+						OriginalLayout.AddBend(objEdgeInG, 0, ptBendPosInH.x, ptBendPosInH.y)
 					Next lngBend
 					' A dummy target is a split point from SplitMapEdge and becomes a bend. The
 					' last piece ends at a real node and adds none.
 					If IsDummyNode(objEdgeInH.Target) Then
-						ptBendPosInH = GH(objEdgeInH.Target)
-						GL.AddBend(objEdgeInG, 0, ptBendPosInH.x, ptBendPosInH.y)
+						ptBendPosInH = CopyLayout(objEdgeInH.Target)
+						OriginalLayout.AddBend(objEdgeInG, 0, ptBendPosInH.x, ptBendPosInH.y)
 					End If
 				Next
 			End If
