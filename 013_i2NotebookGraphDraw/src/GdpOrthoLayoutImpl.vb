@@ -412,7 +412,7 @@ HandleError:
             ' on the contour.
             Do
                 lngHeight = Max(CInt(mlngY(v1)), lngHeight)
-                v1 = CType(o.Succ(v1), i2.Notebook.GraphPack.GmpNode)
+                v1 = o.Succ(v1)
             Loop Until v1 Is o.Succ(z2)
 
             ' Step 3:
@@ -433,14 +433,14 @@ HandleError:
             ' but here comes soemthing slightly more elegant: just to shift nodes
             ' with other colors than v_k to the right before computing v
             lngWidth = 0
-            v1 = CType(o.Succ(z1), i2.Notebook.GraphPack.GmpNode)
+            v1 = o.Succ(z1)
 
             ' Makes x of every contour node after z1, up to and including z2, cumulative from z1.
             ' For example, gaps 2, 1, 3 become 2, 3, 6. The subtractions below rely on this.
             Do
                 lngWidth = CInt(lngWidth + mlngX(v1))
                 mlngX(v1) = lngWidth
-                v1 = CType(o.Succ(v1), i2.Notebook.GraphPack.GmpNode)
+                v1 = o.Succ(v1)
             Loop Until v1 Is o.Succ(z2)
 
             ' Offset at z1 of the last out-edge used by sets up to k whose left contact is z1;
@@ -482,7 +482,7 @@ HandleError:
                         mlngX(v) = mlngX(v) + lngDist
                     End If
                     mobjParent(v) = Ck(1)
-                    v = CType(o.Succ(v), i2.Notebook.GraphPack.GmpNode)
+                    v = o.Succ(v)
                 Loop
             Else
                 ' Consecutive nodes of Ck are spaced by OutR of the left node plus OutL of the
@@ -507,7 +507,7 @@ HandleError:
                 Do While v IsNot z2
                     mlngX(v) = mlngX(v) - mlngX(Ck(1))
                     mobjParent(v) = Ck(1)
-                    v = CType(o.Succ(v), i2.Notebook.GraphPack.GmpNode)
+                    v = o.Succ(v)
                 Loop
             End If
 
