@@ -217,7 +217,6 @@ SetChanged_Error:
 			Case i2.Notebook.Layouts.Temporal.i2TemporalLayoutsEnums.i2tlApplyToOptionsEnum.i2tlAptSelection
 				ldWidth = fdSelectionWidth
 			Case i2.Notebook.Layouts.Temporal.i2TemporalLayoutsEnums.i2tlApplyToOptionsEnum.i2tlAptSpecifiedPeriod
-				'@Ticket#2257.
 				ldFromDate = i2dtApplyToSpecifiedPeriodFrom.DateTime
 				ldToDate = i2dtApplyToSpecifiedPeriodTo.DateTime
 
@@ -229,7 +228,7 @@ SetChanged_Error:
 				Else
 					fdSpecifiedPeriodWidth = 0
 				End If
-				'FB 1670 - add extra width
+				'add extra width
 				ldWidth = fdSpecifiedPeriodWidth + flExtraWidth
 			Case Else
 				ldWidth = fdEntireChartWidth
@@ -333,7 +332,6 @@ SetSpecifyWidthCaption_Error:
                 ldPeriodRightDate = foProportionalLayoutControl.SpecifiedPeriodTo
             Else
                 'Get date from chart.  Can result in ambiguous dates.
-                '@Ticket#2979.
                 If loChartInfo.Items.All.Count > 0 Then
                     Call GetFirstAndLastDatesFromChart(foChart, ldLeftmostDate, ldRightmostDate, lbPeriodSelected)
                     If lbPeriodSelected Then
@@ -359,7 +357,7 @@ SetSpecifyWidthCaption_Error:
             i2dtApplyToSpecifiedPeriodTo.DateTime = ldPeriodRightDate
             'Give a 'bit of space' as well as the text and connecting link
             flExtraWidth = (loChartInfo.Items.All.LeftItem.X - loChartInfo.Items.All.LeftItem.Extent.Left_Renamed) + (loChartInfo.Items.All.RightItem.Extent.Right_Renamed - loChartInfo.Items.All.RightItem.X)
-            ' @fb 2281 always use the bounds of the chart contents as the basis for width calcs
+            ' always use the bounds of the chart contents as the basis for width calcs
             fdEntireChartWidth = (loChartInfo.Items.All.RightItem.X - loChartInfo.Items.All.LeftItem.X) + flExtraWidth
             ' Example: left item X=100 with extent left 80, and right item X=500 with extent right
             ' 540, gives flExtraWidth 20+40=60 and an entire-chart width of 400+60=460. The
@@ -483,13 +481,11 @@ PropertyPage_Activate_Error:
             '
             If optApplyToSpecifiedPeriod.Checked Then
 
-                '@Ticket#2979.
                 If foChart Is Nothing Then
                     loFirstPeriodDate = ldFromDate
                     loSecondPeriodDate = ldToDate
                 Else
                     'Calculate new UTC values for start and end dates.
-                    '@Ticket#2979.
                     'Convert user entered potentially ambiguous chart date to UTC date.
                     GetUTCDateFromChartDate(foChart.TimeZone, ldFromDate, feAmbiguousFromDateAction, loFirstPeriodDate, lbDateIsValid)
 
@@ -684,7 +680,6 @@ i2dtApplyToSpecifiedPeriodTo_DateTimeChanged_Error:
 			'---------------------------------------------------------------
 			'Set new width caption based on change of apply to option
 			'
-			'@Ticket#3942.3.
 			'---------------------------------------------------------------
 			On Error GoTo optApplyToEntireChart_Click_Error
 
@@ -707,7 +702,6 @@ optApplyToEntireChart_Click_Error:
 			'---------------------------------------------------------------
 			'Set new width caption based on change of apply to option
 			'
-			'@Ticket#3942.3.
 			'---------------------------------------------------------------
 			On Error GoTo optApplyToSelection_Click_Error
 
@@ -730,7 +724,6 @@ optApplyToSelection_Click_Error:
 			'---------------------------------------------------------------
 			'Set new width caption based on change of apply to option
 			'
-			'@Ticket#3942.3.
 			'---------------------------------------------------------------
 			On Error GoTo optApplyToSpecifiedPeriod_Click_Error
 

@@ -233,8 +233,8 @@ ErrLabel:
 
         'if reading only a range on incremental layout, set the first and last items if ranges.
         If lbLayoutIncrementally And llFirstImportedItemId <> -1 Then
-            '558322v1 Added +1 because the layout algorithm does not shift links thru the first PI in the range by 1.
-            '593224v4 Implement Reader Range for incremental layout (always display maximum range, PI step earlier)
+            'Added +1 because the layout algorithm does not shift links thru the first PI in the range by 1.
+            'Implement Reader Range for incremental layout (always display maximum range, PI step earlier)
             llFirstImportedItemId = llFirstImportedItemId + 1
             ' With FirstImportedItemId 40 the threshold is 41, so the range starts at the
             ' first item whose id is 41 or more. The forward walk skips corner items and stops
@@ -289,7 +289,7 @@ ErrLabel:
                 End While
             End If
 
-            'If there's no effect don't try any more. NLB109/251812
+            'If there's no effect don't try any more.
             If lnNonCornerPosItem Is lnLastPosItem Then
                 ' The forward walk passed only themes to reach the last item. If the last item
                 ' is a theme too, the range holds nothing to lay out.

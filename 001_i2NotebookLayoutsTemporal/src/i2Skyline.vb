@@ -194,19 +194,17 @@ ErrHandler:
                 llNewHeight = llHightestHeight + plHeight
 
                 loRangeItem = Item(loFirst.ItemIndex)
-                'stylebug 2136: force the items min & max to be in esic
+                'force the items min & max to be in esic
                 If plMinValue >= loRangeItem.MinValue Then
                     loRangeItem.MaxValue = plMinValue - 1
-                    'end stylebug 2136
                     llFirstGreaterIndex = loFirst.ItemIndex + 1
                 Else
                     llFirstGreaterIndex = loFirst.ItemIndex
                 End If
                 loRangeItem = Item(loLast.ItemIndex)
-                'stylebug 2136: force the items min & max to be in esic
+                'force the items min & max to be in esic
                 If plMaxValue <= loRangeItem.MaxValue Then
                     loRangeItem.MinValue = plMaxValue + 1
-                    'end stylebug 2136
                     llLastGreaterIndex = loLast.ItemIndex - 1
                 Else
                     llLastGreaterIndex = loLast.ItemIndex
@@ -221,7 +219,7 @@ ErrHandler:
                 With loRangeItem
                     .MinValue = plMinValue
                     .MaxValue = plMaxValue
-                    'item added at the right position (stylebug 2136)
+                    'item added at the right position
                     llIndex = llFirstGreaterIndex
                     ' Inserting after llIndex - 1 puts the new range at llFirstGreaterIndex, right
                     ' after the kept left part, so MinValue order holds.
@@ -236,7 +234,7 @@ ErrHandler:
                         coRangeItems.Add(loRangeItem, , , llIndex - 1)
                     End If
 
-                    ' highest item is the last, part of the bug 1693, stylebug 867
+                    ' highest item is the last
                     If clBaseLine > llNewHeight Then
                         .Height = clBaseLine - 1
                     Else
