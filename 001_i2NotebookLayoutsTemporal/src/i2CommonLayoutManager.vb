@@ -899,17 +899,17 @@ ErrHandler:
 
                 loChartItem = loPosItem
 
-                If loChartItem.ItemType = CType(2051, ChartItemTypeMask) Then
+                If loChartItem.ItemType = ChartItemTypeMask.ChartItemEvent Then
                     lNumEvents = lNumEvents + 1
-                ElseIf loChartItem.ItemType = CType(4, ChartItemTypeMask) Then
+                ElseIf loChartItem.ItemType = ChartItemTypeMask.ChartItemLink Then
                     lNumLinks = lNumLinks + 1
-                ElseIf loChartItem.ItemType = CType(1027, ChartItemTypeMask) Then
+                ElseIf loChartItem.ItemType = ChartItemTypeMask.ChartItemTheme Then
                     lNumThemes = lNumThemes + 1
                 Else
                     Select Case loChartItem.ItemType
-                    Case CType(0, ChartItemTypeMask), CType(67, ChartItemTypeMask), CType(131, ChartItemTypeMask)
-                    Case CType(1, ChartItemTypeMask), CType(3, ChartItemTypeMask), CType(35, ChartItemTypeMask), _
-                         CType(17, ChartItemTypeMask), CType(515, ChartItemTypeMask), CType(259, ChartItemTypeMask)
+                    Case ChartItemTypeMask.ChartItem, ChartItemTypeMask.ChartItemBox, ChartItemTypeMask.ChartItemCircle
+                    Case ChartItemTypeMask.ChartItemEnd, ChartItemTypeMask.ChartItemEntity, ChartItemTypeMask.ChartItemIcon, _
+                         ChartItemTypeMask.ChartItemLabel, ChartItemTypeMask.ChartItemOLE, ChartItemTypeMask.ChartItemTextBlock
                         lNumOtherItems = lNumOtherItems + 1
                     Case Else
                         ' shouldn't be any others in positioned items

@@ -171,7 +171,7 @@ ErrorHandler:   i2TemporalLayoutsGlobals.ErrorManager.Append(Err, "i2PrintLayout
         ' CentreChart is off only for the Adjust call and then restored. If Adjust raises, the
         ' handler rethrows before the old value is put back.
         coChart.PrintSettings.CentreChart = False
-        coChart.PrintSettings.Adjust(CType(0, PrintAdjustment))
+        coChart.PrintSettings.Adjust(PrintAdjustment.AdjustPages)
         coChart.PrintSettings.CentreChart = lbOldValue
 
         UpdateProgressBar()
@@ -358,14 +358,14 @@ ErrorHandler:   i2TemporalLayoutsGlobals.ErrorManager.ReRaise(Err, "i2PrintLayou
 
             ' Only items matching type mask 67 get a tag and are extended later. Items not
             ' matching it are the ones searched.
-            If ItemTypeIs(lt.Reference, CType(67, ChartItemTypeMask)) Then
+            If ItemTypeIs(lt.Reference, ChartItemTypeMask.ChartItemBox) Then
                 llBottomMost = -1
 
                 'Find out how far right the next items intersect horizontally with the item...
                 For llStart = (llIndex + 1) To (coGraph.Count - 1)
                     ltSeek = coGraph.Item(llStart)
 
-                    If Not ItemTypeIs(ltSeek.Reference, CType(67, ChartItemTypeMask)) Then
+                    If Not ItemTypeIs(ltSeek.Reference, ChartItemTypeMask.ChartItemBox) Then
                         ' This early exit relies on the left-to-right sort. Every following
                         ' item starts even further right.
                         If ltSeek.Extent.Left_Renamed > lt.Extent.Right_Renamed Then Exit For
@@ -402,7 +402,7 @@ ErrorHandler:   i2TemporalLayoutsGlobals.ErrorManager.ReRaise(Err, "i2PrintLayou
         For llIndex = 0 To (coGraph.Count - 1)
             lt = coGraph.Item(llIndex)
 
-            If ItemTypeIs(lt.Reference, CType(67, ChartItemTypeMask)) Then
+            If ItemTypeIs(lt.Reference, ChartItemTypeMask.ChartItemBox) Then
                 If CShort(lt.Tag) <> -1 Then
                     llNextIndex = CInt(lt.Tag)
 
@@ -582,14 +582,14 @@ ErrorHandler:   i2TemporalLayoutsGlobals.ErrorManager.ReRaise(Err, "i2PrintLayou
         For llIndex = 0 To (coGraph.Count - 1)
             lt = coGraph.Item(llIndex)
 
-            If ItemTypeIs(lt.Reference, CType(67, ChartItemTypeMask)) Then
+            If ItemTypeIs(lt.Reference, ChartItemTypeMask.ChartItemBox) Then
                 llBottomMost = -1
 
                 'Find out how far down the next items intersect vertically with the item...
                 For llStart = (llIndex + 1) To (coGraph.Count - 1)
                     ltSeek = coGraph.Item(llStart)
 
-                    If Not ItemTypeIs(ltSeek.Reference, CType(67, ChartItemTypeMask)) Then
+                    If Not ItemTypeIs(ltSeek.Reference, ChartItemTypeMask.ChartItemBox) Then
                         ' This early exit relies on the top-to-bottom sort of SortTopToBottom.
                         If ltSeek.Extent.Top > lt.Extent.Bottom Then Exit For
 
@@ -624,7 +624,7 @@ ErrorHandler:   i2TemporalLayoutsGlobals.ErrorManager.ReRaise(Err, "i2PrintLayou
         For llIndex = 0 To (coGraph.Count - 1)
             lt = coGraph.Item(llIndex)
 
-            If ItemTypeIs(lt.Reference, CType(67, ChartItemTypeMask)) Then
+            If ItemTypeIs(lt.Reference, ChartItemTypeMask.ChartItemBox) Then
                 If CInt(lt.Tag) <> -1 Then
                     llNextIndex = CInt(lt.Tag)
 

@@ -101,7 +101,7 @@ Partial Friend Module i2TemporalLayoutsGlobals
     Public Const GB_I2TL_DEFAULT_THEME_ALIGN As Boolean = True
     Public Const GB_I2TL_DEFAULT_THEME_STRAIGHTEN As Boolean = True
     Public GE_I2TL_DEFAULT_THEME_ORDER As i2TemporalLayoutsEnums.i2tlThemeOrderEnum = i2TemporalLayoutsEnums.i2tlThemeOrderEnum.i2tlThemeOrderNone
-    Public GS_I2TL_DEFAULT_THEME_ORDER_ATTRIBUTE As cyriRo.AnalysisAttributeType = CType(1, cyriRo.AnalysisAttributeType)
+    Public GS_I2TL_DEFAULT_THEME_ORDER_ATTRIBUTE As cyriRo.AnalysisAttributeType = cyriRo.AnalysisAttributeType.AnalysisAttributeEntityConnections
     Public Const GS_I2TL_DEFAULT_THEME_ORDER_CUSTOM_ATTRIBUTE As String = ""
     Public Const GB_I2TL_DEFAULT_THEME_ORDER_DESC As Boolean = True
     Public GE_I2TL_DEFAULT_PRINT_ALIGN As i2TemporalLayoutsEnums.i2tlPrintAlignEnum = i2TemporalLayoutsEnums.i2tlPrintAlignEnum.i2tlPrintAlignNone
