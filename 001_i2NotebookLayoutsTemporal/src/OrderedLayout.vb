@@ -660,11 +660,11 @@ ErrorHandler:
     ''' Exactly one property page is offered, identified by this class GUID.
     ''' </summary>
     Public Overloads Sub GetPages(ByVal pages As Interop.cyriRo.LNGuidCollection) Implements Interop.cyriRo.Ii2SpecifyPropertyPages.GetPages
-        Dim ls0345 As String
+        Dim lsPageGuid As String
 
-        ls0345 = "{29C4FFCD-28D6-4C95-8DEF-A666763F5B70}"
+        lsPageGuid = "{29C4FFCD-28D6-4C95-8DEF-A666763F5B70}"
 
-        pages.Add(ls0345)
+        pages.Add(lsPageGuid)
 
     End Sub
 
