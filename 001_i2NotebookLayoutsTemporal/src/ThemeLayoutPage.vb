@@ -809,8 +809,8 @@ ErrHandler:
         ErrorManager.Show("Theme Line Layout", -1, False)
     End Sub
 
-    Private Sub txtControl_TextChanged(ByVal eventSendr As System.Object, ByVal eventArgs As System.EventArgs) Handles txtDistance.TextChanged, txtGridPoints.TextChanged
-        Dim eventSendtTemp As i2.Windows.Forms.TextBox = DirectCast(eventSendr, i2.Windows.Forms.TextBox)
+    Private Sub txtControl_TextChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtDistance.TextChanged, txtGridPoints.TextChanged
+        Dim eventSenderTemp As i2.Windows.Forms.TextBox = DirectCast(eventSender, i2.Windows.Forms.TextBox)
         On Error GoTo ErrHandler
 
         Dim lbValid As Boolean
@@ -821,8 +821,8 @@ ErrHandler:
         lbValid = False
         ldValue = 0
 
-        lsTag = CStr(eventSendtTemp.Tag)
-        lsText = eventSendtTemp.Text
+        lsTag = CStr(eventSenderTemp.Tag)
+        lsText = eventSenderTemp.Text
 
         ' The empty branches are deliberate. Text that will not parse, or a value out of range for
         ' the key in Tag, leaves lbValid False and drops through to Fail.
@@ -858,7 +858,7 @@ EndGoodCase:
         End If
 ' Every path ends here, so the validator's error icon and tooltip always follow the latest text.
 Fail:
-        CType(eventSendtTemp.Validator, i2.Windows.Forms.Validator).Valid = lbValid
+        CType(eventSenderTemp.Validator, i2.Windows.Forms.Validator).Valid = lbValid
 
         Exit Sub
 ErrHandler:
