@@ -887,19 +887,19 @@ GenericErrHandler:
 
     Private Sub GetWidestThemeExtent(ByVal plItemIndex As Integer, ByRef plLeftExtent As Integer, ByRef plRightExtent As Integer)
         On Error GoTo GenericErrHandler
-        Dim liSoftLocalColWidth As Integer
-        Dim liThemeRight As Integer
-        Dim llLineSpacePrev As Integer
-        Dim llBorder As Integer
-        Dim liLineSpace As Integer
+        Dim liLeftmostLeft As Integer
+        Dim liIconWidth As Integer
+        Dim llIconRight As Integer
+        Dim llIconLeft As Integer
+        Dim liRightmostRight As Integer
         Dim loThemeIterator As Interop.cyriRo.LNPositionedItemIterator
         Dim loItem As Interop.cyriRo.LNPositionedItem
-        Dim liWidth As Integer
-        Dim liThemeBorder As Integer
-        Dim lyr As Interop.cyriRo.LNTheme
+        Dim liIconTop As Integer
+        Dim liIconHeight As Integer
+        Dim loTheme As Interop.cyriRo.LNTheme
 
-        liSoftLocalColWidth = coChart.ChartWidth
-        liLineSpace = coChart.ChartMinX
+        liLeftmostLeft = coChart.ChartWidth
+        liRightmostRight = coChart.ChartMinX
         loThemeIterator = coChart.PositionedItems
         loThemeIterator.MoveFirst()
 
@@ -907,25 +907,25 @@ GenericErrHandler:
             loItem = loThemeIterator.Current
 
             If i2TemporalLayoutsGlobals.IsATheme(loItem) Then
-                lyr = loItem
-                Call lyr.GetIconExtent(llBorder, liWidth, liThemeRight, liThemeBorder)
+                loTheme = loItem
+                Call loTheme.GetIconExtent(llIconLeft, liIconTop, liIconWidth, liIconHeight)
 
-                llLineSpacePrev = (liThemeRight + llBorder)
-                If llLineSpacePrev > liLineSpace Then
-                    liLineSpace = llLineSpacePrev
+                llIconRight = (liIconWidth + llIconLeft)
+                If llIconRight > liRightmostRight Then
+                    liRightmostRight = llIconRight
                 End If
 
-                If llBorder < liSoftLocalColWidth Then
-                    liSoftLocalColWidth = llBorder
+                If llIconLeft < liLeftmostLeft Then
+                    liLeftmostLeft = llIconLeft
                 End If
             End If
 
             loThemeIterator.MoveNext()
         Loop Until (loItem Is coGraph.Item(plItemIndex).Reference)
-        ' The left extent is the smallest llBorder seen, starting from ChartWidth. The right
-        ' extent is the largest liThemeRight + llBorder, starting from ChartMinX.
-        plLeftExtent = liSoftLocalColWidth
-        plRightExtent = liLineSpace
+        ' The left extent is the smallest llIconLeft seen, starting from ChartWidth. The right
+        ' extent is the largest liIconWidth + llIconLeft, starting from ChartMinX.
+        plLeftExtent = liLeftmostLeft
+        plRightExtent = liRightmostRight
 
         Exit Sub
 GenericErrHandler:
