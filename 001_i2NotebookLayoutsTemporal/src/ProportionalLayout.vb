@@ -568,7 +568,7 @@ ErrorHandler:
         ' below is dropped silently; every other code is shown.
         Dim loExceptID As Integer = ErrorManager.LastError
         Select Case loExceptID
-            Case -2147220892
+            Case i2ErrorCodes.i2ErrLayoutCancelled
                 'User chooses to cancel processing.
             Case Else
                 ErrorManager.Show()

@@ -711,7 +711,7 @@ CatchAllError:
 		ErrorManager.Append(Err, "i2ThemeLayoutControl.Ii2SyncCommand_DoCommand")
 		' An error with this one code is still appended to ErrorManager but is not shown to the
 		' user. Every other error is shown.
-		If Not (ErrorManager.LastError = -2147220892) Then
+		If Not (ErrorManager.LastError = i2ErrorCodes.i2ErrLayoutCancelled) Then
 			ErrorManager.Show()
 		End If
 	End Sub

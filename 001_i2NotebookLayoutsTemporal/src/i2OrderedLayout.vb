@@ -94,7 +94,7 @@ ErrorHandler:
                             "The layout was cancelled." _
                         )
                 Call ErrorManager.Raise( _
-                                -2147220892, _
+                                i2ErrorCodes.i2ErrLayoutCancelled, _
                                 lsVBTitle, _
                                 "i2GroupedByTimeLayout.Ii2Layout_Run", _
                                 "", _
@@ -133,7 +133,7 @@ ErrorHandler:
                                 "The layout was cancelled." _
                             )
                     Call ErrorManager.Raise( _
-                                    -2147220892, _
+                                    i2ErrorCodes.i2ErrLayoutCancelled, _
                                     lsVBTitle, _
                                     "i2GroupedByTimeLayout.Ii2Layout_Run", _
                                     "", _

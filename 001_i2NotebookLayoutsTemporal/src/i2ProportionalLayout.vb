@@ -248,7 +248,7 @@ GenericErrHandler:
                         lsTitle = i2TemporalLayoutsGlobals.PlugInLibHelper.Translator.Translate("The layout was cancelled.")
                         ' Raising here jumps to GenericErrHandler and on to ErrorManager.ReRaise.
                         ' No item has been moved yet, so cancelling leaves the graph as it was.
-                        i2TemporalLayoutsGlobals.ErrorManager.Raise(&H80040264, lsTitle, "i2ProportionalLayout.RunSpecificRate", "", 0)
+                        i2TemporalLayoutsGlobals.ErrorManager.Raise(i2TemporalLayoutsGlobals.i2ErrorCodes.i2ErrLayoutCancelled, lsTitle, "i2ProportionalLayout.RunSpecificRate", "", 0)
                     End If
                 End If
             Else
