@@ -258,7 +258,7 @@ ErrorHandler:
 
         ' TrimEnd stops a doubled separator when BaseFolder ends with a backslash. For example,
         ' "Base\" becomes "Base\anbcs.hlp".
-        m_App.Help(((DirectCast(PlugInLibHelper.Options, Interop.PlginLib.Ci2VBHOptions7)).BaseFolder).TrimEnd(CChar("\")) + "\anbcs.hlp", TOOLBAR_BUTTON_HELP_ID)
+        m_App.Help(PlugInLibHelper.Options.BaseFolder.TrimEnd(CChar("\")) + "\anbcs.hlp", TOOLBAR_BUTTON_HELP_ID)
         Exit Sub
 
 ErrorHandler:

@@ -35,7 +35,7 @@ Partial Public Class OrderedLayoutPage
     Private Sub SetUpPropertyPage()
         Dim lErrColour As Integer
         
-        With CType(PlugInLibHelper, Interop.PlginLib._Ci2VBHelper7).Translator
+        With PlugInLibHelper.Translator
             ' Right-to-left languages get a mirrored layout.
             If .RightToLeft Then Me.Mirrored = True
             Text = .Translate("Ordered")
@@ -47,18 +47,18 @@ Partial Public Class OrderedLayoutPage
         Me.i2dtApplyToSpecifiedPeriodFrom.Format = fsDateFormat
         Me.i2dtApplyToSpecifiedPeriodTo.Format = fsDateFormat
 
-        hlpWTH.HelpFile = CType(PlugInLibHelper, Interop.PlginLib._Ci2VBHelper7).Options.BaseFolder & helpFileWTH
+        hlpWTH.HelpFile = PlugInLibHelper.Options.BaseFolder & helpFileWTH
 
         CommonFunctions.SetControlFontsToSystemFont(Controls)
 
         ' The Tag is the key passed to NumericValueIsInRange when the text changes, so it selects
         ' the allowed range for this box.
         txtSeparateItemsBy.Tag = "ItemSeparation"
-        TranslationHelper.TranslateControls(CType(PlugInLibHelper, Interop.PlginLib._Ci2VBHelper7).Translator, Controls)
+        TranslationHelper.TranslateControls(PlugInLibHelper.Translator, Controls)
 
         'Set up the validtors
         Try
-            lErrColour = CType(PlugInLibHelper, Interop.PlginLib._Ci2VBHelper7).Options.ErrorColour
+            lErrColour = PlugInLibHelper.Options.ErrorColour
         Catch ex As Exception
             ' This falls back to red when the error colour cannot be read from the options.
             lErrColour = RGB(255, 0, 0)
@@ -130,8 +130,8 @@ PROC_ERR:
 
         ' The layout keeps the spacing in imperial units. It is shown in the user's units, and
         ' Apply converts it back with UserToImperial.
-        dPageWidthUserUnits = CType(PlugInLibHelper, Interop.PlginLib._Ci2VBHelper7).Translator.ImperialToUser(foOrderedLayoutControl.ItemSeparation)
-        txtSeparateItemsBy.Text = CType(PlugInLibHelper, Interop.PlginLib._Ci2VBHelper7).Translator.Measurement(dPageWidthUserUnits)
+        dPageWidthUserUnits = PlugInLibHelper.Translator.ImperialToUser(foOrderedLayoutControl.ItemSeparation)
+        txtSeparateItemsBy.Text = PlugInLibHelper.Translator.Measurement(dPageWidthUserUnits)
 
         Select Case foOrderedLayoutControl.ApplyTo
             Case i2TemporalLayoutsEnums.i2tlApplyToOptionsEnum.i2tlAptEntireChart
@@ -229,7 +229,7 @@ PROC_ERR:
 
     Public ReadOnly Property Title() As String Implements Interop.cyriRo.Ii2PropertyPage.Title
         Get
-            Return CType(PlugInLibHelper, Interop.PlginLib._Ci2VBHelper7).Translator.Translate("Ordered")
+            Return PlugInLibHelper.Translator.Translate("Ordered")
         End Get
     End Property
 
@@ -302,7 +302,7 @@ PROC_ERR:
             End If
         End If
 
-        dCurrentItemSeparation = CType(PlugInLibHelper, Interop.PlginLib._Ci2VBHelper7).Translator.UserToImperial(dCurrentItemSeparation)
+        dCurrentItemSeparation = PlugInLibHelper.Translator.UserToImperial(dCurrentItemSeparation)
         foOrderedLayoutControl.ItemSeparation = dCurrentItemSeparation
 
         If Me.optApplyToEntireChart.Checked Then
@@ -463,7 +463,7 @@ PROC_ERR:
         sTag = CType(tbThisTextbox.Tag, String)
         sText = tbThisTextbox.Text
 
-        If (CType(PlugInLibHelper, Interop.PlginLib._Ci2VBHelper7).Translator.FromMeasurementString(sText, dMaxValue)) Then
+        If (PlugInLibHelper.Translator.FromMeasurementString(sText, dMaxValue)) Then
             If NumericValueIsInRange(sTag, dMaxValue) Then
                 ' Errors from CDbl are read through Err.Number below instead of jumping to
                 ' PROC_ERR.

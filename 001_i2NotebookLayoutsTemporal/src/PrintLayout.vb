@@ -103,7 +103,7 @@ ErrorHandler:
 #Region "Ii2CommandUI"
     Private Sub Ii2CommandUI_CallHelpOn() Implements Interop.cyriRo.Ii2CommandUI.CallHelpOn
         On Error GoTo ErrorHandler
-        m_App.Help(((DirectCast(PlugInLibHelper.Options, Interop.PlginLib.Ci2VBHOptions7)).BaseFolder).TrimEnd(CChar("\")) + "\anbcs.hlp", TOOLBAR_BUTTON_HELP_ID)
+        m_App.Help(PlugInLibHelper.Options.BaseFolder.TrimEnd(CChar("\")) + "\anbcs.hlp", TOOLBAR_BUTTON_HELP_ID)
         Exit Sub
 
 ErrorHandler:

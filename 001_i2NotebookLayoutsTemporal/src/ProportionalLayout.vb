@@ -354,7 +354,7 @@ ErrorHandler:
             ' PlugInLibHelper stays Nothing until SetLocale initialises it. Until then the
             ' menu text is an empty string rather than an error.
             If Not PlugInLibHelper Is Nothing Then
-                Return DirectCast(PlugInLibHelper, PlginLib._Ci2VBHelper7).Translator.Translate(FS_PLUGIN_TITLE)
+                Return PlugInLibHelper.Translator.Translate(FS_PLUGIN_TITLE)
             End If
 
             Return String.Empty
@@ -402,7 +402,7 @@ ErrorHandler:
             On Error GoTo ErrorHandler
 
             If Not PlugInLibHelper Is Nothing Then
-                Return DirectCast(PlugInLibHelper, PlginLib._Ci2VBHelper7).Translator.Translate("Rearrange the Chart Using Proportional Layout")
+                Return PlugInLibHelper.Translator.Translate("Rearrange the Chart Using Proportional Layout")
             End If
             Return String.Empty
 
@@ -418,7 +418,7 @@ ErrorHandler:
             On Error GoTo ErrorHandler
 
             If Not PlugInLibHelper Is Nothing Then
-                Return DirectCast(PlugInLibHelper, PlginLib._Ci2VBHelper7).Translator.Translate("Proportional Chart Layout")
+                Return PlugInLibHelper.Translator.Translate("Proportional Chart Layout")
             End If
             Return String.Empty
 
@@ -434,7 +434,7 @@ ErrorHandler:
 
         ' TrimEnd leaves exactly one separator before the file name, so both "Base\" and
         ' "Base" become "Base\anbcs.hlp".
-        m_App.Help(DirectCast(PlugInLibHelper, PlginLib._Ci2VBHelper7).Options.BaseFolder.TrimEnd("\"c) + "\anbcs.hlp", TOOLBAR_BUTTON_HELP_ID)
+        m_App.Help(PlugInLibHelper.Options.BaseFolder.TrimEnd("\"c) + "\anbcs.hlp", TOOLBAR_BUTTON_HELP_ID)
 
         Exit Sub
 
@@ -515,7 +515,7 @@ ErrorHandler:
             On Error GoTo ErrorHandler
 
             If Not PlugInLibHelper Is Nothing Then
-                Return DirectCast(PlugInLibHelper, PlginLib._Ci2VBHelper7).Translator.Translate(FS_PLUGIN_TITLE)
+                Return PlugInLibHelper.Translator.Translate(FS_PLUGIN_TITLE)
             End If
             Return String.Empty
 
@@ -532,7 +532,7 @@ ErrorHandler:
         ' Unlike the text properties, this does not test PlugInLibHelper for Nothing.
         ' SetLocale must have initialised the helper before the command runs, or the error
         ' handler below is taken.
-        DirectCast(PlugInLibHelper, PlginLib._Ci2VBHelper7).Refresh()
+        PlugInLibHelper.Refresh()
 
         Dim MyLayoutManager As i2CommonLayoutManager
         Dim loi2CtrlLayout As _Ii2LayoutManager
@@ -593,7 +593,7 @@ ErrorHandler:
     ''' uses TOOLBAR_BUTTON_HELP_ID instead.
     ''' </summary>
     Public Sub PropertySheetHelp() Implements IProportionalLayout.PropertySheetHelp
-        DirectCast(PlugInLibHelper, PlginLib._Ci2VBHelper7).Application.Help(ProportionalLayout.FL_HELP_CONTEXT_ID)
+        PlugInLibHelper.Application.Help(ProportionalLayout.FL_HELP_CONTEXT_ID)
     End Sub
 
 #End Region ' "Ii2SpecifyPropertyPages

@@ -78,19 +78,13 @@ ErrorHandler:
                 ' LayoutCancelled is set before the error is raised, so the flag holds even when
                 ' the error unwinds this method.
                 LayoutCancelled = True
-                lsVBMessage = CType( _
-                        PlugInLibHelper, _
-                        Interop.PlginLib._Ci2VBHelper7 _
-                        ).Translator().IntlFormat( _
+                lsVBMessage = PlugInLibHelper.Translator().IntlFormat( _
                             "The resulting chart would be too wide." _
                         )
                 ' The user sees the reason first. The raised error then carries the translated
                 ' cancellation text as its description.
                 Call RaiseUserErrorMessage(lsVBMessage)
-                lsVBTitle = CType( _
-                        PlugInLibHelper, _
-                        Interop.PlginLib._Ci2VBHelper7 _
-                        ).Translator().Translate( _
+                lsVBTitle = PlugInLibHelper.Translator().Translate( _
                             "The layout was cancelled." _
                         )
                 Call ErrorManager.Raise( _
@@ -105,19 +99,13 @@ ErrorHandler:
                 ' This records that the user was warned. The manager clears the flag at the start
                 ' of each run.
                 WidthMessageDisplayed = True
-                lsVBMessage = CType( _
-                        PlugInLibHelper, _
-                        Interop.PlginLib._Ci2VBHelper7 _
-                        ).Translator().Translate( _
+                lsVBMessage = PlugInLibHelper.Translator().Translate( _
                             "The resulting chart will be very wide. If you continue the application may not be able to complete the operation." _
                         )
                 ' Two line breaks leave a blank line between the warning and the question.
                 lsVBMessage = lsVBMessage & vbCrLf & vbCrLf
                 lsVBMessage = lsVBMessage & _
-                        CType( _
-                        PlugInLibHelper, _
-                        Interop.PlginLib._Ci2VBHelper7 _
-                        ).Translator().Translate( _
+                        PlugInLibHelper.Translator().Translate( _
                             "Would you like to continue?" _
                         )
                 Dim lnAnswer As Integer
@@ -126,10 +114,7 @@ ErrorHandler:
                 ' Any answer other than Yes cancels in the same way as the maximum width case.
                 If lnAnswer <> MsgBoxResult.Yes Then
                     LayoutCancelled = True
-                    lsVBTitle = CType( _
-                            PlugInLibHelper, _
-                            Interop.PlginLib._Ci2VBHelper7 _
-                            ).Translator().Translate( _
+                    lsVBTitle = PlugInLibHelper.Translator().Translate( _
                                 "The layout was cancelled." _
                             )
                     Call ErrorManager.Raise( _

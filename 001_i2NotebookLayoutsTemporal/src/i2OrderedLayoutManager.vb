@@ -126,7 +126,7 @@ ErrorHandler:
         ' A missing ItemSeparation falls back to 0.2 in imperial units. The converted value is
         ' held as an Integer, so only whole soft pixels survive.
         Dim lnColumnSeparation As Integer = _
-                CType(PlugInLibHelper, Interop.PlginLib._Ci2VBHelper7).Translator.ImperialToSoftPixel(lsh_ItemSeparation)
+                PlugInLibHelper.Translator.ImperialToSoftPixel(lsh_ItemSeparation)
         ' This is written before loLayout.Run so it is already in the bag when the column layout
         ' runs.
         loLayout.Options.WriteProperty("ColumnSeparation", lnColumnSeparation)
