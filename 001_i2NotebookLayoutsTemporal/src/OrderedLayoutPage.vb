@@ -63,7 +63,7 @@ Partial Public Class OrderedLayoutPage
             ' This falls back to red when the error colour cannot be read from the options.
             lErrColour = RGB(255, 0, 0)
         End Try
-        CType(Me.txtSeparateItemsBy.Validator, i2.Windows.Forms.TextCtrlValidator).ValidationColor = System.Drawing.ColorTranslator.FromOle(lErrColour)
+        Me.txtSeparateItemsBy.Validator.ValidationColor = System.Drawing.ColorTranslator.FromOle(lErrColour)
 
     End Sub
 

@@ -82,8 +82,8 @@ Partial Public Class ThemeLayoutPage
             liTextBoxErrorColour = ColorTranslator.ToOle(System.Drawing.Color.Red)
         End Try
 		
-        CType(txtGridPoints.Validator, i2.Windows.Forms.TextCtrlValidator).ValidationColor = ColorTranslator.FromOle(liTextBoxErrorColour)
-        CType(txtDistance.Validator, i2.Windows.Forms.TextCtrlValidator).ValidationColor = ColorTranslator.FromOle(liTextBoxErrorColour)
+        txtGridPoints.Validator.ValidationColor = ColorTranslator.FromOle(liTextBoxErrorColour)
+        txtDistance.Validator.ValidationColor = ColorTranslator.FromOle(liTextBoxErrorColour)
 		
 	End Sub
 #End Region
@@ -746,7 +746,7 @@ ErrHandler:
         Else
             ' While the distance box holds an invalid value, the Distance option is checked again.
             ' The user cannot switch away until the value is fixed.
-            If Not CType(Me.txtDistance.Validator, i2.Windows.Forms.Validator).Valid Then
+            If Not Me.txtDistance.Validator.Valid Then
                 Me.optThemeSep.Checked = True
             End If
         End If
@@ -785,7 +785,7 @@ ErrHandler:
         Else
             ' While the grid-point box holds an invalid value, the Grid Points option is checked
             ' again. The user cannot switch away until the value is fixed.
-            If Not CType(Me.txtGridPoints.Validator, i2.Windows.Forms.Validator).Valid Then
+            If Not Me.txtGridPoints.Validator.Valid Then
                 Me.optThemeSepGrid.Checked = True
             End If
         End If
@@ -858,7 +858,7 @@ EndGoodCase:
         End If
 ' Every path ends here, so the validator's error icon and tooltip always follow the latest text.
 Fail:
-        CType(eventSenderTemp.Validator, i2.Windows.Forms.Validator).Valid = lbValid
+        eventSenderTemp.Validator.Valid = lbValid
 
         Exit Sub
 ErrHandler:
