@@ -365,7 +365,7 @@ ErrHandler:
 
         ' The layout control holds the separation in imperial units; the page shows it in the
         ' user's measurement units.
-        ldThemeSeparationUser = CDbl(PlugInLibHelper.Translator.ImperialToUser((foThemeLayoutControl.Separation)))
+        ldThemeSeparationUser = PlugInLibHelper.Translator.ImperialToUser((foThemeLayoutControl.Separation))
         txtDistance.Text = PlugInLibHelper.Translator.Measurement(ldThemeSeparationUser)
         ldThemeSeparationUser = foThemeLayoutControl.SeparationGridPoints()
         txtGridPoints.Text = PlugInLibHelper.Translator.Measurement(ldThemeSeparationUser)
@@ -376,7 +376,7 @@ ErrHandler:
         ValidateTextBoxValue(txtDistance, lbApplyTo, ldThemeSeparationUser)
         If Not lbApplyTo Then
             'The saved value is incorrectly formatted obtain the default from the master chart
-            ldThemeSeparationUser = CDbl(PlugInLibHelper.Translator.ImperialToUser(0.592))
+            ldThemeSeparationUser = PlugInLibHelper.Translator.ImperialToUser(0.592)
         End If
         txtDistance.Text() = PlugInLibHelper.Translator.Measurement(ldThemeSeparationUser)
         ValidateTextBoxValue(txtGridPoints, lbGridPoints, ldGridPoints)
@@ -567,7 +567,7 @@ ErrHandler:
         End If
         ' Converts back to the imperial units the layout control stores; this is the inverse of
         ' ImperialToUser in PropertyPage_Activate.
-        ldThemeSeparationUser = CDbl(PlugInLibHelper.Translator.UserToImperial(ldThemeSeparationUser))
+        ldThemeSeparationUser = PlugInLibHelper.Translator.UserToImperial(ldThemeSeparationUser)
         foThemeLayoutControl.Separation = ldThemeSeparationUser
         foThemeLayoutControl.SeparationGridPoints() = ldGridPoints
 
