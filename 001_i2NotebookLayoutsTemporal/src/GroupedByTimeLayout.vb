@@ -118,7 +118,7 @@ ErrorHandler:
         PropBag.WriteProperty("AmbiguousToDateAction", feAmbiguousToDateAction, GE_I2TL_DEFAULT_AMBIGUOUS_TO_DATE_ACTION)
         PropBag.WriteProperty("Animate", fbAnimate, False)
         PropBag.WriteProperty("LayoutIncrementally", fbLayoutIncrementally, False)
-        PropBag.WriteProperty("FirstImportedItemId", flFirstImportedItemId, CShort(-1))
+        PropBag.WriteProperty("FirstImportedItemId", flFirstImportedItemId, GL_I2TL_DEFAULT_FIRST_IMPORTED_ITEM_ID)
         Exit Sub
 
 ErrorHandler:

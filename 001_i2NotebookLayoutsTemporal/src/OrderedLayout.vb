@@ -181,7 +181,7 @@ ErrorHandler:
 
         ' Each default here must equal the default passed to the matching WriteProperty call and
         ' the field initializer. For example, ItemSeparation uses 0.2 in all three places.
-        fdItemSeparation = CDbl(PropBag.ReadProperty("ItemSeparation", 0.2))
+        fdItemSeparation = CDbl(PropBag.ReadProperty("ItemSeparation", GD_I2TL_DEFAULT_ITEM_SEPARATION))
         feApplyTo = CType(PropBag.ReadProperty("ApplyTo", GE_I2TL_DEFAULT_APPLY_TO), LayoutEnums.i2tlApplyToOptionsEnum)
         faApplyToSpecifiedPeriodFrom = CDate(PropBag.ReadProperty("SpecifiedPeriodFrom", Now))
         faApplyToSpecifiedPeriodTo = CDate(PropBag.ReadProperty("SpecifiedPeriodTo", Now))
@@ -191,7 +191,7 @@ ErrorHandler:
         fbAnimate = CBool(PropBag.ReadProperty("Animate", False))
         fbLayoutIncrementally = CBool(PropBag.ReadProperty("LayoutIncrementally", False))
         ' The default is a Short -1 widened to Integer. -1 means no first imported item.
-        flFirstImportedItemId = CInt(PropBag.ReadProperty("FirstImportedItemId", CShort(-1)))
+        flFirstImportedItemId = CInt(PropBag.ReadProperty("FirstImportedItemId", GL_I2TL_DEFAULT_FIRST_IMPORTED_ITEM_ID))
 
         Exit Sub
 
@@ -207,7 +207,7 @@ ErrorHandler:
         ' The third argument of each call is the default and must match
         ' ReadPropertiesFromPropertyBag. The dates use Now, so their default changes with every
         ' call.
-        PropBag.WriteProperty("ItemSeparation", fdItemSeparation, 0.2)
+        PropBag.WriteProperty("ItemSeparation", fdItemSeparation, GD_I2TL_DEFAULT_ITEM_SEPARATION)
         PropBag.WriteProperty("ApplyTo", feApplyTo, GE_I2TL_DEFAULT_APPLY_TO)
         PropBag.WriteProperty("SpecifiedPeriodFrom", faApplyToSpecifiedPeriodFrom, Now)
         PropBag.WriteProperty("SpecifiedPeriodTo", faApplyToSpecifiedPeriodTo, Now)
@@ -216,7 +216,7 @@ ErrorHandler:
 
         PropBag.WriteProperty("Animate", fbAnimate, False)
         PropBag.WriteProperty("LayoutIncrementally", fbLayoutIncrementally, False)
-        PropBag.WriteProperty("FirstImportedItemId", flFirstImportedItemId, CShort(-1))
+        PropBag.WriteProperty("FirstImportedItemId", flFirstImportedItemId, GL_I2TL_DEFAULT_FIRST_IMPORTED_ITEM_ID)
 
         Exit Sub
 

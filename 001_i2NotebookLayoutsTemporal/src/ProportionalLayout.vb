@@ -671,7 +671,7 @@ ErrorHandler:
         ' The key names match WritePropertiesToPropertyBag and the serialization names, and
         ' each default matches a field initialiser.
         Me.feWidthSetting = PropBag.ReadProperty("WidthSetting", i2TemporalLayoutsGlobals.GE_I2TL_DEFAULT_WIDTH_SETTING)
-        Me.flSpecifiedWidth = PropBag.ReadProperty("SpecifiedWidth", CShort(1))
+        Me.flSpecifiedWidth = PropBag.ReadProperty("SpecifiedWidth", i2TemporalLayoutsGlobals.GL_I2TL_DEFAULT_SPECIFIED_WIDTH)
         Me.feSpecifiedTimescale = PropBag.ReadProperty("SpecifiedTimescale", i2TemporalLayoutsGlobals.GE_I2TL_DEFAULT_SPECIFIED_TIMESCALE)
         Me.feApplyTo = PropBag.ReadProperty("ApplyTo", i2TemporalLayoutsGlobals.GE_I2TL_DEFAULT_APPLY_TO)
         Me.faApplyToSpecifiedPeriodFrom = PropBag.ReadProperty("SpecifiedPeriodFrom", DateAndTime.Now)
@@ -680,7 +680,7 @@ ErrorHandler:
         Me.feAmbiguousToDateAction = PropBag.ReadProperty("AmbiguousToDateAction", i2TemporalLayoutsGlobals.GE_I2TL_DEFAULT_AMBIGUOUS_TO_DATE_ACTION)
         Me.fbAnimate = PropBag.ReadProperty("Animate", False)
         Me.fbLayoutIncrementally = PropBag.ReadProperty("LayoutIncrementally", False)
-        Me.flFirstImportedItemId = PropBag.ReadProperty("FirstImportedItemId", CShort(-1))
+        Me.flFirstImportedItemId = PropBag.ReadProperty("FirstImportedItemId", i2TemporalLayoutsGlobals.GL_I2TL_DEFAULT_FIRST_IMPORTED_ITEM_ID)
 
         Exit Sub
 
@@ -696,7 +696,7 @@ ErrorHandler:
         On Error GoTo ErrorHandler
 
         PropBag.WriteProperty("WidthSetting", Me.feWidthSetting, i2TemporalLayoutsGlobals.GE_I2TL_DEFAULT_WIDTH_SETTING)
-        PropBag.WriteProperty("SpecifiedWidth", Me.flSpecifiedWidth, CShort(1))
+        PropBag.WriteProperty("SpecifiedWidth", Me.flSpecifiedWidth, i2TemporalLayoutsGlobals.GL_I2TL_DEFAULT_SPECIFIED_WIDTH)
         PropBag.WriteProperty("SpecifiedTimescale", Me.feSpecifiedTimescale, i2TemporalLayoutsGlobals.GE_I2TL_DEFAULT_SPECIFIED_TIMESCALE)
         PropBag.WriteProperty("ApplyTo", Me.feApplyTo, i2TemporalLayoutsGlobals.GE_I2TL_DEFAULT_APPLY_TO)
         PropBag.WriteProperty("SpecifiedPeriodFrom", Me.faApplyToSpecifiedPeriodFrom, DateAndTime.Now)
@@ -705,7 +705,7 @@ ErrorHandler:
         PropBag.WriteProperty("AmbiguousToDateAction", Me.feAmbiguousToDateAction, i2TemporalLayoutsGlobals.GE_I2TL_DEFAULT_AMBIGUOUS_TO_DATE_ACTION)
         PropBag.WriteProperty("Animate", Me.fbAnimate, False)
         PropBag.WriteProperty("LayoutIncrementally", Me.fbLayoutIncrementally, False)
-        PropBag.WriteProperty("FirstImportedItemId", Me.flFirstImportedItemId, CShort(-1))
+        PropBag.WriteProperty("FirstImportedItemId", Me.flFirstImportedItemId, i2TemporalLayoutsGlobals.GL_I2TL_DEFAULT_FIRST_IMPORTED_ITEM_ID)
 
         Exit Sub
 

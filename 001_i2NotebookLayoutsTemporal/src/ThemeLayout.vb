@@ -466,10 +466,10 @@ CatchAllError:
 			' an Interop.i2PropertyBags bag.
 			.feApplyTo = CType(PropBag.ReadProperty("ApplyTo", GE_I2TL_DEFAULT_APPLY_TO), i2tlApplyToOptionsEnum)
 			.feThemeSepOption = CType(PropBag.ReadProperty("SeparationOption", GE_I2TL_DEFAULT_THEME_SEP_OPTIONS), i2tlThemeSepOptionsEnum)
-			.flThemeSep = PropBag.ReadProperty("Separation", 0.592)
+			.flThemeSep = PropBag.ReadProperty("Separation", GL_I2TL_DEFAULT_THEME_SEP)
 			' The default is the Short 2, which widens to the Double field, so an absent key gives
 			' 2.0.
-			.flThemeSepGrid = PropBag.ReadProperty("SeparationGridPoints", CType(2, Short))
+			.flThemeSepGrid = PropBag.ReadProperty("SeparationGridPoints", GL_I2TL_DEFAULT_THEME_SEP_GRID)
 			.fbThemesAlign = PropBag.ReadProperty("AlignThemes", True)
 			.fbThemesStraighten = PropBag.ReadProperty("StraightenThemes", True)
 			.feThemeOrder = CType(PropBag.ReadProperty("OrderOption", GE_I2TL_DEFAULT_THEME_ORDER), i2tlThemeOrderEnum)
@@ -493,8 +493,8 @@ CatchAllError:
 		With Me
 			PropBag.WriteProperty("ApplyTo", .feApplyTo, GE_I2TL_DEFAULT_APPLY_TO)
 			PropBag.WriteProperty("SeparationOption", .feThemeSepOption, GE_I2TL_DEFAULT_THEME_SEP_OPTIONS)
-			PropBag.WriteProperty("Separation", .flThemeSep, 0.592)
-			PropBag.WriteProperty("SeparationGridPoints", .flThemeSepGrid, CType(2, Short))
+			PropBag.WriteProperty("Separation", .flThemeSep, GL_I2TL_DEFAULT_THEME_SEP)
+			PropBag.WriteProperty("SeparationGridPoints", .flThemeSepGrid, GL_I2TL_DEFAULT_THEME_SEP_GRID)
 			PropBag.WriteProperty("AlignThemes", .fbThemesAlign, True)
 			PropBag.WriteProperty("StraightenThemes", .fbThemesStraighten, True)
 			PropBag.WriteProperty("OrderOption", .feThemeOrder, GE_I2TL_DEFAULT_THEME_ORDER)

@@ -376,7 +376,7 @@ ErrHandler:
         ValidateTextBoxValue(txtDistance, lbApplyTo, ldThemeSeparationUser)
         If Not lbApplyTo Then
             'The saved value is incorrectly formatted obtain the default from the master chart
-            ldThemeSeparationUser = PlugInLibHelper.Translator.ImperialToUser(0.592)
+            ldThemeSeparationUser = PlugInLibHelper.Translator.ImperialToUser(GL_I2TL_DEFAULT_THEME_SEP)
         End If
         txtDistance.Text() = PlugInLibHelper.Translator.Measurement(ldThemeSeparationUser)
         ValidateTextBoxValue(txtGridPoints, lbGridPoints, ldGridPoints)

@@ -229,7 +229,7 @@ ErrLabel:
         Dim lbLayoutIncrementally As Boolean = coOptions.ReadProperty("LayoutIncrementally", False)
         ' -1 means no imported range. The range is narrowed to imported items only when
         ' LayoutIncrementally is set and another id is given.
-        Dim llFirstImportedItemId As Integer = coOptions.ReadProperty("FirstImportedItemId", CShort(-1))
+        Dim llFirstImportedItemId As Integer = coOptions.ReadProperty("FirstImportedItemId", GL_I2TL_DEFAULT_FIRST_IMPORTED_ITEM_ID)
 
         'if reading only a range on incremental layout, set the first and last items if ranges.
         If lbLayoutIncrementally And llFirstImportedItemId <> -1 Then

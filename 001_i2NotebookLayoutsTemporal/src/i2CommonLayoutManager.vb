@@ -263,7 +263,7 @@ Friend Class i2CommonLayoutManager
         Dim loFirstShiftItem As LNPositionedItem
 
         ' With the default of 0, this check never stops the layout.
-        llMinNumControllingItems = poOptions.ReadProperty("MinNumControllingItems", CShort(0))
+        llMinNumControllingItems = poOptions.ReadProperty("MinNumControllingItems", GL_I2TL_DEFAULT_MIN_NUM_CONTROLLING_ITEMS)
         llNumSelectedControllingItems = CountControllingItemsInGraph(loGraph)
         If llNumSelectedControllingItems < llMinNumControllingItems Then
             lsLogString = PlugInLibHelper.Translator.IntlFormat("There must be at least %d controlling items to perform this layout", llMinNumControllingItems)
@@ -639,19 +639,19 @@ ErrHandler:
 
         Select lsLayoutClass
         Case "i2GrpByTmLayoutManager"
-            lsGroupItemsWithin = poOptions.ReadProperty("GroupItemsWithin", CShort(1))
+            lsGroupItemsWithin = poOptions.ReadProperty("GroupItemsWithin", GL_I2TL_DEFAULT_GROUP_ITEMS_WITHIN)
             leTimescale = poOptions.ReadProperty("GroupIntervalTimescale", GE_I2TL_DEFAULT_GROUP_INTERVAL_TIMESCALE)
             lsGroupItemsWithin = lsGroupItemsWithin & " " & GetTimescaleDescription(leTimescale)
 
-            lsItemSeparation = PlugInLibHelper.Translator.ImperialToUser(poOptions.ReadProperty("GroupedItemsSeparation", 0.2))
-            lsGroupSeparation = PlugInLibHelper.Translator.ImperialToUser(poOptions.ReadProperty("GroupSeparation", CShort(2)))
+            lsItemSeparation = PlugInLibHelper.Translator.ImperialToUser(poOptions.ReadProperty("GroupedItemsSeparation", GD_I2TL_DEFAULT_GROUPED_ITEMS_SEPARATION))
+            lsGroupSeparation = PlugInLibHelper.Translator.ImperialToUser(poOptions.ReadProperty("GroupSeparation", GL_I2TL_DEFAULT_GROUP_SEPARATION))
 
             Call LogLayoutInfo(ProgressKeyEnum.pkLayoutGBTGroupItemsWithin, "Group Items Within", lsGroupItemsWithin)
             Call LogLayoutInfo(ProgressKeyEnum.pkLayoutGBTSeparateItemsBy, "Separate Items By", lsItemSeparation)
             Call LogLayoutInfo(ProgressKeyEnum.pkLayoutGBTSeparateGroupsBy, "Separate Groups By", lsGroupSeparation)
 
         Case "i2OrderedLayoutManager"
-            lsItemSeparation = PlugInLibHelper.Translator.ImperialToUser(poOptions.ReadProperty("ItemSeparation", 0.2))
+            lsItemSeparation = PlugInLibHelper.Translator.ImperialToUser(poOptions.ReadProperty("ItemSeparation", GD_I2TL_DEFAULT_ITEM_SEPARATION))
             Call LogLayoutInfo(ProgressKeyEnum.pkLayoutOrdSeparateItemsBy, "Separate Items By", lsItemSeparation)
 
         Case "i2PropLayoutManager"
@@ -660,7 +660,7 @@ ErrHandler:
             Case i2tlWidthOptionsEnum.i2tlWidMinimise
                 lsWidthSetting = "Set Automatically"
             Case i2tlWidthOptionsEnum.i2tlWidSpecifyWidth
-                lsSpecifiedWidth = poOptions.ReadProperty("SpecifiedWidth", CShort(1))
+                lsSpecifiedWidth = poOptions.ReadProperty("SpecifiedWidth", GL_I2TL_DEFAULT_SPECIFIED_WIDTH)
                 lsWidthSetting = "Specify Width - " & lsSpecifiedWidth
 
             Case i2tlWidthOptionsEnum.i2tlWidSpecifyTimescale

@@ -106,7 +106,7 @@ ErrorHandler:
         ' graph.
         llViewDurationIncrement = 1
         lbHaveDate = False
-        llIncrementInterval = CInt(coOptions.ReadProperty("GroupItemsWithin", CShort(1)))
+        llIncrementInterval = CInt(coOptions.ReadProperty("GroupItemsWithin", GL_I2TL_DEFAULT_GROUP_ITEMS_WITHIN))
 
         leTimescale = CType(coOptions.ReadProperty("GroupIntervalTimescale", _
                                                     GE_I2TL_DEFAULT_GROUP_INTERVAL_TIMESCALE), _

@@ -151,14 +151,14 @@ ErrorHandler:
         loLayout.Chart = coChart
         loLayout.Options = coOptions
 
-        ldGroupInterval = CDbl(coOptions.ReadProperty("GroupItemsWithin", CShort(1)))
+        ldGroupInterval = CDbl(coOptions.ReadProperty("GroupItemsWithin", GL_I2TL_DEFAULT_GROUP_ITEMS_WITHIN))
         leIntervalTimescale = CType(coOptions.ReadProperty("GroupIntervalTimescale", _
                                                             GE_I2TL_DEFAULT_GROUP_INTERVAL_TIMESCALE), _
                                                             i2TemporalLayoutsEnums.i2tlTimescaleOptionsEnum)
 
         ' Imperial spacing between columns inside a group, 0.2 by default. Its soft-pixel value
         ' overwrites ColumnSeparation, so the layout's own default of 2 for that key is not used.
-        ldGroupSeparation = CDbl(coOptions.ReadProperty("GroupedItemsSeparation", 0.2))
+        ldGroupSeparation = CDbl(coOptions.ReadProperty("GroupedItemsSeparation", GD_I2TL_DEFAULT_GROUPED_ITEMS_SEPARATION))
 
         'Convert from Imperial to Soft Pixels
         llIntersetSeparation = CInt(PlugInLibHelper.Translator.ImperialToSoftPixel( _
@@ -168,7 +168,7 @@ ErrorHandler:
         loLayout.Options.WriteProperty("ColumnSeparation", llIntersetSeparation)
 
         ' Spacing between groups, in imperial units, 2 by default.
-        ldGroupSeparation = CDbl(coOptions.ReadProperty("GroupSeparation", CShort(2)))
+        ldGroupSeparation = CDbl(coOptions.ReadProperty("GroupSeparation", GL_I2TL_DEFAULT_GROUP_SEPARATION))
         llGroupSeparationSoftPixel = CInt(PlugInLibHelper.Translator.ImperialToSoftPixel( _
                                                     ldGroupSeparation))
         ' The converted value is stored under its own key, so GroupSeparation keeps its imperial

@@ -122,7 +122,7 @@ ErrorHandler:
         loLayout.Options = coOptions
 
         ' Need to turn ItemSeparation into ColumnSeparation for _Ii2Layout
-        Dim lsh_ItemSeparation As Double = coOptions.ReadProperty("ItemSeparation", 0.2)
+        Dim lsh_ItemSeparation As Double = coOptions.ReadProperty("ItemSeparation", GD_I2TL_DEFAULT_ITEM_SEPARATION)
         ' A missing ItemSeparation falls back to 0.2 in imperial units. The converted value is
         ' held as an Integer, so only whole soft pixels survive.
         Dim lnColumnSeparation As Integer = _

@@ -440,7 +440,7 @@ GenericErrHandler:
         '   measured from the start of the first item
         '   to the end of the last item
 
-        lfSpecifiedWidth = CInt(coOptions.ReadProperty("SpecifiedWidth", 1S))
+        lfSpecifiedWidth = CInt(coOptions.ReadProperty("SpecifiedWidth", i2TemporalLayoutsGlobals.GL_I2TL_DEFAULT_SPECIFIED_WIDTH))
         lfNewWidthVector = CInt(i2TemporalLayoutsGlobals.PlugInLibHelper.Translator.ImperialToSoftPixel(lfSpecifiedWidth))
         Dim liThemeWidth As Integer
         Dim lbThemeFirst As Boolean

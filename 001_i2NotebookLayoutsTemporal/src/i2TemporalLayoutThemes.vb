@@ -298,7 +298,7 @@ eh:
 
         ' These defaults apply only when the keys are absent. i2ThemeLayoutManager.Run writes
         ' ThemeSepPixels and ThemeAlignX before it calls this.
-        mlThemeSep = coOptions.ReadProperty("ThemeSepPixels", 50S)
+        mlThemeSep = coOptions.ReadProperty("ThemeSepPixels", GL_I2TL_DEFAULT_THEME_SEP_PIXELS)
         mbAlignThemes = coOptions.ReadProperty("AlignThemes", True)
         mlXAlign = coOptions.ReadProperty("ThemeAlignX", coGraph.Left_Renamed)
 
@@ -512,8 +512,8 @@ eh:
         mbOptStraighten = coOptions.ReadProperty("StraightenThemes", True)
         mbOptDescending = coOptions.ReadProperty("OrderDescending", True)
         mlThemeSepOption = coOptions.ReadProperty("SeparationOption", GE_I2TL_DEFAULT_THEME_SEP_OPTIONS)
-        mlThemeSep = coOptions.ReadProperty("Separation", 0.592)
-        mlSepGridPoints = coOptions.ReadProperty("SeparationGridPoints", 2S)
+        mlThemeSep = coOptions.ReadProperty("Separation", GL_I2TL_DEFAULT_THEME_SEP)
+        mlSepGridPoints = coOptions.ReadProperty("SeparationGridPoints", GL_I2TL_DEFAULT_THEME_SEP_GRID)
         mlApplyTo = coOptions.ReadProperty("ApplyTo", GE_I2TL_DEFAULT_APPLY_TO)
         mbAlign = coOptions.ReadProperty("AlignThemes", True)
         mbAnimate = coOptions.ReadProperty("Animate", False)
