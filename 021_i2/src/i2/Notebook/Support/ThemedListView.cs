@@ -266,7 +266,7 @@ namespace i2.Notebook.Support
 			graphics.DrawLine( pen, new Point( rectangle.Left, rectangle.Top ), new Point( rectangle.Right, rectangle.Top ) );
 			graphics.DrawLine( pen, new Point( rectangle.Left, rectangle.Bottom ), new Point( rectangle.Right, rectangle.Bottom ) );
 
-			// if there are no columns (e.g. this is an empty header control then there is no more painting to do QLC-1391
+			// if there are no columns (e.g. this is an empty header control then there is no more painting to do
 			if ( columnIndex < 0 )
 			{
 				return;
