@@ -141,7 +141,7 @@ namespace i2.Notebook.Support
             int newR = (int) Math.Min(255, Math.Max(0, (factor * baseColour.R)));
             int newG = (int) Math.Min(255, Math.Max(0, (factor * baseColour.G)));
             int newB = (int) Math.Min(255, Math.Max(0, (factor * baseColour.B)));
-            return Color.FromArgb((int)baseColour.A, newR, newG, newB);
+            return Color.FromArgb(baseColour.A, newR, newG, newB);
         }
         #endregion
 

@@ -449,7 +449,7 @@ namespace i2.Notebook.Support
 			{
 				switch (m.Msg)				
 				{
-					case (int)NativeMethods.WM_MOUSEMOVE:
+					case NativeMethods.WM_MOUSEMOVE:
 						// LParam gives header-client coordinates for hit testing. The cursor
 						// position converted to list view coordinates places the tip, which is
 						// shown on the list view.

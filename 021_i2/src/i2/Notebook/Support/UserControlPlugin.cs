@@ -54,12 +54,12 @@ namespace i2.Notebook.Support
 
         void Ii2PersistProperties.ReadPropertiesFromStream(IStream stream)
         {
-            PluginSerializationHelper.LoadStream(this, stream as System.Runtime.InteropServices.ComTypes.IStream);
+            PluginSerializationHelper.LoadStream(this, stream);
         }
 
         void Ii2PersistProperties.WritePropertiesToStream(IStream stream)
         {
-            PluginSerializationHelper.SaveStream(this, stream as System.Runtime.InteropServices.ComTypes.IStream);
+            PluginSerializationHelper.SaveStream(this, stream);
         }
 
         void Ii2PersistProperties.ReadPropertiesFromPropertyBag(IPropertyBag propertyBag)
