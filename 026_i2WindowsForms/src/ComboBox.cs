@@ -390,7 +390,7 @@ namespace i2.Windows.Forms
                         break;
                     case 0x00000134:	// WM_CTLCOLORLISTBOX
                         // LParam holds the drop-down list window handle.
-                        IntPtr left = (IntPtr)m.LParam;
+                        IntPtr left = m.LParam;
 
                         if (left != IntPtr.Zero)
                         {

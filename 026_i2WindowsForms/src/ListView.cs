@@ -199,7 +199,7 @@ namespace i2.Windows.Forms
 			// Both hooks subclass the same header window, and OnHandleDestroyed releases each of
 			// them.
 			mScrollingHeaderHook = new ListViewScrollingHeaderHook();
-			IntPtr header = (IntPtr)Win32.Comctl32.SendListViewMessage(new HandleRef(this, this.Handle), ListViewMessage.GetHeader, IntPtr.Zero, IntPtr.Zero);
+			IntPtr header = Win32.Comctl32.SendListViewMessage(new HandleRef(this, this.Handle), ListViewMessage.GetHeader, IntPtr.Zero, IntPtr.Zero);
 			if (header != IntPtr.Zero)
 			{
 				mHeaderHook.AssignHandle(header);
@@ -445,7 +445,7 @@ namespace i2.Windows.Forms
 					#endregion Reflected WM_NOTIFY
 					#region LVM_DELETECOLUMN
 					case 0x1000 + 28:		// LVM_DELETECOLUMN
-						int itemIndex = (int)(IntPtr)m.WParam;
+						int itemIndex = (int)m.WParam;
 						// Deleting the only remaining column leaves nothing to sort, so the index
 						// becomes -1.
 						if (this.Columns.Count == 1)
@@ -468,7 +468,7 @@ namespace i2.Windows.Forms
 						// columns, and that must not shift the sort index.
 						if (!this.RecreatingHandle)
 						{
-							int columnIndex = (int)(IntPtr)m.WParam;
+							int columnIndex = (int)m.WParam;
 							// Inserting at or before the sorted column pushes it one place right.
 							// The first column, inserted while the header has no items, leaves the
 							// index as it is.
@@ -573,7 +573,7 @@ namespace i2.Windows.Forms
 		{
 			int columnCount = 0;
 
-			IntPtr header = (IntPtr)Win32.Comctl32.SendListViewMessage(new HandleRef(this, this.Handle), ListViewMessage.GetHeader, IntPtr.Zero, IntPtr.Zero);
+			IntPtr header = Win32.Comctl32.SendListViewMessage(new HandleRef(this, this.Handle), ListViewMessage.GetHeader, IntPtr.Zero, IntPtr.Zero);
 			if (header != IntPtr.Zero)
 				columnCount = Win32.Comctl32.SendHeaderMessage(new HandleRef(this, header), HeaderMessage.GetItemCount, IntPtr.Zero, IntPtr.Zero);
 
@@ -1159,7 +1159,7 @@ namespace i2.Windows.Forms
 		{
 			int result = 0;
 
-			IntPtr header = (IntPtr)Win32.Comctl32.SendListViewMessage(new HandleRef(this, this.Handle), ListViewMessage.GetHeader, IntPtr.Zero, IntPtr.Zero);
+			IntPtr header = Win32.Comctl32.SendListViewMessage(new HandleRef(this, this.Handle), ListViewMessage.GetHeader, IntPtr.Zero, IntPtr.Zero);
 			if (header != IntPtr.Zero)
 			{
 				HeaderItem item = new HeaderItem();
@@ -1207,7 +1207,7 @@ namespace i2.Windows.Forms
 		{
 			int result = 0;
 
-			IntPtr header = (IntPtr)Win32.Comctl32.SendListViewMessage(new HandleRef(this, this.Handle), ListViewMessage.GetHeader, IntPtr.Zero, IntPtr.Zero);
+			IntPtr header = Win32.Comctl32.SendListViewMessage(new HandleRef(this, this.Handle), ListViewMessage.GetHeader, IntPtr.Zero, IntPtr.Zero);
 			if (header != IntPtr.Zero)
 			{
 				HeaderItem item = new HeaderItem();
