@@ -390,13 +390,13 @@ namespace i2.Windows.Forms
                         break;
                     case 0x00000134:	// WM_CTLCOLORLISTBOX
                         // LParam holds the drop-down list window handle.
-                        IntPtr left = m.LParam;
+                        IntPtr listHandle = m.LParam;
 
-                        if (left != IntPtr.Zero)
+                        if (listHandle != IntPtr.Zero)
                         {
                             if (this.DropDownStyle != ComboBoxStyle.Simple)
                             {
-                                this.SetDropDownPosition(left);
+                                this.SetDropDownPosition(listHandle);
                             }
 
                             // The hook is attached only once per drop-down. It is released on
@@ -404,7 +404,7 @@ namespace i2.Windows.Forms
                             if (m_listHook == null)
                             {
                                 m_listHook = new ComboBoxDropDownHook(this);
-                                m_listHook.AssignHandle(left);
+                                m_listHook.AssignHandle(listHandle);
                             }
                         }
                         break;
