@@ -47,15 +47,15 @@ namespace i2.Notebook.Support
         private static IEnumerable<string> SplitIntoWords(string item)
         {
             StringBuilder word = new StringBuilder();
-            bool wasWhitespace = false;
+            bool wasNonWhitespace = false;
 
             foreach (Char letter in item)
             {
-                // isWhiteSpace holds true for a non-whitespace character. A word starts on the
+                // isNonWhitespace holds true for a non-whitespace character. A word starts on the
                 // step from whitespace to non-whitespace, and only those characters are appended,
                 // so "  ab cd" yields "ab" and "cd".
-                bool isWhiteSpace = !char.IsWhiteSpace(letter);
-                if (!wasWhitespace && isWhiteSpace)
+                bool isNonWhitespace = !char.IsWhiteSpace(letter);
+                if (!wasNonWhitespace && isNonWhitespace)
                 {
                     if (word.Length > 0)
                     {
@@ -64,8 +64,8 @@ namespace i2.Notebook.Support
 
                     word = new StringBuilder();
                 }
-                wasWhitespace = isWhiteSpace;
-                if (wasWhitespace)
+                wasNonWhitespace = isNonWhitespace;
+                if (wasNonWhitespace)
                     word.Append(letter);
             }
 
