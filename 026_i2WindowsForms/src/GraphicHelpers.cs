@@ -149,16 +149,16 @@ namespace i2.Windows.Forms
 		{
 			Bitmap gsBitmap = new Bitmap(sourceBitmap.Width,
 										sourceBitmap.Height);
-			for (int x = 0; x < gsBitmap.Height; x++)
+			for (int y = 0; y < gsBitmap.Height; y++)
 			{
-				for (int y = 0; y < gsBitmap.Width; y++)
+				for (int x = 0; x < gsBitmap.Width; x++)
 				{
-					Color c = sourceBitmap.GetPixel(y, x);
+					Color c = sourceBitmap.GetPixel(x, y);
 
 					// The weights sum to 1, so luma stays within 0..255.
 					int luma = (int)(c.R * 0.3 + c.G * 0.59 + c.B * 0.11);
 
-					gsBitmap.SetPixel(y, x, Color.FromArgb(luma, luma, luma));
+					gsBitmap.SetPixel(x, y, Color.FromArgb(luma, luma, luma));
 				}
 			}
 
