@@ -244,59 +244,57 @@ Partial Public NotInheritable Class CXmlImporter
 
     ' Read component properties.
     Protected Overrides Sub ReadProperties(ByVal info As SerializationInfo)
-        Dim si As SerializationInfo = info
-        m_persistedData.IsFirstRun = si.GetBoolean("IsFirstRun")
+        m_persistedData.IsFirstRun = info.GetBoolean("IsFirstRun")
 
         ' Value of XML transform.
-        m_persistedData.TransformEnabled = si.GetBoolean("TransformEnabled")
+        m_persistedData.TransformEnabled = info.GetBoolean("TransformEnabled")
 
         ' Value of automatic layout.
-        m_persistedData.UseLayout = si.GetBoolean("UseLayout")
+        m_persistedData.UseLayout = info.GetBoolean("UseLayout")
 
         ' Value of new chart option.
-        m_persistedData.UseNewChart = si.GetBoolean("UseNewChart")
+        m_persistedData.UseNewChart = info.GetBoolean("UseNewChart")
 
         ' Last XML main dialog location.
-        Dim xMainPoint As Integer = si.GetInt32("MainPointX")
-        Dim yMainPoint As Integer = si.GetInt32("MainPointY")
+        Dim xMainPoint As Integer = info.GetInt32("MainPointX")
+        Dim yMainPoint As Integer = info.GetInt32("MainPointY")
         m_persistedData.DesktopLocation = New Drawing.Point(xMainPoint, yMainPoint)
 
         ' Last XML file opened.
-        m_persistedData.LastXmlFileName = si.GetString("LastXmlFileName")
+        m_persistedData.LastXmlFileName = info.GetString("LastXmlFileName")
 
         ' Last XSL file selected.
-        m_persistedData.LastXslFileName = si.GetString("LastXslFileName")
+        m_persistedData.LastXslFileName = info.GetString("LastXslFileName")
 
         ' Validation step during import.
-        m_persistedData.EnhancedValidation = si.GetBoolean("EnhancedValidation")
+        m_persistedData.EnhancedValidation = info.GetBoolean("EnhancedValidation")
     End Sub
 
     ' Write component properties.
     Protected Overrides Sub WriteProperties(ByVal info As SerializationInfo)
-        Dim si As SerializationInfo = info
-        si.AddValue("IsFirstRun", m_persistedData.IsFirstRun)
+        info.AddValue("IsFirstRun", m_persistedData.IsFirstRun)
 
         ' Value of XML transform.
-        si.AddValue("TransformEnabled", m_persistedData.TransformEnabled)
+        info.AddValue("TransformEnabled", m_persistedData.TransformEnabled)
 
         ' Value of automatic layout.
-        si.AddValue("UseLayout", m_persistedData.UseLayout)
+        info.AddValue("UseLayout", m_persistedData.UseLayout)
 
         ' Value of new chart layout.
-        si.AddValue("UseNewChart", m_persistedData.UseNewChart)
+        info.AddValue("UseNewChart", m_persistedData.UseNewChart)
 
         ' Last XML dialog point.
-        si.AddValue("MainPointX", m_persistedData.DesktopLocation.X)
-        si.AddValue("MainPointY", m_persistedData.DesktopLocation.Y)
+        info.AddValue("MainPointX", m_persistedData.DesktopLocation.X)
+        info.AddValue("MainPointY", m_persistedData.DesktopLocation.Y)
 
         ' Last XML file opened.
-        si.AddValue("LastXmlFileName", m_persistedData.LastXmlFileName)
+        info.AddValue("LastXmlFileName", m_persistedData.LastXmlFileName)
 
         ' Last XSL file selected.
-        si.AddValue("LastXslFileName", m_persistedData.LastXslFileName)
+        info.AddValue("LastXslFileName", m_persistedData.LastXslFileName)
 
         ' Current XML validation
-        si.AddValue("EnhancedValidation", m_persistedData.EnhancedValidation)
+        info.AddValue("EnhancedValidation", m_persistedData.EnhancedValidation)
     End Sub
 
 #End Region ' ISupportPersist
