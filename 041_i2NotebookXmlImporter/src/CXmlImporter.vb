@@ -569,7 +569,7 @@ Partial Public NotInheritable Class CXmlImporter
 
                 'in case the fit causes more native data dumps
                 If Not m_chart Is Nothing Then
-                    '#32716 force the UI into shape after a long import
+                    'force the UI into shape after a long import
                     '(otherwise the wizard appears over the main window)
                     m_chart.ForceRedraw()
                 End If
@@ -811,7 +811,7 @@ Partial Public NotInheritable Class CXmlImporter
                     End With
                 End If
             End If
-            'perform an enhanced check for more business-rule specific validation(ANB-3464)
+            'perform an enhanced check for more business-rule specific validation
             If m_persistedData.EnhancedValidation Then
                 If m_persistedData.TransformEnabled Then
                     inputStream = New MemoryStream()
@@ -918,7 +918,7 @@ Partial Public NotInheritable Class CXmlImporter
 
     Private Function MemoryStreamFromDocument(ByVal xdoc As XmlDocument) As MemoryStream
         Dim inputStream As New MemoryStream
-        '3460 - Make sure Xml file is converted to unicode.
+        'Make sure Xml file is converted to unicode.
         Dim XmlSettings As XmlWriterSettings = New XmlWriterSettings()
         XmlSettings.Encoding = System.Text.Encoding.Unicode
         XmlSettings.Indent = True
@@ -939,7 +939,6 @@ Partial Public NotInheritable Class CXmlImporter
             Dim preamble(8192) As Byte
             Dim bytesToCheck As Integer = fileStream.Read(preamble, 0, 8192)
             fileStream.Seek(0, SeekOrigin.Begin)
-            'ANB - 3460
             For Each encodInfo As EncodingInfo In Encoding.GetEncodings()
                 Dim currentpreamble() As Byte = encodInfo.GetEncoding().GetPreamble()
                 'only check encodings whose preamble is shorter than the data read
@@ -1552,7 +1551,7 @@ Partial Public NotInheritable Class CXmlImporter
                 End With
             End If
         End If
-        ' check for more business-rule specific validation(ANB-3464)
+        ' check for more business-rule specific validation
         If Not EnhancedCheckXMLValid(XmlFile, GetEnhancedSchemaLocation(), GetEnhancedTransformLocation()) Then
             If m_schemaErrors IsNot Nothing Then
                 sw = Nothing

@@ -79,7 +79,7 @@ Partial Friend Class ImporterForm
       ' If an ArithmeticException is raised, the form keeps the location set in the designer,
       ' since StartPosition is Manual.
       Try
-         Dim frmBounds As Rectangle = Me.DesktopBounds ' SIR 18576 - in-place editing is closing when a window is moved within another window
+         Dim frmBounds As Rectangle = Me.DesktopBounds ' in-place editing is closing when a window is moved within another window
          Dim workingArea As Rectangle = System.Windows.Forms.Screen.FromRectangle(frmBounds).WorkingArea
 
          ' Only the first showing is centred on the host application window, and the flag is
@@ -97,8 +97,8 @@ Partial Friend Class ImporterForm
             frmBounds.X = m_persistedData.DesktopLocation.X
             frmBounds.Y = m_persistedData.DesktopLocation.Y
          End If
-         ' SIR 18460 - retaining the original size caused problems when restored onto new screensize creating a huge window, therefore form size is not restored - screen size could be explicitly stored per user and compared!
-         Me.DesktopBounds = CommonFunctions.GetVisibleDesktopBounds(frmBounds) ' SIR 18576
+         ' retaining the original size caused problems when restored onto new screensize creating a huge window, therefore form size is not restored - screen size could be explicitly stored per user and compared!
+         Me.DesktopBounds = CommonFunctions.GetVisibleDesktopBounds(frmBounds)
       Catch ex As ArithmeticException
          ' do nothing
       End Try
