@@ -483,7 +483,7 @@ End Sub
 		' An empty chart jumps to errhand with 12345, which ends the command without an error
 		' message.
 		If lngTotalSelText = 0 Then
-			Err.Raise(12345)
+			Err.Raise(OUR_CANCEL)
 		End If
 
 		If lngTotalHiddenText > 0 Then
@@ -551,13 +551,13 @@ errhand:
 			objHG = Nothing
 		End If
 
-		If Err.Number <> 12345 And Err.Number <> 0 Then
+		If Err.Number <> OUR_CANCEL And Err.Number <> 0 Then
 			frmHelperCheck = New MessageBoxHelper.Win32Window(New IntPtr(CInt(gobjHelper.Application.HWnd)))
 			i2.Notebook.Internal.MessageBoxHelper.Show(frmHelperCheck, gobjHelper.Translator.Translate(Err.Description), gobjHelper.Application.Caption, MessageBoxButtons.OK)
 			blnOK = False
 		End If
 
-		If Err.Number = 12345 Then
+		If Err.Number = OUR_CANCEL Then
 			blnOK = False
 		End If
 
@@ -730,7 +730,7 @@ errhand:
 				If lngWords < 0 Then
 					' 12345 is the code DoCommand treats as a silent stop, so no message box is
 					' shown for it.
-					Err.Raise(12345, gobjHelper.Translator.Translate("Check Block"), gobjHelper.Translator.Translate("Unable to check block"))
+					Err.Raise(OUR_CANCEL, gobjHelper.Translator.Translate("Check Block"), gobjHelper.Translator.Translate("Unable to check block"))
 				End If
 
 				Select Case lngWords
@@ -1087,8 +1087,8 @@ errhand:
 		mobjCurrAttribute = Nothing
 		' Cancel (12345) is raised again so that it leaves the attribute loop. Any other error on
 		' an attribute ends this item's attribute check without a message.
-		If Err.Number = 12345 Then
-			Err.Raise(12345)
+		If Err.Number = OUR_CANCEL Then
+			Err.Raise(OUR_CANCEL)
 		End If
 
 	End Function
@@ -1116,7 +1116,7 @@ errhand:
 					.DisconnectView()
 					m_persisted.DesktopLocation = .DesktopLocation
 					RaiseEvent FirstRunChange()
-					Err.Raise(12345)
+					Err.Raise(OUR_CANCEL)
 
 				Case MForm.SpellingDlg.sdDelete
 					SSCEVB.SSCEVB_DelBlockWord(SSCEVB.SSCEVB_GetSid, intBlkID, mstrErrWord)
