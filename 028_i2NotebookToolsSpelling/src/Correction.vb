@@ -277,12 +277,12 @@ Friend Class Correction
         txtContext.SelectionLength = fuLen
         ' Sent only after the text and selection are set, because both replies depend on the box's
         ' current contents. Abs makes the gap independent of which reply is larger.
-        rval = MForm.SendMessage(txtContext.Handle.ToInt32, &HCE, 0, 0)
+        rval = MForm.SendMessage(txtContext.Handle.ToInt32, MForm.EM_GETFIRSTVISIBLELINE, 0, 0)
 
-        result = MForm.SendMessage(txtContext.Handle.ToInt32, &HC9, hilite, 0)
+        result = MForm.SendMessage(txtContext.Handle.ToInt32, MForm.EM_LINEFROMCHAR, hilite, 0)
         l_Change = Math.Abs(rval - result)
         If l_Change > 4 Then
-            MForm.SendMessage(txtContext.Handle.ToInt32, &HB6, 0, l_Change - 2)
+            MForm.SendMessage(txtContext.Handle.ToInt32, MForm.EM_LINESCROLL, 0, l_Change - 2)
         End If
 
         stSource.Text = description

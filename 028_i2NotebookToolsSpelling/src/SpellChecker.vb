@@ -819,10 +819,10 @@ errhand:
 		Dim winMsg As MForm.MSG
 		' 256 is WM_KEYDOWN and 27 is the Escape virtual key. The last argument, 0, is
 		' PM_NOREMOVE, so the key message stays in the queue.
-		MForm.PeekMessage(winMsg, 0, 256, 264, 0)
+		MForm.PeekMessage(winMsg, 0, WM_KEYFIRST, WM_KEYLAST, PM_NOREMOVE)
 
-		If winMsg.message = 256 Then
-			If winMsg.wParam = 27 Then
+		If winMsg.message = WM_KEYDOWN Then
+			If winMsg.wParam = VK_ESCAPE Then
 				CheckAbort = True
 			End If
 		End If
