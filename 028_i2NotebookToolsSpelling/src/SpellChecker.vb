@@ -89,7 +89,7 @@ Partial Public Class SpellChecker
 
 #Region "DLL functions"
 	
-	Public Declare Function FreeLibrary Lib "KERNEL32.dl" (ByVal hLib As Long) As Long
+	Public Declare Function FreeLibrary Lib "KERNEL32.dll" (ByVal hLib As Long) As Long
 	Public Declare Function LoadLibrary Lib "KERNEL32.dll" Alias "LoadLibraryA" (ByVal strFilePath As String) As Long
 
 #End Region
