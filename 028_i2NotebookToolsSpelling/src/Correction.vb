@@ -190,7 +190,7 @@ Friend Class Correction
 
         Dim strSuggest(TOTAL) As String
         Dim iSid(TOTAL) As Short
-        Dim i, Length, Start, hilite, ip, l_Renamed As Integer
+        Dim i, Length, Start, hilite, ip, blockLength As Integer
         Dim percent, fuStartword, fuLen, fuOffset As Integer
 
         Dim rval As Integer
@@ -199,7 +199,7 @@ Friend Class Correction
         Dim l_Change As Integer
 
         l_Change = 0
-        l_Renamed = 0
+        blockLength = 0
 
         m_persistedData = persisted
 
@@ -257,11 +257,11 @@ Friend Class Correction
 
                 strBlock = "..." & Mid(strBlock, ip + 1)
             End If
-            l_Renamed = Len(strBlock)
-            If CONTEXTLEN < Length And l_Renamed >= CONTEXTLEN Then
+            blockLength = Len(strBlock)
+            If CONTEXTLEN < Length And blockLength >= CONTEXTLEN Then
                 ' Only the last 7 characters are searched for a space. If none is found, the tail
                 ' is left uncut.
-                ip = InStr(l_Renamed - 6, strBlock, " ")
+                ip = InStr(blockLength - 6, strBlock, " ")
                 If ip > 0 Then
                     strBlock = Mid(strBlock, 1, ip) & "..."
                 End If

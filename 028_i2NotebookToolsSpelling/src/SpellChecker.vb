@@ -175,14 +175,14 @@ End Sub
 		gobjHelper = CType(CreateObject("PlgInLib.Ci2VBHelper7"), Interop.PlginLib.Ci2VBHelper7)
 
 		Try
-			Dim a As Object
-			Dim b As String
+			Dim baseFolder As Object
+			Dim libraryPath As String
 			' Failure to find the base folder or load the library is swallowed, so construction
 			' always continues.
-			a = Registry.LocalMachine.OpenSubKey("Software").OpenSubKey("i2").OpenSubKey("i2 Shared").GetValue("Base Folder")
+			baseFolder = Registry.LocalMachine.OpenSubKey("Software").OpenSubKey("i2").OpenSubKey("i2 Shared").GetValue("Base Folder")
 
-			b = a.ToString & "\Spelling 7\ssce5332.dll"
-			mhMod = LoadLibrary(b)
+			libraryPath = baseFolder.ToString & "\Spelling 7\ssce5332.dll"
+			mhMod = LoadLibrary(libraryPath)
 
 		Catch ex As Exception
 		End Try
@@ -1270,7 +1270,7 @@ errhand:
 		Dim lngFontFace As Integer
 		Dim lngRGBColor As Integer
 		Dim lngFontCharSet As Integer
-		Dim objberglyFont As LNFont = Nothing
+		Dim objLegendFont As LNFont = Nothing
 		Dim intTotalNumOfLegEnts As Integer
 		Dim c As Integer
 		Dim TypeArr() As MForm.LegendItem
@@ -1292,7 +1292,7 @@ errhand:
 
 		objLegend = CType(gobjChart, ILNLegend)
 
-		objLegend.GetProperties(lngFontFace, lngRGBColor, lngFontCharSet, lyrOld, lngUnderline, objberglyFont, blnShown)
+		objLegend.GetProperties(lngFontFace, lngRGBColor, lngFontCharSet, lyrOld, lngUnderline, objLegendFont, blnShown)
 		intTotalNumOfLegEnts = objLegend.ItemCount()
 
 		' Entries 0 to intTotalNumOfLegEnts - 1 are the ones checked and later re-added.
@@ -1317,7 +1317,7 @@ errhand:
 		If blnChanged = True Then
 
 			objLegend.Clear()
-			objLegend.SetProperties(lngFontFace, lngRGBColor, lngFontCharSet, lyrOld, lngUnderline, objberglyFont, blnShown)
+			objLegend.SetProperties(lngFontFace, lngRGBColor, lngFontCharSet, lyrOld, lngUnderline, objLegendFont, blnShown)
 
 			For c = 0 To intTotalNumOfLegEnts - 1
 
@@ -1581,12 +1581,12 @@ errhand:
 		Dim lngFontFace As Integer
 		Dim lngRGBColor As Integer
 		Dim lngFontCharSet As Integer
-		Dim objberglyFont As LNFont = Nothing
+		Dim objLegendFont As LNFont = Nothing
 		Dim intNumOfLegEnts As Short
 		Dim lngOverLayer As Integer
 		Dim blnEnabled As Boolean
 		Dim lngUnderline As Integer
-		Dim blnChanged As Boolean
+		Dim blnShown As Boolean
 		Dim objLegend As ILNLegend
 		Dim result As Boolean
 
@@ -1602,9 +1602,9 @@ errhand:
 
 		If blnEnabled = True Then
 
-			objLegend.GetProperties(lngFontFace, lngRGBColor, lngFontCharSet, lngOverLayer, lngUnderline, objberglyFont, blnChanged)
+			objLegend.GetProperties(lngFontFace, lngRGBColor, lngFontCharSet, lngOverLayer, lngUnderline, objLegendFont, blnShown)
 
-			result = blnChanged
+			result = blnShown
 		End If
 
 		IsLegendPresentAndShown = result
