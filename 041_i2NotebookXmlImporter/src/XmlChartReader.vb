@@ -3333,13 +3333,13 @@ Friend Class XmlChartReader
             If Not mergeBehaviourProcessed Then
                 Select Case typeAttributeValue
                     Case AttributeType.ltLogical
-                        mergeBehaviourAttributeValue = CType(4, AttributeBehaviour)
+                        mergeBehaviourAttributeValue = AttributeBehaviour.AttMergeOR
                     Case AttributeType.ltNumeric
-                        mergeBehaviourAttributeValue = CType(9, AttributeBehaviour)
+                        mergeBehaviourAttributeValue = AttributeBehaviour.AttMergeAdd
                     Case AttributeType.ltString
-                        mergeBehaviourAttributeValue = CType(12, AttributeBehaviour)
+                        mergeBehaviourAttributeValue = AttributeBehaviour.AttMergeAddWithSpaceIfNotIn
                     Case AttributeType.ltDate
-                        mergeBehaviourAttributeValue = CType(7, AttributeBehaviour)
+                        mergeBehaviourAttributeValue = AttributeBehaviour.AttMergeMin
                 End Select
             End If
 
@@ -3347,13 +3347,13 @@ Friend Class XmlChartReader
             If Not pasteBehaviourProcessed Then
                 Select Case typeAttributeValue
                     Case AttributeType.ltLogical
-                        pasteBehaviourAttributeValue = CType(4, AttributeBehaviour)
+                        pasteBehaviourAttributeValue = AttributeBehaviour.AttMergeOR
                     Case AttributeType.ltNumeric
-                        pasteBehaviourAttributeValue = CType(9, AttributeBehaviour)
+                        pasteBehaviourAttributeValue = AttributeBehaviour.AttMergeAdd
                     Case AttributeType.ltString
-                        pasteBehaviourAttributeValue = CType(12, AttributeBehaviour)
+                        pasteBehaviourAttributeValue = AttributeBehaviour.AttMergeAddWithSpaceIfNotIn
                     Case AttributeType.ltDate
-                        pasteBehaviourAttributeValue = CType(0, AttributeBehaviour)
+                        pasteBehaviourAttributeValue = AttributeBehaviour.AttMergeNoOp
                 End Select
             End If
 
