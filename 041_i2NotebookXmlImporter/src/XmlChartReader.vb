@@ -1049,7 +1049,7 @@ Friend Class XmlChartReader
             If (Not Me.m_useRigorousFormat) AndAlso Me.m_mergeEnabled Then
                 mergeKey = Me.m_mergeId
             Else
-                mergeKey = CInt(Me.m_chartItem.Id)
+                mergeKey = Me.m_chartItem.Id
             End If
 
             ' Add the entityId reference if one existed.
@@ -1645,11 +1645,11 @@ Friend Class XmlChartReader
         Me.m_chartItem = label
 
         If newLabel.LabelIdSpecified Then
-            Me.m_idRefs.Add(newLabel.LabelId, CInt(Me.m_chartItem.Id))
+            Me.m_idRefs.Add(newLabel.LabelId, Me.m_chartItem.Id)
         End If
 
         If newLabel.End.ChartItem.IdSpecified Then
-            Me.m_idRefs.Add(newLabel.End.ChartItem.Id, CInt(Me.m_chartItem.Id))
+            Me.m_idRefs.Add(newLabel.End.ChartItem.Id, Me.m_chartItem.Id)
         ElseIf Not newLabel.LabelIdSpecified Then
             'Throw exception only if both ChartItemId and LabelId were not specified
             Throw New XmlException("IDREF not specified: {Label, Label: " & newLabel.End.ChartItem.Label & "}.")
