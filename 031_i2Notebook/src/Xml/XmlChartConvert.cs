@@ -30,22 +30,21 @@ namespace i2.Notebook.Xml
 			// "arrowonhead" and " ArrowOnHead" fall through to the default. Null, empty and
 			// unrecognised text all give the default, so this method never throws on bad input.
 			// The other string parsers here follow the same rule.
-			string s;
-			if ((s = v) != null)
+			if (v != null)
 			{
-				if (s == "ArrowOnBoth")
+				if (v == "ArrowOnBoth")
 				{
 					return ArrowStyle.ArrowOnBoth;
 				}
 				else
 				{
-					if (s == "ArrowOnHead")
+					if (v == "ArrowOnHead")
 					{
 						return ArrowStyle.ArrowOnHead;
 					}
 					else
 					{
-						if (s == "ArrowOnTail")
+						if (v == "ArrowOnTail")
 						{
 							return ArrowStyle.ArrowOnTail;
 						}
@@ -67,10 +66,9 @@ namespace i2.Notebook.Xml
 		{
 			// A switch on a null string reaches the end without matching any case. The explicit
 			// check only makes the null path visible, and both paths return the fallback below.
-			string s = v;
-			if (s != null)
+			if (v != null)
 			{
-				switch (s)
+				switch (v)
 				{
 					case "AttMergeAdd":
 					{
@@ -142,24 +140,23 @@ namespace i2.Notebook.Xml
 		/// <returns>The resulting <see cref="AttributeType"/> value.</returns>
 		public static AttributeType ToAttributeType(string v)
 		{
-			string s;
 			// The numeric, time and flag types must be named exactly. Any other text, or none, is
 			// read as AttText.
-			if ((s = v) != null)
+			if (v != null)
 			{
-				if (s == "AttFlag")
+				if (v == "AttFlag")
 				{
 					return AttributeType.AttFlag;
 				}
 				else
 				{
-					if (s == "AttNumber")
+					if (v == "AttNumber")
 					{
 						return AttributeType.AttNumber;
 					}
 					else
 					{
-						if (s == "AttTime")
+						if (v == "AttTime")
 						{
 							return AttributeType.AttTime;
 						}
@@ -176,13 +173,12 @@ namespace i2.Notebook.Xml
 		/// <returns>The resulting <see cref="AutoSizeOption"/> value.</returns>
 		public static AutoSizeOption ToAutoSizeOption(string v)
 		{
-			string s;
-			if ((s = v) != null)
+			if (v != null)
 			{
 				// The stored text is "Autosize" with a lower-case s, unlike the enum member
 				// AutoSize. The comparison is case-sensitive, so "AutoSize" falls through to
 				// AutoSizeManual.
-				if (s == "Autosize")
+				if (v == "Autosize")
 				{
 					return AutoSizeOption.AutoSize;
 				}
@@ -192,13 +188,13 @@ namespace i2.Notebook.Xml
 					// to AutoSizeOnlyHeight, and "AutosizeManualWidth" maps to AutoSizeOnlyWidth.
 					// ToString(AutoSizeOption) writes the same pairs, so renaming either side
 					// alone stops XML written by one from reading back through the other.
-					if (s == "AutosizeManualHeight")
+					if (v == "AutosizeManualHeight")
 					{
 						return AutoSizeOption.AutoSizeOnlyHeight;
 					}
 					else
 					{
-						if (s == "AutosizeManualWidth")
+						if (v == "AutosizeManualWidth")
 						{
 							return AutoSizeOption.AutoSizeOnlyWidth;
 						}
@@ -215,18 +211,17 @@ namespace i2.Notebook.Xml
 		/// <returns>The resulting <see cref="BorderOption"/> value.</returns>
 		public static BorderOption ToBorderOption(string v)
 		{
-			string s;
-			if ((s = v) != null)
+			if (v != null)
 			{
 				// Both the parse and write sides use the full member names. "BorderStyleNone" is
 				// reached only by fallback.
-				if (s == "BorderStyleGridRef")
+				if (v == "BorderStyleGridRef")
 				{
 					return BorderOption.BorderStyleGridRef;
 				}
 				else
 				{
-					if (s == "BorderStyleLine")
+					if (v == "BorderStyleLine")
 					{
 						return BorderOption.BorderStyleLine;
 					}
@@ -241,36 +236,35 @@ namespace i2.Notebook.Xml
 		/// <returns>The resulting <see cref="DotStyle"/> value.</returns>
 		public static DotStyle ToDotStyle(string v)
 		{
-			string s;
-			if ((s = v) != null)
+			if (v != null)
 			{
 				// DotStyleAny is a distinct recognised value and not the fallback. Unknown text
 				// gives DotStyleSolid, not DotStyleAny.
-				if (s == "DotStyleAny")
+				if (v == "DotStyleAny")
 				{
 					return DotStyle.DotStyleAny;
 				}
 				else
 				{
-					if (s == "DotStyleDashed")
+					if (v == "DotStyleDashed")
 					{
 						return DotStyle.DotStyleDashed;
 					}
 					else
 					{
-						if (s == "DotStyleDashDot")
+						if (v == "DotStyleDashDot")
 						{
 							return DotStyle.DotStyleDashDot;
 						}
 						else
 						{
-							if (s == "DotStyleDashDotDot")
+							if (v == "DotStyleDashDotDot")
 							{
 								return DotStyle.DotStyleDashDotDot;
 							}
 							else
 							{
-								if (s == "DotStyleDotted")
+								if (v == "DotStyleDotted")
 								{
 									return DotStyle.DotStyleDotted;
 								}
@@ -291,10 +285,9 @@ namespace i2.Notebook.Xml
 		/// <returns>The resulting <see cref="FontCharSet"/> value.</returns>
 		public static FontCharSet ToFontCharSet(string v)
 		{
-			string s = v;
-			if (s != null)
+			if (v != null)
 			{
-				switch (s)
+				switch (v)
 				{
 					case "CharSetArabic":
 					{
@@ -385,30 +378,29 @@ namespace i2.Notebook.Xml
 		/// <returns>The resulting <see cref="IconEnlargement"/> value.</returns>
 		public static IconEnlargement ToIconEnlargement(string v)
 		{
-			string s;
-			if ((s = v) != null)
+			if (v != null)
 			{
 				// The enlargement factors are matched only by their exact names. Anything else,
 				// including "ICEnlargeSingle" itself, gives ICEnlargeSingle.
-				if (s == "ICEnlargeDouble")
+				if (v == "ICEnlargeDouble")
 				{
 					return IconEnlargement.ICEnlargeDouble;
 				}
 				else
 				{
-					if (s == "ICEnlargeHalf")
+					if (v == "ICEnlargeHalf")
 					{
 						return IconEnlargement.ICEnlargeHalf;
 					}
 					else
 					{
-						if (s == "ICEnlargeQuadruple")
+						if (v == "ICEnlargeQuadruple")
 						{
 							return IconEnlargement.ICEnlargeQuadruple;
 						}
 						else
 						{
-							if (s == "ICEnlargeTriple")
+							if (v == "ICEnlargeTriple")
 							{
 								return IconEnlargement.ICEnlargeTriple;
 							}
@@ -426,18 +418,17 @@ namespace i2.Notebook.Xml
 		/// <returns>The resulting <see cref="JunctionOption"/> value.</returns>
 		public static JunctionOption ToJunctionOption(string v)
 		{
-			string s;
-			if ((s = v) != null)
+			if (v != null)
 			{
 				// The stored names carry a "Style" prefix, while the enum members use
 				// "JunctionOption". For example, "StyleCustom" gives JunctionOptionCustom.
-				if (s == "StyleCustom")
+				if (v == "StyleCustom")
 				{
 					return JunctionOption.JunctionOptionCustom;
 				}
 				else
 				{
-					if (s == "StyleFromTheme")
+					if (v == "StyleFromTheme")
 					{
 						return JunctionOption.JunctionOptionFromTheme;
 					}
@@ -454,18 +445,17 @@ namespace i2.Notebook.Xml
 		/// <returns>The resulting <see cref="LabelMergeAndPasteRule"/> value.</returns>
 		public static LabelMergeAndPasteRule ToLabelMergeAndPasteRule(string v)
 		{
-			string s;
-			if ((s = v) != null)
+			if (v != null)
 			{
 				// LabelRuleAppend is the fallback, so a missing or unknown rule appends rather
 				// than discards.
-				if (s == "LabelRuleDiscard")
+				if (v == "LabelRuleDiscard")
 				{
 					return LabelMergeAndPasteRule.LabelRuleDiscard;
 				}
 				else
 				{
-					if (s == "LabelRuleMerge")
+					if (v == "LabelRuleMerge")
 					{
 						return LabelMergeAndPasteRule.LabelRuleMerge;
 					}
@@ -481,18 +471,17 @@ namespace i2.Notebook.Xml
 		/// <returns>The resulting <see cref="LegendArrangement"/> value.</returns>
 		public static LegendArrangement ToLegendArrangement(string v)
 		{
-			string s;
-			if ((s = v) != null)
+			if (v != null)
 			{
 				// The stored text carries a "LegendArrangement" prefix, while the enum members are
 				// the bare Tall, Wide and Square. Both sides of the mapping must change together.
-				if (s == "LegendArrangementTall")
+				if (v == "LegendArrangementTall")
 				{
 					return LegendArrangement.Tall;
 				}
 				else
 				{
-					if (s == "LegendArrangementWide")
+					if (v == "LegendArrangementWide")
 					{
 						return LegendArrangement.Wide;
 					}
@@ -508,18 +497,17 @@ namespace i2.Notebook.Xml
 		/// <returns>The resulting <see cref="LegendHorizontalAlignment"/> value.</returns>
 		public static LegendHorizontalAlignment ToLegendHorizontalAlignment(string v)
 		{
-			string s;
-			if ((s = v) != null)
+			if (v != null)
 			{
 				// Only the horizontal names are recognised here. A vertical name such as
 				// "LegendAlignmentTop" falls through to Free instead of being rejected.
-				if (s == "LegendAlignmentLeft")
+				if (v == "LegendAlignmentLeft")
 				{
 					return LegendHorizontalAlignment.Left;
 				}
 				else
 				{
-					if (s == "LegendAlignmentRight")
+					if (v == "LegendAlignmentRight")
 					{
 						return LegendHorizontalAlignment.Right;
 					}
@@ -536,10 +524,9 @@ namespace i2.Notebook.Xml
 		{
 			// The stored text is the member name with a "LegendItemType" prefix. For example,
 			// "LegendItemTypeFont" gives Font.
-			string s = v;
-			if (s != null)
+			if (v != null)
 			{
-				switch (s)
+				switch (v)
 				{
 					case "LegendItemTypeAttribute":
 					{
@@ -579,18 +566,17 @@ namespace i2.Notebook.Xml
 		/// <returns>The resulting <see cref="LegendVerticalAlignment"/> value.</returns>
 		public static LegendVerticalAlignment ToLegendVerticalAlignment(string v)
 		{
-			string s;
-			if ((s = v) != null)
+			if (v != null)
 			{
 				// Only the vertical names are recognised here. A horizontal name such as
 				// "LegendAlignmentLeft" falls through to Free.
-				if (s == "LegendAlignmentBottom")
+				if (v == "LegendAlignmentBottom")
 				{
 					return LegendVerticalAlignment.Bottom;
 				}
 				else
 				{
-					if (s == "LegendAlignmentTop")
+					if (v == "LegendAlignmentTop")
 					{
 						return LegendVerticalAlignment.Top;
 					}
@@ -606,18 +592,17 @@ namespace i2.Notebook.Xml
 		/// <returns>The resulting <see cref="MultipleLinkStyle"/> value.</returns>
 		public static MultipleLinkStyle ToMultipleLinkStyle(string v)
 		{
-			string s;
-			if ((s = v) != null)
+			if (v != null)
 			{
 				// MultiplicityMultiple is the fallback, so missing text gives multiple links
 				// rather than a single one.
-				if (s == "MultiplicityDirected")
+				if (v == "MultiplicityDirected")
 				{
 					return MultipleLinkStyle.MultiplicityDirected;
 				}
 				else
 				{
-					if (s == "MultiplicitySingle")
+					if (v == "MultiplicitySingle")
 					{
 						return MultipleLinkStyle.MultiplicitySingle;
 					}
@@ -632,10 +617,9 @@ namespace i2.Notebook.Xml
 		/// <returns>The resulting <see cref="PreferredRepresentation"/> value.</returns>
 		public static PreferredRepresentation ToPreferredRepresentation(string v)
 		{
-			string s = v;
-			if (s != null)
+			if (v != null)
 			{
-				switch (s)
+				switch (v)
 				{
 					// RepresentAsIcon has no case and is reached for "RepresentAsIcon", null, and
 					// any unrecognised representation.
@@ -678,12 +662,11 @@ namespace i2.Notebook.Xml
 		/// <returns>The resulting <see cref="PrintOrientation"/> value.</returns>
 		public static PrintOrientation ToPrintOrientation(string v)
 		{
-			string s;
-			if ((s = v) != null)
+			if (v != null)
 			{
 				// Landscape is the only value ever recognised. Every other text, including null or
 				// a differently cased "orientlandscape", is portrait.
-				if (s == "OrientLandscape")
+				if (v == "OrientLandscape")
 				{
 					return PrintOrientation.OrientLandscape;
 				}
@@ -699,17 +682,16 @@ namespace i2.Notebook.Xml
 		/// <returns>The resulting <see cref="PrintOptions"/> value.</returns>
 		public static PrintOptions ToPrintOptions(string v)
 		{
-			string s;
-			if ((s = v) != null)
+			if (v != null)
 			{
 				// PrintNone is the fallback, so unknown text turns printing of the item off.
-				if (s == "PrintEveryPage")
+				if (v == "PrintEveryPage")
 				{
 					return PrintOptions.PrintEveryPage;
 				}
 				else
 				{
-					if (s == "PrintOnce")
+					if (v == "PrintOnce")
 					{
 						return PrintOptions.PrintOnce;
 					}
@@ -1315,10 +1297,9 @@ namespace i2.Notebook.Xml
 		/// <returns>The resulting string.</returns>
 		public static string ToString(SubItem v)
 		{
-			SubItem s = v;
 			// Each case name here must appear as a case in ToSubItem, except the default text
 			// written at the end, which that parser reaches by fallback.
-			switch (s)
+			switch (v)
 			{
 				case SubItem.SubItemDateTime:
 				{
@@ -1355,10 +1336,9 @@ namespace i2.Notebook.Xml
 		/// <returns>The resulting string.</returns>
 		public static string ToString(SummaryFields v)
 		{
-			SummaryFields s = v;
 			// This is kept symmetric with ToSummaryFields. A new member needs a case in both, or
 			// it is saved as "SummaryFieldTitle".
-			switch (s)
+			switch (v)
 			{
 				case SummaryFields.SummaryFieldApplication:
 				{
@@ -1548,12 +1528,11 @@ namespace i2.Notebook.Xml
 		/// <returns>The resulting <see cref="SubItem"/> value.</returns>
 		public static SubItem ToSubItem(string v)
 		{
-			string s = v;
-			if (s != null)
+			if (v != null)
 			{
 				// "SubItemLabel", which ToString(SubItem) writes for SubItemLabel and for any
 				// unlisted value, has no case and is read back through the fallback.
-				switch (s)
+				switch (v)
 				{
 					case "SubItemDateTime":
 					{
@@ -1590,12 +1569,11 @@ namespace i2.Notebook.Xml
 		/// <returns>The resulting <see cref="SummaryFields"/> value.</returns>
 		public static SummaryFields ToSummaryFields(string v)
 		{
-			string s = v;
-			if (s != null)
+			if (v != null)
 			{
 				// "SummaryFieldTitle" is read back only through this method's fallback, so unknown
 				// field names become the title field.
-				switch (s)
+				switch (v)
 				{
 					case "SummaryFieldApplication":
 					{
@@ -1637,19 +1615,18 @@ namespace i2.Notebook.Xml
 		/// <returns>The resulting <see cref="HeaderFooterPosition"/> value.</returns>
 		public static HeaderFooterPosition ToHeaderFooterPosition(string v)
 		{
-			string s;
-			if ((s = v) != null)
+			if (v != null)
 			{
 				// The spelling here is "Center", unlike TextAlignment and TimeBarLabelAlignment,
 				// which use "Centre". "HeaderFooterPositionCentre" still gives Center, but only
 				// because it is unknown and falls through.
-				if (s == "HeaderFooterPositionLeft")
+				if (v == "HeaderFooterPositionLeft")
 				{
 					return HeaderFooterPosition.HeaderFooterPositionLeft;
 				}
 				else
 				{
-					if (s == "HeaderFooterPositionRight")
+					if (v == "HeaderFooterPositionRight")
 					{
 						return HeaderFooterPosition.HeaderFooterPositionRight;
 					}
@@ -1665,11 +1642,10 @@ namespace i2.Notebook.Xml
 		/// <returns>The resulting <see cref="ThemeTerminator"/> value.</returns>
 		public static ThemeTerminator ToThemeTerminator(string v)
 		{
-			string s = v;
-			if (s != null)
+			if (v != null)
 			{
 				// TerminatorNone has no case. Missing or unknown text draws no terminator.
-				switch (s)
+				switch (v)
 				{
 					case "TerminatorArrow":
 					{
@@ -1715,24 +1691,23 @@ namespace i2.Notebook.Xml
 		/// <returns>The resulting <see cref="TextAlignment"/> value.</returns>
 		public static TextAlignment ToTextAlignment(string v)
 		{
-			string s;
-			if ((s = v) != null)
+			if (v != null)
 			{
 				// This file uses the spelling "Centre", while HeaderFooterPosition uses "Center".
 				// "TextAlignCenter" is therefore unknown here and falls through to TextAlignAny.
-				if (s == "TextAlignCentre")
+				if (v == "TextAlignCentre")
 				{
 					return TextAlignment.TextAlignCentre;
 				}
 				else
 				{
-					if (s == "TextAlignLeft")
+					if (v == "TextAlignLeft")
 					{
 						return TextAlignment.TextAlignLeft;
 					}
 					else
 					{
-						if (s == "TextAlignRight")
+						if (v == "TextAlignRight")
 						{
 							return TextAlignment.TextAlignRight;
 						}
@@ -1751,24 +1726,23 @@ namespace i2.Notebook.Xml
 		/// <returns>The resulting <see cref="ThemeWiringOption"/> value.</returns>
 		public static ThemeWiringOption ToThemeWiringOption(string v)
 		{
-			string s;
-			if ((s = v) != null)
+			if (v != null)
 			{
 				// NoDiversion is the fallback, so only the three exact names below select a wiring
 				// option.
-				if (s == "GoesToNextEventHeight")
+				if (v == "GoesToNextEventHeight")
 				{
 					return ThemeWiringOption.GoesToNextEventHeight;
 				}
 				else
 				{
-					if (s == "KeepsAtEventHeight")
+					if (v == "KeepsAtEventHeight")
 					{
 						return ThemeWiringOption.KeepsAtEventHeight;
 					}
 					else
 					{
-						if (s == "ReturnsToThemeHeight")
+						if (v == "ReturnsToThemeHeight")
 						{
 							return ThemeWiringOption.ReturnsToThemeHeight;
 						}
@@ -1785,18 +1759,17 @@ namespace i2.Notebook.Xml
 		/// <returns>The resulting <see cref="TimeBarLabelAlignment"/> value.</returns>
 		public static TimeBarLabelAlignment ToTimeBarLabelAlignment(string v)
 		{
-			string s;
-			if ((s = v) != null)
+			if (v != null)
 			{
 				// The spelling is "Centre" here. Anything other than the two exact names below,
 				// including "TimeBarAlignCenter", gives TimeBarAlignCentre.
-				if (s == "TimeBarAlignLeft")
+				if (v == "TimeBarAlignLeft")
 				{
 					return TimeBarLabelAlignment.TimeBarAlignLeft;
 				}
 				else
 				{
-					if (s == "TimeBarAlignRight")
+					if (v == "TimeBarAlignRight")
 					{
 						return TimeBarLabelAlignment.TimeBarAlignRight;
 					}
