@@ -242,14 +242,14 @@ End Sub
 	Private Sub Ii2ChartItemTextEventHandler_ChartItemTextConfirmDo(ByVal ChartItem As Interop.cyriRo.LNChartItem, ByVal newText As String, ByRef EnableDefault As Boolean) Implements Interop.cyriRo.Ii2ChartItemTextEventHandler.ChartItemTextConfirmDo
 		' While a check runs, the host's default handling of chart text edits is suppressed. The
 		' same rule applies to every mouse Do handler below.
-		EnableDefault = Not CBool(mblnRunning)
+		EnableDefault = Not mblnRunning
 	End Sub
 
 	Private Sub Ii2ChartItemTextEventHandler_ChartItemTextEditAfter(ByVal ChartItem As Interop.cyriRo.LNChartItem) Implements Interop.cyriRo.Ii2ChartItemTextEventHandler.ChartItemTextEditAfter
 	End Sub
 
 	Private Sub Ii2ChartItemTextEventHandler_ChartItemTextEditDo(ByVal ChartItem As Interop.cyriRo.LNChartItem, ByRef EnableDefault As Boolean) Implements Interop.cyriRo.Ii2ChartItemTextEventHandler.ChartItemTextEditDo
-		EnableDefault = Not CBool(mblnRunning)
+		EnableDefault = Not mblnRunning
 	End Sub
 
 #Region "LNChartEventHandler Implementation"
@@ -258,56 +258,56 @@ End Sub
 	End Sub
 
 	Private Sub Ii2ChartMouseEventHandler_ChartMouseDoubleClickDo(ByVal Chart As Interop.cyriRo.LNChart, ByVal Button As Integer, ByVal Shift As Integer, ByVal ChartX As Integer, ByVal ChartY As Integer, ByVal ChartItem As Interop.cyriRo.LNChartItem, ByVal View As Interop.cyriRo.LNViewport, ByRef EnableDefault As Boolean) Implements Interop.cyriRo.Ii2ChartMouseEventHandler.ChartMouseDoubleClickDo
-		EnableDefault = Not CBool(mblnRunning)
+		EnableDefault = Not mblnRunning
 	End Sub
 
 	Private Sub Ii2ChartMouseEventHandler_ChartMouseDownAfter(ByVal Chart As Interop.cyriRo.LNChart, ByVal Button As Integer, ByVal Shift As Integer, ByVal ChartX As Integer, ByVal ChartY As Integer, ByVal ChartItem As Interop.cyriRo.LNChartItem, ByVal View As Interop.cyriRo.LNViewport) Implements Interop.cyriRo.Ii2ChartMouseEventHandler.ChartMouseDownAfter
 	End Sub
 
 	Private Sub Ii2ChartMouseEventHandler_ChartMouseDownDo(ByVal Chart As Interop.cyriRo.LNChart, ByVal Button As Integer, ByVal Shift As Integer, ByVal ChartX As Integer, ByVal ChartY As Integer, ByVal ChartItem As Interop.cyriRo.LNChartItem, ByVal View As Interop.cyriRo.LNViewport, ByRef EnableDefault As Boolean) Implements Interop.cyriRo.Ii2ChartMouseEventHandler.ChartMouseDownDo
-		EnableDefault = Not CBool(mblnRunning)
+		EnableDefault = Not mblnRunning
 	End Sub
 
 	Private Sub Ii2ChartMouseEventHandler_ChartMouseDragEnterAfter(ByVal Chart As Interop.cyriRo.LNChart, ByVal Button As Integer, ByVal Shift As Integer, ByVal ChartX As Integer, ByVal ChartY As Integer, ByVal View As Interop.cyriRo.LNViewport) Implements Interop.cyriRo.Ii2ChartMouseEventHandler.ChartMouseDragEnterAfter
 	End Sub
 
 	Private Sub Ii2ChartMouseEventHandler_ChartMouseDragEnterDo(ByVal Chart As Interop.cyriRo.LNChart, ByVal Button As Integer, ByVal Shift As Integer, ByVal ChartX As Integer, ByVal ChartY As Integer, ByVal View As Interop.cyriRo.LNViewport, ByRef EnableDefault As Boolean) Implements Interop.cyriRo.Ii2ChartMouseEventHandler.ChartMouseDragEnterDo
-		EnableDefault = Not CBool(mblnRunning)
+		EnableDefault = Not mblnRunning
 	End Sub
 
 	Private Sub Ii2ChartMouseEventHandler_ChartMouseDragFinishAfter(ByVal Chart As Interop.cyriRo.LNChart, ByVal Button As Integer, ByVal Shift As Integer, ByVal ChartX As Integer, ByVal ChartY As Integer, ByVal ChartItem As Interop.cyriRo.LNChartItem, ByVal View As Interop.cyriRo.LNViewport) Implements Interop.cyriRo.Ii2ChartMouseEventHandler.ChartMouseDragFinishAfter
 	End Sub
 
 	Private Sub Ii2ChartMouseEventHandler_ChartMouseDragFinishDo(ByVal Chart As Interop.cyriRo.LNChart, ByVal Button As Integer, ByVal Shift As Integer, ByVal ChartX As Integer, ByVal ChartY As Integer, ByVal ChartItem As Interop.cyriRo.LNChartItem, ByVal View As Interop.cyriRo.LNViewport, ByRef EnableDefault As Boolean) Implements Interop.cyriRo.Ii2ChartMouseEventHandler.ChartMouseDragFinishDo
-		EnableDefault = Not CBool(mblnRunning)
+		EnableDefault = Not mblnRunning
 	End Sub
 
 	Private Sub Ii2ChartMouseEventHandler_ChartMouseDragLeaveAfter(ByVal Chart As Interop.cyriRo.LNChart, ByVal Button As Integer, ByVal Shift As Integer, ByVal ChartX As Integer, ByVal ChartY As Integer, ByVal View As Interop.cyriRo.LNViewport) Implements Interop.cyriRo.Ii2ChartMouseEventHandler.ChartMouseDragLeaveAfter
 	End Sub
 
 	Private Sub Ii2ChartMouseEventHandler_ChartMouseDragLeaveDo(ByVal Chart As Interop.cyriRo.LNChart, ByVal Button As Integer, ByVal Shift As Integer, ByVal ChartX As Integer, ByVal ChartY As Integer, ByVal View As Interop.cyriRo.LNViewport, ByRef EnableDefault As Boolean) Implements Interop.cyriRo.Ii2ChartMouseEventHandler.ChartMouseDragLeaveDo
-		EnableDefault = Not CBool(mblnRunning)
+		EnableDefault = Not mblnRunning
 	End Sub
 
 	Private Sub Ii2ChartMouseEventHandler_ChartMouseDragOverAfter(ByVal Chart As Interop.cyriRo.LNChart, ByVal Button As Integer, ByVal Shift As Integer, ByVal ChartX As Integer, ByVal ChartY As Integer, ByVal ChartItem As Interop.cyriRo.LNChartItem, ByVal View As Interop.cyriRo.LNViewport) Implements Interop.cyriRo.Ii2ChartMouseEventHandler.ChartMouseDragOverAfter
 	End Sub
 
 	Private Sub Ii2ChartMouseEventHandler_ChartMouseDragOverDo(ByVal Chart As Interop.cyriRo.LNChart, ByVal Button As Integer, ByVal Shift As Integer, ByVal ChartX As Integer, ByVal ChartY As Integer, ByVal ChartItem As Interop.cyriRo.LNChartItem, ByVal View As Interop.cyriRo.LNViewport, ByRef EnableDefault As Boolean) Implements Interop.cyriRo.Ii2ChartMouseEventHandler.ChartMouseDragOverDo
-		EnableDefault = Not CBool(mblnRunning)
+		EnableDefault = Not mblnRunning
 	End Sub
 
 	Private Sub Ii2ChartMouseEventHandler_ChartMouseDragStartAfter(ByVal Chart As Interop.cyriRo.LNChart, ByVal Button As Integer, ByVal Shift As Integer, ByVal ChartX As Integer, ByVal ChartY As Integer, ByVal ChartItem As Interop.cyriRo.LNChartItem, ByVal View As Interop.cyriRo.LNViewport) Implements Interop.cyriRo.Ii2ChartMouseEventHandler.ChartMouseDragStartAfter
 	End Sub
 
 	Private Sub Ii2ChartMouseEventHandler_ChartMouseDragStartDo(ByVal Chart As Interop.cyriRo.LNChart, ByVal Button As Integer, ByVal Shift As Integer, ByVal ChartX As Integer, ByVal ChartY As Integer, ByVal ChartItem As Interop.cyriRo.LNChartItem, ByVal View As Interop.cyriRo.LNViewport, ByRef EnableDefault As Boolean) Implements Interop.cyriRo.Ii2ChartMouseEventHandler.ChartMouseDragStartDo
-		EnableDefault = Not CBool(mblnRunning)
+		EnableDefault = Not mblnRunning
 	End Sub
 
 	Private Sub Ii2ChartMouseEventHandler_ChartMouseUpAfter(ByVal Chart As Interop.cyriRo.LNChart, ByVal Button As Integer, ByVal Shift As Integer, ByVal ChartX As Integer, ByVal ChartY As Integer, ByVal ChartItem As Interop.cyriRo.LNChartItem, ByVal View As Interop.cyriRo.LNViewport) Implements Interop.cyriRo.Ii2ChartMouseEventHandler.ChartMouseUpAfter
 	End Sub
 
 	Private Sub Ii2ChartMouseEventHandler_ChartMouseUpDo(ByVal Chart As Interop.cyriRo.LNChart, ByVal Button As Integer, ByVal Shift As Integer, ByVal ChartX As Integer, ByVal ChartY As Integer, ByVal ChartItem As Interop.cyriRo.LNChartItem, ByVal View As Interop.cyriRo.LNViewport, ByRef EnableDefault As Boolean) Implements Interop.cyriRo.Ii2ChartMouseEventHandler.ChartMouseUpDo
-		EnableDefault = Not CBool(mblnRunning)
+		EnableDefault = Not mblnRunning
 	End Sub
 
 #End Region
