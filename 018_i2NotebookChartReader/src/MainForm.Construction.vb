@@ -42,7 +42,6 @@ Partial Public Class MainForm
 
         'Translate the form and controls 
         TranslationHelper.TranslateForm(Me, Nothing)
-        'issue 83379
         SetContainerFontToSystemFont()
 
     End Sub
