@@ -48,71 +48,71 @@ Partial Public Class MainForm
     ''' the mask from a state-change event to test that mask instead. A real mask equal to
     ''' Integer.MaxValue would also be read as "not supplied".
     ''' </summary>
-    Private Function HasSelection(Optional ByVal dataMask As Interop.i2ChartReader.ReaderDataCommandState = 2147483647) As Boolean
-        If dataMask = 2147483647 Then dataMask = CurrentDataState
+    Private Function HasSelection(Optional ByVal dataMask As Interop.i2ChartReader.ReaderDataCommandState = InvalidChartCommandMask) As Boolean
+        If dataMask = InvalidChartCommandMask Then dataMask = CurrentDataState
         Return (dataMask And 256) = 256
     End Function
 
-    Private Function SelectionHasEnds(Optional ByVal dataMask As Interop.i2ChartReader.ReaderDataCommandState = 2147483647) As Boolean
-        If dataMask = 2147483647 Then dataMask = CurrentDataState
+    Private Function SelectionHasEnds(Optional ByVal dataMask As Interop.i2ChartReader.ReaderDataCommandState = InvalidChartCommandMask) As Boolean
+        If dataMask = InvalidChartCommandMask Then dataMask = CurrentDataState
         Return (dataMask And 1024) = 1024
     End Function
 
-    Private Function OnlyEndsSelected(Optional ByVal dataMask As Interop.i2ChartReader.ReaderDataCommandState = 2147483647) As Boolean
-        If dataMask = 2147483647 Then dataMask = CurrentDataState
+    Private Function OnlyEndsSelected(Optional ByVal dataMask As Interop.i2ChartReader.ReaderDataCommandState = InvalidChartCommandMask) As Boolean
+        If dataMask = InvalidChartCommandMask Then dataMask = CurrentDataState
         ' This tests the same bit as SelectionHasEnds but for clear, so the two always disagree
         ' for any mask.
         Return (dataMask And 1024) = 0
     End Function
 
-    Private Function HiddenRevealed(Optional ByVal dataMask As Interop.i2ChartReader.ReaderDataCommandState = 2147483647) As Boolean
-        If dataMask = 2147483647 Then dataMask = CurrentDataState
+    Private Function HiddenRevealed(Optional ByVal dataMask As Interop.i2ChartReader.ReaderDataCommandState = InvalidChartCommandMask) As Boolean
+        If dataMask = InvalidChartCommandMask Then dataMask = CurrentDataState
         Return (dataMask And 16777216) = 16777216
     End Function
-    Private Function HiddenRevealedAsGrayed(Optional ByVal dataMask As Interop.i2ChartReader.ReaderDataCommandState = 2147483647) As Boolean
-        If dataMask = 2147483647 Then dataMask = CurrentDataState
+    Private Function HiddenRevealedAsGrayed(Optional ByVal dataMask As Interop.i2ChartReader.ReaderDataCommandState = InvalidChartCommandMask) As Boolean
+        If dataMask = InvalidChartCommandMask Then dataMask = CurrentDataState
         Return (dataMask And 536870912) = 536870912
     End Function
 
-    Private Function PageBoundariesShown(Optional ByVal dataMask As Interop.i2ChartReader.ReaderDataCommandState = 2147483647) As Boolean
-        If dataMask = 2147483647 Then dataMask = CurrentDataState
+    Private Function PageBoundariesShown(Optional ByVal dataMask As Interop.i2ChartReader.ReaderDataCommandState = InvalidChartCommandMask) As Boolean
+        If dataMask = InvalidChartCommandMask Then dataMask = CurrentDataState
         Return (dataMask And 8388608) = 8388608
     End Function
 
-    Private Function CanFindNext(Optional ByVal dataMask As Interop.i2ChartReader.ReaderDataCommandState = 2147483647) As Boolean
-        If dataMask = 2147483647 Then dataMask = CurrentDataState
+    Private Function CanFindNext(Optional ByVal dataMask As Interop.i2ChartReader.ReaderDataCommandState = InvalidChartCommandMask) As Boolean
+        If dataMask = InvalidChartCommandMask Then dataMask = CurrentDataState
         Return (dataMask And 16) = 16
     End Function
 
-    Private Function HasPreviousSnapshot(Optional ByVal dataMask As Interop.i2ChartReader.ReaderDataCommandState = 2147483647) As Boolean
-        If dataMask = 2147483647 Then dataMask = CurrentDataState
+    Private Function HasPreviousSnapshot(Optional ByVal dataMask As Interop.i2ChartReader.ReaderDataCommandState = InvalidChartCommandMask) As Boolean
+        If dataMask = InvalidChartCommandMask Then dataMask = CurrentDataState
         Return (dataMask And 4194304) = 4194304
     End Function
 
-    Private Function HasNextSnapshot(Optional ByVal dataMask As Interop.i2ChartReader.ReaderDataCommandState = 2147483647) As Boolean
-        If dataMask = 2147483647 Then dataMask = CurrentDataState
+    Private Function HasNextSnapshot(Optional ByVal dataMask As Interop.i2ChartReader.ReaderDataCommandState = InvalidChartCommandMask) As Boolean
+        If dataMask = InvalidChartCommandMask Then dataMask = CurrentDataState
         Return (dataMask And 2097152) = 2097152
     End Function
 
-    Private Function HasCards(Optional ByVal dataMask As Interop.i2ChartReader.ReaderDataCommandState = 2147483647) As Boolean
-        If dataMask = 2147483647 Then dataMask = CurrentDataState
+    Private Function HasCards(Optional ByVal dataMask As Interop.i2ChartReader.ReaderDataCommandState = InvalidChartCommandMask) As Boolean
+        If dataMask = InvalidChartCommandMask Then dataMask = CurrentDataState
         Return (dataMask And 16384) = 16384
     End Function
 
-    Private Function DragChartModeOn(Optional ByVal viewMask As Interop.i2ChartReader.ReaderViewCommandState = 2147483647) As Boolean
-        If viewMask = 2147483647 Then viewMask = CurrentViewState
+    Private Function DragChartModeOn(Optional ByVal viewMask As Interop.i2ChartReader.ReaderViewCommandState = InvalidViewCommandMask) As Boolean
+        If viewMask = InvalidViewCommandMask Then viewMask = CurrentViewState
         Return (viewMask And 16) = 16
     End Function
 
-    Private Function CanZoomIn(Optional ByVal viewMask As Interop.i2ChartReader.ReaderViewCommandState = 2147483647) As Boolean
-        If viewMask = 2147483647 Then viewMask = CurrentViewState
+    Private Function CanZoomIn(Optional ByVal viewMask As Interop.i2ChartReader.ReaderViewCommandState = InvalidViewCommandMask) As Boolean
+        If viewMask = InvalidViewCommandMask Then viewMask = CurrentViewState
         ' This view bit is set when zooming in is not possible, so the result is its negation.
         ' CanZoomOut works the same way.
         Return Not (viewMask And 2) = 2
     End Function
 
-    Private Function CanZoomOut(Optional ByVal viewMask As Interop.i2ChartReader.ReaderViewCommandState = 2147483647) As Boolean
-        If viewMask = 2147483647 Then viewMask = CurrentViewState
+    Private Function CanZoomOut(Optional ByVal viewMask As Interop.i2ChartReader.ReaderViewCommandState = InvalidViewCommandMask) As Boolean
+        If viewMask = InvalidViewCommandMask Then viewMask = CurrentViewState
         Return Not (viewMask And 4) = 4
     End Function
 
