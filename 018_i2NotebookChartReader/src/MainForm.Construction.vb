@@ -38,7 +38,7 @@ Partial Public Class MainForm
         InitToolbar()
 
         ctlViewer.ToolbarVisible = False
-        ctlViewer.CallCommand(10060)
+        ctlViewer.CallCommand(Interop.i2ChartReader.ReaderCommands.i2READER_CMD_DRAG_MODE)
 
         'Translate the form and controls 
         TranslationHelper.TranslateForm(Me, Nothing)
