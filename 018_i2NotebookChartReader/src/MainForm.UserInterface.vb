@@ -183,10 +183,10 @@ Partial Public Class MainForm
     Private Sub FileMenuPopup(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuFile.DropDownOpening
 
         'Should the chart be saveable from here ?
-        Dim enableSaveItems As Boolean = CBool(m_chartLoaded AndAlso m_appInternal IsNot Nothing AndAlso m_appInternal.SaveVisibleRegistrySetting)
+        Dim enableSaveItems As Boolean = m_chartLoaded AndAlso m_appInternal IsNot Nothing AndAlso m_appInternal.SaveVisibleRegistrySetting
 
         'Should the chart be printed from here ?
-        Dim enablePrintItems As Boolean = CBool(m_chartLoaded AndAlso m_appInternal IsNot Nothing AndAlso m_appInternal.PrintVisibleRegistrySetting)
+        Dim enablePrintItems As Boolean = m_chartLoaded AndAlso m_appInternal IsNot Nothing AndAlso m_appInternal.PrintVisibleRegistrySetting
 
         'Is there an MRU ?
         Dim enableMRU As Boolean = mnuFileMRU1.Enabled OrElse mnuFileMRU2.Enabled OrElse mnuFileMRU3.Enabled OrElse mnuFileMRU4.Enabled
