@@ -50,70 +50,70 @@ Partial Public Class MainForm
     ''' </summary>
     Private Function HasSelection(Optional ByVal dataMask As Interop.i2ChartReader.ReaderDataCommandState = InvalidChartCommandMask) As Boolean
         If dataMask = InvalidChartCommandMask Then dataMask = CurrentDataState
-        Return (dataMask And 256) = 256
+        Return (dataMask And Interop.i2ChartReader.ReaderDataCommandState.DataStateSelection) = Interop.i2ChartReader.ReaderDataCommandState.DataStateSelection
     End Function
 
     Private Function SelectionHasEnds(Optional ByVal dataMask As Interop.i2ChartReader.ReaderDataCommandState = InvalidChartCommandMask) As Boolean
         If dataMask = InvalidChartCommandMask Then dataMask = CurrentDataState
-        Return (dataMask And 1024) = 1024
+        Return (dataMask And Interop.i2ChartReader.ReaderDataCommandState.DataStateSelectionHasEnds) = Interop.i2ChartReader.ReaderDataCommandState.DataStateSelectionHasEnds
     End Function
 
     Private Function OnlyEndsSelected(Optional ByVal dataMask As Interop.i2ChartReader.ReaderDataCommandState = InvalidChartCommandMask) As Boolean
         If dataMask = InvalidChartCommandMask Then dataMask = CurrentDataState
         ' This tests the same bit as SelectionHasEnds but for clear, so the two always disagree
         ' for any mask.
-        Return (dataMask And 1024) = 0
+        Return (dataMask And Interop.i2ChartReader.ReaderDataCommandState.DataStateSelectionHasEnds) = 0
     End Function
 
     Private Function HiddenRevealed(Optional ByVal dataMask As Interop.i2ChartReader.ReaderDataCommandState = InvalidChartCommandMask) As Boolean
         If dataMask = InvalidChartCommandMask Then dataMask = CurrentDataState
-        Return (dataMask And 16777216) = 16777216
+        Return (dataMask And Interop.i2ChartReader.ReaderDataCommandState.DataStateRevealHidden) = Interop.i2ChartReader.ReaderDataCommandState.DataStateRevealHidden
     End Function
     Private Function HiddenRevealedAsGrayed(Optional ByVal dataMask As Interop.i2ChartReader.ReaderDataCommandState = InvalidChartCommandMask) As Boolean
         If dataMask = InvalidChartCommandMask Then dataMask = CurrentDataState
-        Return (dataMask And 536870912) = 536870912
+        Return (dataMask And Interop.i2ChartReader.ReaderDataCommandState.DataStateRevealHiddenAsGrayed) = Interop.i2ChartReader.ReaderDataCommandState.DataStateRevealHiddenAsGrayed
     End Function
 
     Private Function PageBoundariesShown(Optional ByVal dataMask As Interop.i2ChartReader.ReaderDataCommandState = InvalidChartCommandMask) As Boolean
         If dataMask = InvalidChartCommandMask Then dataMask = CurrentDataState
-        Return (dataMask And 8388608) = 8388608
+        Return (dataMask And Interop.i2ChartReader.ReaderDataCommandState.DataStatePageBoundariesShown) = Interop.i2ChartReader.ReaderDataCommandState.DataStatePageBoundariesShown
     End Function
 
     Private Function CanFindNext(Optional ByVal dataMask As Interop.i2ChartReader.ReaderDataCommandState = InvalidChartCommandMask) As Boolean
         If dataMask = InvalidChartCommandMask Then dataMask = CurrentDataState
-        Return (dataMask And 16) = 16
+        Return (dataMask And Interop.i2ChartReader.ReaderDataCommandState.DataStateFindNext) = Interop.i2ChartReader.ReaderDataCommandState.DataStateFindNext
     End Function
 
     Private Function HasPreviousSnapshot(Optional ByVal dataMask As Interop.i2ChartReader.ReaderDataCommandState = InvalidChartCommandMask) As Boolean
         If dataMask = InvalidChartCommandMask Then dataMask = CurrentDataState
-        Return (dataMask And 4194304) = 4194304
+        Return (dataMask And Interop.i2ChartReader.ReaderDataCommandState.DataStateIsPreviousSnapshot) = Interop.i2ChartReader.ReaderDataCommandState.DataStateIsPreviousSnapshot
     End Function
 
     Private Function HasNextSnapshot(Optional ByVal dataMask As Interop.i2ChartReader.ReaderDataCommandState = InvalidChartCommandMask) As Boolean
         If dataMask = InvalidChartCommandMask Then dataMask = CurrentDataState
-        Return (dataMask And 2097152) = 2097152
+        Return (dataMask And Interop.i2ChartReader.ReaderDataCommandState.DataStateIsNextSnapshot) = Interop.i2ChartReader.ReaderDataCommandState.DataStateIsNextSnapshot
     End Function
 
     Private Function HasCards(Optional ByVal dataMask As Interop.i2ChartReader.ReaderDataCommandState = InvalidChartCommandMask) As Boolean
         If dataMask = InvalidChartCommandMask Then dataMask = CurrentDataState
-        Return (dataMask And 16384) = 16384
+        Return (dataMask And Interop.i2ChartReader.ReaderDataCommandState.DataStateSelectionHasCards) = Interop.i2ChartReader.ReaderDataCommandState.DataStateSelectionHasCards
     End Function
 
     Private Function DragChartModeOn(Optional ByVal viewMask As Interop.i2ChartReader.ReaderViewCommandState = InvalidViewCommandMask) As Boolean
         If viewMask = InvalidViewCommandMask Then viewMask = CurrentViewState
-        Return (viewMask And 16) = 16
+        Return (viewMask And Interop.i2ChartReader.ReaderViewCommandState.ViewStateDragChart) = Interop.i2ChartReader.ReaderViewCommandState.ViewStateDragChart
     End Function
 
     Private Function CanZoomIn(Optional ByVal viewMask As Interop.i2ChartReader.ReaderViewCommandState = InvalidViewCommandMask) As Boolean
         If viewMask = InvalidViewCommandMask Then viewMask = CurrentViewState
         ' This view bit is set when zooming in is not possible, so the result is its negation.
         ' CanZoomOut works the same way.
-        Return Not (viewMask And 2) = 2
+        Return Not (viewMask And Interop.i2ChartReader.ReaderViewCommandState.ViewStateAtMaxScale) = Interop.i2ChartReader.ReaderViewCommandState.ViewStateAtMaxScale
     End Function
 
     Private Function CanZoomOut(Optional ByVal viewMask As Interop.i2ChartReader.ReaderViewCommandState = InvalidViewCommandMask) As Boolean
         If viewMask = InvalidViewCommandMask Then viewMask = CurrentViewState
-        Return Not (viewMask And 4) = 4
+        Return Not (viewMask And Interop.i2ChartReader.ReaderViewCommandState.ViewStateAtMinScale) = Interop.i2ChartReader.ReaderViewCommandState.ViewStateAtMinScale
     End Function
 
     Private ReadOnly Property CurrentDataState() As Interop.i2ChartReader.ReaderDataCommandState
