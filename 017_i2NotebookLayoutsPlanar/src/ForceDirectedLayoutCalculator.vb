@@ -561,9 +561,9 @@ ErrorLabel:
 
         ' Determine the best gap to fit in
         Dim y2 As Double = mAvoidRangeList.FindBestGap(top, totalHeight)
-        Dim delta3 As Double = y2 - top
-        If (delta3 <> 0) Then
-            Dim vectorDown As New Vector(0, delta3)
+        Dim gapShift As Double = y2 - top
+        If (gapShift <> 0) Then
+            Dim vectorDown As New Vector(0, gapShift)
             For Each comp As UndirectedGraph(Of ChartVertex, ChartEdge) In components
                 Dim layout As Layout(Of ChartVertex, ChartEdge) = componentLayout(comp)
                 layout.Translate(vectorDown)

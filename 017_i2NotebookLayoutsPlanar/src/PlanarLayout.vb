@@ -70,30 +70,30 @@ Public Class PlanarLayout
 
             Try
                 key2 = key1.OpenSubKey("Implemented Categories", True)
-                Dim temp As Microsoft.Win32.RegistryKey
+                Dim categoryKey As Microsoft.Win32.RegistryKey
 
                 ' Each category subkey is closed straight away, and only the category keys
                 ' themselves are created, with no values.
-                temp = key2.CreateSubKey("{29C44DB4-28D6-4C95-8DEF-A666763F5B70}")
-                temp.Close()
+                categoryKey = key2.CreateSubKey("{29C44DB4-28D6-4C95-8DEF-A666763F5B70}")
+                categoryKey.Close()
 
-                temp = key2.CreateSubKey("{29C44DBD-28D6-4C95-8DEF-A666763F5B70}")
-                temp.Close()
+                categoryKey = key2.CreateSubKey("{29C44DBD-28D6-4C95-8DEF-A666763F5B70}")
+                categoryKey.Close()
 
-                temp = key2.CreateSubKey("{29C44DBE-28D6-4C95-8DEF-A666763F5B70}")
-                temp.Close()
+                categoryKey = key2.CreateSubKey("{29C44DBE-28D6-4C95-8DEF-A666763F5B70}")
+                categoryKey.Close()
 
-                temp = key2.CreateSubKey("{29C44DBB-28D6-4C95-8DEF-A666763F5B70}")
-                temp.Close()
+                categoryKey = key2.CreateSubKey("{29C44DBB-28D6-4C95-8DEF-A666763F5B70}")
+                categoryKey.Close()
 
-                temp = key2.CreateSubKey("{29C44DBC-28D6-4C95-8DEF-A666763F5B70}")
-                temp.Close()
+                categoryKey = key2.CreateSubKey("{29C44DBC-28D6-4C95-8DEF-A666763F5B70}")
+                categoryKey.Close()
 
-                temp = key2.CreateSubKey("{29C44FB1-28D6-4C95-8DEF-A666763F5B70}")
-                temp.Close()
+                categoryKey = key2.CreateSubKey("{29C44FB1-28D6-4C95-8DEF-A666763F5B70}")
+                categoryKey.Close()
 
-                temp = key2.CreateSubKey("{29C44FB0-28D6-4C95-8DEF-A666763F5B70}")
-                temp.Close()
+                categoryKey = key2.CreateSubKey("{29C44FB0-28D6-4C95-8DEF-A666763F5B70}")
+                categoryKey.Close()
 
             Finally
 
