@@ -110,7 +110,7 @@ ErrorHandler:
         Dim Entity As Integer
         Dim FirstEntity As Integer
         Dim Attribute1 As Ci2VBHAttribute7
-        Dim vsInstrRet As Integer
+        Dim compareResult As Integer
         Dim attribute2 As Ci2VBHAttribute7
         Dim attrs As Ci2VBHAttributeCol7 ' Attributes
         Dim Count As Integer
@@ -129,8 +129,8 @@ ErrorHandler:
                 ' after this loop.
                 FirstEntity = (Entity + Count) \ 2
                 Attribute1 = attrs.Item(FirstEntity)
-                vsInstrRet = StrComp(m_attributeName, Attribute1.TranslatedName, CompareMethod.Text)
-                Select Case vsInstrRet
+                compareResult = StrComp(m_attributeName, Attribute1.TranslatedName, CompareMethod.Text)
+                Select Case compareResult
                     Case 0
                         LowEntity = FirstEntity
                         Exit Do
