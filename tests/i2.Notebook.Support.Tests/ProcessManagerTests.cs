@@ -67,6 +67,18 @@ namespace i2.Notebook.Support.Tests
 
 		private static readonly ProcessManager Manager = ProcessManager.Current;
 
+		/// <summary>
+		/// Runs the submission as the program's UI thread would, so the workers' events come back
+		/// through the message loop; the runner's own context is put back after.
+		/// </summary>
+		private static void OnUiThread(Action submit)
+		{
+			SynchronizationContext runner = SynchronizationContext.Current;
+			SynchronizationContext.SetSynchronizationContext(new WindowsFormsSynchronizationContext());
+			try { submit(); }
+			finally { SynchronizationContext.SetSynchronizationContext(runner); }
+		}
+
 		[Fact]
 		public void SubmittedJobRunsOnAWorkerReportsProgressAndIsReportedDone()
 		{
@@ -78,7 +90,7 @@ namespace i2.Notebook.Support.Tests
 			try
 			{
 				int processed = Manager.JobsProcessed;
-				Manager.SubmitJob(submitter, Fake<LNChart>.Create(), job);
+				OnUiThread(() => Manager.SubmitJob(submitter, Fake<LNChart>.Create(), job));
 
 				Assert.True(Ui.PumpUntil(() => submitter.HasCompleted(job)));
 				Assert.Equal(ProcessWorkerJobState.Success, job.State);
@@ -101,7 +113,7 @@ namespace i2.Notebook.Support.Tests
 			Manager.Pause(first);
 			Manager.Pause(second);
 			Manager.Pause(first);
-			Manager.SubmitJob(first, Fake<LNChart>.Create(), job);
+			OnUiThread(() => Manager.SubmitJob(first, Fake<LNChart>.Create(), job));
 
 			Thread.Sleep(200);
 			Assert.Equal(0, job.StepsDone);
@@ -125,9 +137,9 @@ namespace i2.Notebook.Support.Tests
 			cancelled.Gate.Reset();
 			cleared.Gate.Reset();
 			int processing = Manager.JobsProcessing, processed = Manager.JobsProcessed;
-			Manager.SubmitJobBatch(submitter, chart, new IProcessWorkerJob[] { cancelled });
+			OnUiThread(() => Manager.SubmitJobBatch(submitter, chart, new IProcessWorkerJob[] { cancelled }));
 			LNChart closed = Fake<LNChart>.Create();
-			Manager.SubmitJob(submitter, closed, cleared);
+			OnUiThread(() => Manager.SubmitJob(submitter, closed, cleared));
 
 			Manager.CancelJob(cancelled);
 			cancelled.Gate.Set();
@@ -149,7 +161,7 @@ namespace i2.Notebook.Support.Tests
 			Submitter submitter = new Submitter();
 			StepJob job = new StepJob { Fails = true };
 			int processing = Manager.JobsProcessing, processed = Manager.JobsProcessed;
-			Manager.SubmitJob(submitter, Fake<LNChart>.Create(), job);
+			OnUiThread(() => Manager.SubmitJob(submitter, Fake<LNChart>.Create(), job));
 
 			Assert.True(Ui.PumpUntil(() => submitter.HasCompleted(job)));
 			Assert.Equal(processing, Manager.JobsProcessing);
@@ -168,9 +180,9 @@ namespace i2.Notebook.Support.Tests
 				control.Chart = chart;
 				control.Submitter = mine;
 				control.CancelText = "Cancel";
-				Manager.SubmitJob(mine, chart, jobs[0]);
-				Manager.SubmitJob(mine, chart, jobs[1]);
-				Manager.SubmitJob(other, chart, jobs[2]);
+				OnUiThread(() => Manager.SubmitJob(mine, chart, jobs[0]));
+				OnUiThread(() => Manager.SubmitJob(mine, chart, jobs[1]));
+				OnUiThread(() => Manager.SubmitJob(other, chart, jobs[2]));
 
 				Assert.Equal(2, Rows(control).Count);
 				Assert.Equal("Cancel", Rows(control)[0].CancelText);
