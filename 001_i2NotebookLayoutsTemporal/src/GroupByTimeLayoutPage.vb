@@ -270,6 +270,7 @@ Failed:
         If Not lbValidCtrls Then
             m_isDirty = True
             txtGroupItemsWithin.SelectionStart = 0
+            txtGroupItemsWithin.SelectionLength = Len(txtGroupItemsWithin.Text)
             If txtGroupItemsWithin.Enabled Then txtGroupItemsWithin.Focus()
             GoTo FailedWithError
         End If
@@ -584,8 +585,6 @@ Failed:
         On Error GoTo Failed
 
         SetChanged(True)
-
-        feAmbiguousToDateAction = i2tlAmbiguousDateActionsEnum.i2tlADAUnspecified
 
         Exit Sub
 
