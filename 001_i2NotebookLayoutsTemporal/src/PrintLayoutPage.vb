@@ -234,6 +234,8 @@ Error_Handler:
             'Do we allow pages to be removed/added.
             .PrintPages = Me.chkPages.CheckState = System.Windows.Forms.CheckState.Checked
         End With
+        'The applied values are now the stored values.
+        m_isDirty = False
         'Return success
         Return True
 ' This label is reached only on error, because the success path returns above it. Properties
