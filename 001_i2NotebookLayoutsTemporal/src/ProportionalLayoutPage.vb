@@ -561,6 +561,7 @@ PropertyPage_Activate_Error:
                 .AmbiguousToDateAction = feAmbiguousToDateAction
             End With
 
+            m_isDirty = False
             Apply = True
         End If
 
