@@ -409,6 +409,7 @@ ErrHandler:
         On Error GoTo ErrHandler
 
         Me.cboAttributeList.Items.Clear()
+        fbSelectedCustomAttributeAvailable = False
 
         'this should get the attributes from the actual chart rather than the
         'chart controller.
