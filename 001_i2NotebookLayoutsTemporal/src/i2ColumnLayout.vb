@@ -256,13 +256,14 @@ ERR_Ii2Layout_Options_Set:
 						psglOverlap = CType(psglPrevControllingPrevItemRight + pdColumnSeparation - psglPrevItemRight, Integer)
 						If psglOverlap > 0 Then
 							piPrevItemIndex = piIndex - 1
+							piPrevControllingIndex = piIndex
 							poPrevItem = coGraph(piPrevItemIndex)
 							' Walks back to the first item of the same-date run so that every
 							' controlling item in it moves to the new X together.
 							Do While DatesAreEqual(CDate(poCurrentItem.DateTime), CDate(poPrevItem.DateTime)) And (piPrevItemIndex >= psglFromIndex)
 								piPrevControllingIndex = piPrevItemIndex
 								piPrevItemIndex = piPrevItemIndex - 1
-								If piPrevItemIndex > psglFromIndex Then
+								If piPrevItemIndex >= psglFromIndex Then
 									poPrevItem = coGraph(piPrevItemIndex)
 								End If
 							Loop
