@@ -512,6 +512,7 @@ ErrorHandler:
         If ctData.NextItem > 0 Then
             ' Trim the Graph array to size
             ReDim Preserve ctData.Items(ctData.NextItem - 1)
+            ctData.LastItem = ctData.NextItem - 1
         End If
 
         Exit Sub
