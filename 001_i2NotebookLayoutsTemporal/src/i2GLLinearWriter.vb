@@ -125,7 +125,7 @@ ErrorHandler:
             LItem = loTempGraph.Item(llIndex)
             LNItem = coGraph.Item(llIndex)
             ' Distances are target minus current, per axis. Only the largest single-axis distance
-            ' is kept, and Y is tested only when X did not win for this item.
+            ' is kept, and both axes are tested for every item.
             llX = CInt(LNItem.X - LItem.X)
             llY = CInt(LNItem.Y - LItem.Y)
             'Is this the furthest item?
@@ -133,7 +133,8 @@ ErrorHandler:
                 llTotalPasses = Math.Abs(llX)
                 lsngCurrentProgress = LItem.X
                 lsngLastProgressAvailable = LNItem.X
-            ElseIf Math.Abs(llY) > llTotalPasses Then
+            End If
+            If Math.Abs(llY) > llTotalPasses Then
                 llTotalPasses = Math.Abs(llY)
                 lsngCurrentProgress = LItem.Y
                 lsngLastProgressAvailable = LNItem.Y
