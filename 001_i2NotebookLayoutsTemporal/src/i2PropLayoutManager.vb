@@ -124,6 +124,7 @@ ProcessTheLayout:
         loLayout.Graph = coGraph
         loLayout.Chart = coChart
         loLayout.Options = coOptions
+        loLayout.SetProgressBar(coHourglass, clMinPct, clMaxPct)
         loLayout.Run()
         Exit Sub
 ErrHandler:
