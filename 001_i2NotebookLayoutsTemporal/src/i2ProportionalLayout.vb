@@ -615,7 +615,7 @@ GenericErrHandler:
             loLastItem.X = loFirstItem.X + plWidth
             coGraph.Item(liLIDx) = loLastItem
 
-            Call ProportionaliseItems(0, liLIDx)
+            Call ProportionaliseItems(plFirstIndex, liLIDx)
 
             Exit Sub
         End If
