@@ -224,7 +224,7 @@ ErrHandler:
                     ' Inserting after llIndex - 1 puts the new range at llFirstGreaterIndex, right
                     ' after the kept left part, so MinValue order holds.
                     If coRangeItems.Count = 0 Then
-                        llNewHeight = clBaseLine + plHeight
+                        llNewHeight = llNewHeight
                         coRangeItems.Add(loRangeItem)
                     ElseIf llIndex = 1 Then
                         llNewHeight = llNewHeight
