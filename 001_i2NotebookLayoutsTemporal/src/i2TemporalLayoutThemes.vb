@@ -680,7 +680,7 @@ eh:
                 moWriter.WriteChart(True, moHourglass, 180, 1999)
                 moHourglass.SetProgress(1999)
             End If
-            moHourglass.SetProgress(2000)
+            moHourglass.SetProgress(mlTick)
 
         End If
 
