@@ -2026,14 +2026,14 @@ GetChartInfo_Error:
         If (leftItem Is Nothing) Then
             leftItem = poChart.FirstItemRightOfPosition(leftParam)
         End If
-        ' The right end is the item just before the first item right of the To position, so items
+        ' The right end is the last non-corner item before the first item right of the To position, so items
         ' exactly at To are included. When nothing lies right of To, the rightmost item from the
         ' cached chart info is used. GetChartInfo must therefore have run before this call.
         rightItem = poChart.FirstItemRightOfPosition(rightParam)
         If (rightItem Is Nothing) Then
             rightItem = moChartInfo.Items.All.RightItem.Reference
         Else
-            rightItem = rightItem.Previous
+            rightItem = GetPreviousNonCorner(rightItem.Previous)
         End If
 
         'the following is required to handle the case where the user specifies an empty
@@ -2175,7 +2175,7 @@ SelectComboItemByItemDataAndText_Error_Handler:
         'sort the items by their text
         On Error GoTo ComboBoxSortAsc_Error
 
-        Call QuickSortComboBoxAsc(poListBox, 0, poListBox.Items.Count - 1)
+        If poListBox.Items.Count > 0 Then Call QuickSortComboBoxAsc(poListBox, 0, poListBox.Items.Count - 1)
 
         Exit Sub
 
