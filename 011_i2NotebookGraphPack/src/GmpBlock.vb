@@ -404,11 +404,9 @@ L0:
 		Dim objArtic As GmpArtic
 		Dim objNode As GmpNode
 		Dim objTempNodeList As New GmpNodeList
-		Const blnForwards As Boolean = False
 
-		' The node list is always ordered with the fixed blnForwards flag. Reverse is passed only
-		' to the articulation ordering below.
-		Call mobjNodeList.Order(NodeMap, blnForwards)
+		' The node list is ordered with the same Reverse flag as the articulation ordering below.
+		Call mobjNodeList.Order(NodeMap, Reverse)
 
 		While (mobjArticList.Count > 0)
 			objArtic = mobjArticList.PopFirst()
