@@ -330,6 +330,7 @@ HandleError:
 
         ' Order matters. Node positions must be points before clipping, and the site map is built
         ' from the clipped faces.
+        mobjBoundaryEdge = Nothing
         Call MakeVoronoiDiagram()
         Call PositionVoronoiNodes()
         Call ClipVoronoiDiagram()
