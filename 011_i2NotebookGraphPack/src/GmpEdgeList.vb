@@ -610,6 +610,13 @@ L0:
             Call TheErrorManager().RaiseError(GmpGraphManager.GmpGraphErrors.ERR_CANNOT_SELF_JOIN_EDGE_LISTS, strCOMPONENT_NAME)
         End If
         '
+        For Each objListItem In EdgeList.EdgeList
+            If Contains(CType(objListItem.Data, GmpEdge)) Then
+                Call TheErrorManager().RaiseError(GmpGraphManager.GmpGraphErrors.ERR_EDGE_ALREADY_PRESENT_IN_EDGE_LIST, strCOMPONENT_NAME)
+                Exit Sub
+            End If
+        Next
+        '
         First = mobjEdgeList.First
         Call mobjEdgeList.JoinBefore(EdgeList.EdgeList)
         '
@@ -646,6 +653,13 @@ L0:
         If EdgeList Is Me Then
             Call TheErrorManager().RaiseError(GmpGraphManager.GmpGraphErrors.ERR_CANNOT_SELF_JOIN_EDGE_LISTS, strCOMPONENT_NAME)
         End If
+        '
+        For Each objListItem In EdgeList.EdgeList
+            If Contains(CType(objListItem.Data, GmpEdge)) Then
+                Call TheErrorManager().RaiseError(GmpGraphManager.GmpGraphErrors.ERR_EDGE_ALREADY_PRESENT_IN_EDGE_LIST, strCOMPONENT_NAME)
+                Exit Sub
+            End If
+        Next
         '
         Last = mobjEdgeList.Last
         Call mobjEdgeList.JoinAfter(EdgeList.EdgeList)
