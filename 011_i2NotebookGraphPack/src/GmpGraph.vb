@@ -808,14 +808,16 @@ Err_Renamed:
         Me.RemoveFaces()
 
         '* Remove all edges adjacent to the source node
-        For Each objEdge In Node.InEdges
+        Do While Node.InEdges.Count > 0
+            objEdge = Node.InEdges.First
             Me.DeleteEdge(objEdge)
-        Next objEdge
+        Loop
 
         '* Remove all edges adjacent to the target node
-        For Each objEdge In Node.OutEdges
+        Do While Node.OutEdges.Count > 0
+            objEdge = Node.OutEdges.First
             Me.DeleteEdge(objEdge)
-        Next objEdge
+        Loop
 
         '* Remove the node from the node store
         mobjNodeMap.Remove(Node)
@@ -857,8 +859,10 @@ Err_Renamed:
     Public Sub DeleteAllNodes()
         On Error GoTo Err_Renamed
 
-        '* Clear the graph
-        Me.Clear()
+        '* Delete every visible node
+        Do While mobjNodeList.Count > 0
+            Me.DeleteNode(mobjNodeList.First)
+        Loop
 
         Exit Sub
 
@@ -1394,7 +1398,7 @@ Err_Renamed:
         Me.RemoveFaces()
 
         '* Clear any reversal
-        Edge.Reversal = Nothing
+        Me.ClearReversal(Edge)
 
         '* Remove the edge from the source and target nodes
         Edge.Source.RemoveEdge(Edge)
@@ -1440,7 +1444,9 @@ Err_Renamed:
     Public Sub DeleteAllEdges()
         On Error GoTo Err_Renamed
 
-        Call DeleteEdges(mobjEdgeList)
+        Do While mobjEdgeList.Count > 0
+            Me.DeleteEdge(mobjEdgeList.First)
+        Loop
 
         Exit Sub
 
@@ -1895,7 +1901,7 @@ Err_Renamed:
         Me.RemoveFaces()
 
         '* Clear any reversal
-        Edge.Reversal = Nothing
+        Me.ClearReversal(Edge)
 
         '* Remove the edge from the source and target nodes
         Edge.Source.RemoveEdge(Edge)
@@ -2249,6 +2255,7 @@ Err_Renamed:
 
 Err_Renamed:
         TheErrorManager.SaveError(Err, strCOMPONENT_NAME, "SplitFace")
+        mblnFaceLock = False
         TheErrorManager.ReRaiseSavedErr()
     End Function
 
@@ -2310,6 +2317,7 @@ Err_Renamed:
 
 Err_Renamed:
         TheErrorManager.SaveError(Err, strCOMPONENT_NAME, "JoinFaces")
+        mblnFaceLock = False
         TheErrorManager.ReRaiseSavedErr()
     End Function
 
