@@ -35,7 +35,7 @@ Public Class GmpGraphManager
             .RegisterError(GmpGraphErrors.ERR_CANNOT_SELF_JOIN_GRAPH_LISTS, strPROJECT_NAME, _
                 "Cannot self-join graph lists")
             .RegisterError(GmpGraphErrors.ERR_GRAPH_NOT_PRESENT_IN_GRAPH_MAP, strPROJECT_NAME, _
-                "Node not present in graph map")
+                "Graph not present in graph map")
             .RegisterError(GmpGraphErrors.ERR_INCONSISTENT_VALUE_TYPES_IN_GRAPH_MAP, strPROJECT_NAME, _
                 "Inconsistent value types in graph map")
             .RegisterError(GmpGraphErrors.ERR_CANNOT_COMPARE_VALUES_IN_GRAPH_MAP, strPROJECT_NAME, _
