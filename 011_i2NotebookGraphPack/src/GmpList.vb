@@ -444,7 +444,7 @@ ErrLabel:
       intPosition = 0
       objListItem = mobjFirstItem
       ' References match by identity and values by Equals, and items of the other kind are
-      ' skipped. The result is a 1-based position; an empty list gives 0.
+      ' skipped. The result is a 1-based position; an empty list or absent data gives 0.
       If (IsReference(Data)) Then
         Do While Not objListItem Is Nothing
           intPosition = intPosition + 1
@@ -467,6 +467,7 @@ ErrLabel:
           objListItem = objListItem.Succ
         Loop
       End If
+      If objListItem Is Nothing Then intPosition = 0
       Rank = intPosition
       Exit Property
   
