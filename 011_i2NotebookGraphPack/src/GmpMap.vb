@@ -59,8 +59,8 @@ ErrorHandler:
             Call TheErrorManager().ReRaiseSavedErr(False)
         End Get
         Set(ByVal NewValue As Object)
-            mblnObjectValues = IsReference(NewValue) And Not (TypeOf NewValue Is String)
             Call Insert(Key, NewValue)
+            mblnObjectValues = IsReference(NewValue) And Not (TypeOf NewValue Is String)
         End Set
     End Property
 #End Region
