@@ -181,6 +181,7 @@ ErrorHandler:
         On Error GoTo ErrorHandler
         Dim objItem As GmpHeapItem
         objItem = mobjNodeHeap.Insert(Node, Priority)
+        If mobjNodeItems.ContainsKey(Node.Key) Then mobjNodeHeap.RemoveItem(objItem)
         ' Node keys must be unique in this heap, because Hashtable.Add raises an error on a key
         ' that is already present.
         mobjNodeItems.Add(Node.Key, objItem)
