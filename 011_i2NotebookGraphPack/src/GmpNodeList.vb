@@ -500,6 +500,13 @@ LErrorHandler:
         If NodeList Is Me Then
             TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_CANNOT_SELF_JOIN_NODE_LISTS, strCOMPONENT_NAME)
         End If
+        ' Every node of the other list is checked before anything is linked in.
+        For Each objNodeListItem In NodeList.NodeList
+            objNode = CType(objNodeListItem.Data, GmpNode)
+            If Contains(objNode) Then
+                TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_NODE_ALREADY_PRESENT_IN_NODE_LIST, strCOMPONENT_NAME)
+            End If
+        Next objNodeListItem
         ' Remember the old head so the loop below can tell the joined items from the original
         ' ones. If this list was empty, this is Nothing and the loop runs to the end of the list.
         objJoinPos = mobjNodeList.First
@@ -535,6 +542,12 @@ LErrorHandler:
         If NodeList Is Me Then
             TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_CANNOT_SELF_JOIN_NODE_LISTS, strCOMPONENT_NAME)
         End If
+        For Each objNodeListItem In NodeList.NodeList
+            objNode = CType(objNodeListItem.Data, GmpNode)
+            If Contains(objNode) Then
+                TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_NODE_ALREADY_PRESENT_IN_NODE_LIST, strCOMPONENT_NAME)
+            End If
+        Next objNodeListItem
         ' Same as JoinBefore, but the walk runs backwards from the new tail to the old tail. For
         ' an empty list it runs back to the head.
         objJoinPos = mobjNodeList.Last
