@@ -201,8 +201,8 @@ ErrorHandler:
         Dim objNode1 As GmpNode
         Dim objNode2 As GmpNode
 
-        ' The root chosen by LinkCanonicalNodes is discarded, so this function only ever returns
-        ' Nothing. FindCanonical gives the new root.
+        ' The root chosen by LinkCanonicalNodes is returned. Nothing is returned when both nodes
+        ' are already in the same block.
         UnionBlocks = Nothing
         objNode1 = FindCanonicalNode(Node1)
         objNode2 = FindCanonicalNode(Node2)
@@ -215,7 +215,7 @@ ErrorHandler:
         End If
 
         ' Both arguments are roots at this point, as LinkCanonicalNodes requires.
-        LinkCanonicalNodes(objNode1, objNode2)
+        UnionBlocks = LinkCanonicalNodes(objNode1, objNode2)
 
         Exit Function
 
