@@ -663,6 +663,7 @@ ErrorHandler:
       Else
         mobjPathArray(1) = objVisitPoint0
       End If
+      Call ComputePathLength()
     End If
 
     On Error GoTo 0
