@@ -99,12 +99,12 @@ Const strCOMPONENT_NAME As String = "MEulerTour"
             'and come up with a subloop to be included into the tour.
             Do
                 ' Moves forward one tour edge at a time until it reaches a node with unexplored
-                ' edges or the start node.
+                ' edges or comes back round to the first tour edge.
                 objCurNode = objSEdge(objCurNode)
                 objSEdge = objTour.CyclicSucc(objSEdge)
                 objUnexpUEdges = objUnexpEdges(objCurNode)
 
-            Loop While Not ((objCurNode Is objStartNode) Or (objUnexpUEdges.Count > 0))
+            Loop While Not ((objSEdge Is objTour.First) Or (objUnexpUEdges.Count > 0))
 
             ' The next loop is spliced right after the tour edge that ends at this node.
             objCurEdge = objTour.CyclicPred(objSEdge)
