@@ -120,7 +120,7 @@ Module MPlanarHT
 				Degree(nodFrom) = CInt(Degree(nodFrom)) + 1
 			Else
 				Nodes.InsertLast(nodFrom)
-				Degree(nodFrom) = 0
+				Degree(nodFrom) = 1
 			End If
 
 			nodTo = CostEdge.Target
@@ -128,7 +128,7 @@ Module MPlanarHT
 				Degree(nodTo) = CInt(Degree(nodTo)) + 1
 			Else
 				Nodes.InsertLast(nodTo)
-				Degree(nodTo) = 0
+				Degree(nodTo) = 1
 			End If
 		Next edge
 		
