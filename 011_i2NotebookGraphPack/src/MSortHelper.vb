@@ -121,7 +121,6 @@ Public Module MSortHelper
     Private Function CompareGraphsByMap(ByVal objGraph1 As Object, ByVal objGraph2 As Object) As Integer
         ' Map values go through StandardCompareVariants, so they must convert to Double.
         CompareGraphsByMap = StandardCompareVariants(mobjGraphMap.Item(CType(objGraph1, GmpGraph)), mobjGraphMap.Item(CType(objGraph2, GmpGraph)))
-        If mblnReverse Then CompareGraphsByMap = -CompareGraphsByMap
     End Function
 
     '
