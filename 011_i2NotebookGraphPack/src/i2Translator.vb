@@ -27,7 +27,9 @@ Public Class i2Translator
         objI2IntlInitialise = mobjIntlTranslator
         Dim strLocale As String
         ' Retrieve the ID of the Local Language
-        strLocale = CStr(Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Control Panel\International").GetValue("Locale", "0809"))
+        Dim objKey As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Control Panel\International")
+        strLocale = CStr(objKey.GetValue("Locale", "0809"))
+        objKey.Close()
         ' Strip out all but the ID. E.g. 0809 for English UK
         strLocale = Right(strLocale, 4)
         ' Val("&H0809") gives 2057, the numeric locale ID that Initialize expects.
@@ -163,6 +165,7 @@ ErrLabel:
         Dim j As Integer
         Dim iArg As Integer
         Dim blnParameterArray As Boolean
+        Dim iSepLen As Integer
 
         strResultHTML = ""
         strResult = ""
@@ -175,10 +178,10 @@ ErrLabel:
             blnParameterArray = ((VarType(varArgs(0)) And vbArray) = vbArray)
 
             If blnParameterArray Then
-                For j = 0 To UBound(varArgs)
+                For j = LBound(CType(varArgs(0), Array)) To UBound(CType(varArgs(0), Array))
                     ' Keys are "1", "2" and so on, in argument order. The substitution pass looks
                     ' arguments up by these keys.
-                    colArgs.Add(CStr(varArgs(j)), CStr(iArg))
+                    colArgs.Add(CStr(CType(varArgs(0), Array).GetValue(j)), CStr(iArg))
                     iArg = iArg + 1
                 Next j
             Else
@@ -258,6 +261,7 @@ ErrLabel:
         ' This also determines the required translation state of the inserted arguments
         iDirective = 0
         iEndPos = 1
+        If mblnEnabled And mblnLongFormat Then iSepLen = Len(mstrLongFormatChar)
         ' A nonzero position counts as True. InStr returning 0 copies the tail and ends the loop.
         While iEndPos
             iNextPos = iEndPos
@@ -269,7 +273,7 @@ ErrLabel:
 
                 ' Formatted has already run, so alternating case may have lowered the T or U after
                 ' the marker. UCase restores the match.
-                strType = UCase(Mid(strResult, iEndPos + 1, 1))
+                strType = UCase(Mid(strResult, iEndPos + 1 + iSepLen, 1))
 
                 Select Case strType
                     Case "T" ' %%s
@@ -289,9 +293,9 @@ ErrLabel:
                         strResultHTML = strResultHTML & CStr(colArgs(CStr(iDirective)))
                 End Select
 
-                ' Skips the marker and its type letter. In "a" & Chr(&HA4) & "Tb", the marker is
-                ' at 2, so the scan resumes at 4.
-                iEndPos = iEndPos + 2
+                ' Skips the marker and its type letter, and the separator after each. In "a" &
+                ' Chr(&HA4) & "Tb" with no separator, the marker is at 2, so the scan resumes at 4.
+                iEndPos = iEndPos + 2 + 2 * iSepLen
             End If
         End While
         ' Return the translated text with arguements substituted
