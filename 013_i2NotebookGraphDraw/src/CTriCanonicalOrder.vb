@@ -162,10 +162,10 @@ ErrHandler:
         ReleaseWorkspace()
         Exit Function
 ErrHandler:
-        ReleaseWorkspace()
-        ComputeOrder = False
         ' The error is saved but not re-raised, so callers see only the False result.
         TheErrorManager.SaveError(Err, strCOMPONENT_NAME, "ComputeOrder", False)
+        ReleaseWorkspace()
+        ComputeOrder = False
     End Function
 
     Private Function FirstOutputItem() As Object
