@@ -274,6 +274,8 @@ ErrHandler:
 			objRight = mobjLayout.BendPoint(objEdge, lngBend + 1)
 		End If
 		
+		If objEdge.Reversal Is Nothing Then Exit Function
+		
 		' The side the bend turns to decides the face checked: the face of this edge for a left
 		' turn, otherwise the face of its reversal. A and B are swapped so the walk along that
 		' face's boundary runs from A forward to B.
