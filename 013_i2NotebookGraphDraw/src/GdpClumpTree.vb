@@ -128,12 +128,12 @@ ErrorHandler:
         On Error GoTo ErrorHandler
         
         ' The tree exists only after Initialise, which also sets the graph, so the graph test
-        ' guards Destroy.
+        ' guards teardown. A graph with no nodes has no tree.
         If Not (mobjGraph Is Nothing) Then
             mobjGraph = Nothing
             mobjNodeClumps = Nothing
             
-            mobjTopClump.Destroy()
+            If Not (mobjTopClump Is Nothing) Then mobjTopClump.Destroy()
             mobjTopClump = Nothing
         End If
         
@@ -195,7 +195,11 @@ ErrorHandler:
         
         ' The first level sorts on coordinate 1. N leaves gain N - 1 parents, so 5 nodes give
         ' clumps numbered 1 to 9 and the top clump is 9.
-        mobjTopClump = BuildClumpTree(objClumpArray, 1, lngNNodes, 0, 1)
+        If lngNNodes > 0 Then
+            mobjTopClump = BuildClumpTree(objClumpArray, 1, lngNNodes, 0, 1)
+        Else
+            mobjTopClump = Nothing
+        End If
         
         Erase objClumpArray
         
@@ -291,7 +295,7 @@ ErrorHandler:
         If mlngRepulsionCount = 0 Then
             ' Between full passes, each node gets the Repulsion held by its leaf clump
             ' instead.
-            mobjTopClump.ComputeRepulsiveForces(dblPosition, dblRepulsion, dblAlpha, mdblDeltaSquared, mdblTargetLengthSquared)
+            If Not (mobjTopClump Is Nothing) Then mobjTopClump.ComputeRepulsiveForces(dblPosition, dblRepulsion, dblAlpha, mdblDeltaSquared, mdblTargetLengthSquared)
             
             ' A frequency of zero or less leaves the count at or below zero here. It then does
             ' not return to zero, so later calls only reuse values.
