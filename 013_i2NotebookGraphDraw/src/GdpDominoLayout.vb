@@ -424,6 +424,8 @@ ErrorHandler:
 
         Dim objEdge As GmpEdge
         Dim objPoint As GmpPoint
+        Dim objNode As GmpNode
+        Dim intY As Integer
 
         DoSmallLayout = False
 
@@ -448,6 +450,17 @@ ErrorHandler:
                         objEdge = mobjGraph.Edges.First
                     Else
                         objEdge = mobjBaseEdge
+                    End If
+                    If objEdge Is Nothing Then
+                        ' No edge: the nodes are placed one grid step apart along y.
+                        intY = 0
+                        For Each objNode In mobjGraph.Nodes
+                            objPoint = mobjLayout(objNode)
+                            objPoint.x = 0
+                            objPoint.y = intY
+                            intY = mlngGridSize
+                        Next objNode
+                        Exit Function
                     End If
                     If mblnBaseFlip Then objEdge = objEdge.Reversal
                     objPoint = mobjLayout(objEdge.Target)
