@@ -316,10 +316,12 @@ ErrorHandler:
         mblnSimpleMode = True
 
         DoExtendedVisibility(Graph, AboveTable, BelowTable, Nothing, Nothing, DeltaX, DeltaY)
+        mblnSimpleMode = False
 
         Exit Sub
 
 ErrorHandler:
+        mblnSimpleMode = False
         TheErrorManager.SaveError(Err, strCOMPONENT_NAME, "DoSimpleVisibility", False)
         TheErrorManager.ReRaiseSavedErr(False)
     End Sub
