@@ -97,7 +97,7 @@ Error_Handler:
     Public Function FindMaxFace(ByRef objPlaneGraphCopy As GdpPlaneGraphCopy) As GmpEdge
         On Error GoTo Error_Handler
 
-        Return FindMaxFace(objPlaneGraphCopy)
+        Return MUtilityFunctions.FindMaxFace(objPlaneGraphCopy)
 
 Error_Handler:
 
