@@ -198,7 +198,7 @@ SubSystemError:
         mobjGraphG = Nothing
 
         ' This runs from Finalize, so an error here is displayed rather than raised again.
-        mobjGraphH.Clear()
+        If Not mobjGraphH Is Nothing Then mobjGraphH.Clear()
         mobjGraphH = Nothing
 
         Exit Sub
