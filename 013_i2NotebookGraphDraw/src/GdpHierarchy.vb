@@ -168,11 +168,16 @@ ErrorHandler:
                     DummyCount = DummyCount + SourceRank - TargetRank - 1
                     mlngMaxRank = IIf(SourceRank > mlngMaxRank, SourceRank, mlngMaxRank)
                 Else
-                    ' Same-rank edges add no dummies but can still raise the maximum rank. The
-                    ' maximum rank is taken from edge endpoints only.
+                    ' Same-rank edges add no dummies but can still raise the maximum rank. Nodes
+                    ' without edges are also checked after this loop.
                     mlngMaxRank = IIf(SourceRank > mlngMaxRank, SourceRank, mlngMaxRank)
                 End If
             End If
+        Next
+
+        For Each GraphNode In mobjGraph.Nodes
+            Rank = objNodeRanks.Item(GraphNode)
+            mlngMaxRank = IIf(Rank > mlngMaxRank, Rank, mlngMaxRank)
         Next
 
         ' Room for every copy node index plus one slot for each dummy counted above. Slot 0 is
