@@ -442,19 +442,25 @@ ErrLabel:
       '##########
       Dim objGraph As GmpGraph
       Dim objLayout As GdpLayout
+      Dim blnSuspended As Boolean
       '##########
       
       mobjLNChart.SuspendRedraw()
+      blnSuspended = True
       For	Each objGraph In mobjGraphs
          objLayout = mobjLayouts.Item(objGraph)
          Call objLayout.SendToChart()
       Next objGraph
+      blnSuspended = False
       mobjLNChart.ResumeRedraw()
       
       Exit Sub
       
 ErrLabel: 
       MGlobals.TheErrorManager().SaveError(Err, strCOMPONENT_NAME, "SendToChart", False)
+      If (blnSuspended) Then
+         mobjLNChart.ResumeRedraw()
+      End If
       MGlobals.TheErrorManager().ReRaiseSavedErr(False)
    End Sub
    
@@ -468,19 +474,25 @@ ErrLabel:
       '##########
       Dim objGraph As GmpGraph
       Dim objLayout As GdpLayout
+      Dim blnSuspended As Boolean
       '##########
       
       mobjLNChart.SuspendRedraw()
+      blnSuspended = True
       For	Each objGraph In mobjGraphs
          objLayout = mobjLayouts.Item(objGraph)
          Call objLayout.SendToConformalChart()
       Next objGraph
+      blnSuspended = False
       mobjLNChart.ResumeRedraw()
       
       Exit Sub
       
 ErrLabel: 
       MGlobals.TheErrorManager().SaveError(Err, strCOMPONENT_NAME, "SendToConformalChart", False)
+      If (blnSuspended) Then
+         mobjLNChart.ResumeRedraw()
+      End If
       MGlobals.TheErrorManager().ReRaiseSavedErr(False)
    End Sub
 End Class
