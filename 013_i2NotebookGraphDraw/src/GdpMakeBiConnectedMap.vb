@@ -283,6 +283,7 @@ Errlabel:
                             Call mobjNewEdges.Remove(objEdgeIter1.Reversal)
                             Call mobjGraph.DeleteEdge(objEdgeIter1.Reversal)
                             Call mobjGraph.DeleteEdge(objEdgeIter1)
+                            objEdgeIter1 = Nothing
                         End If
                         If mobjNewEdges.Contains(objEdgeIter2) Then
                             Call mobjNewEdges.Remove(objEdgeIter2)
@@ -290,6 +291,7 @@ Errlabel:
                             Call mobjGraph.DeleteEdge(objEdgeIter2.Reversal)
                             Call mobjGraph.DeleteEdge(objEdgeIter2)
                             objEdgeIter2 = objEdgeIter1 'to maintain block invariant
+                            If objEdgeIter2 Is Nothing Then objEdgeIter2 = objNode.AdjEdges.First
                         End If
                     End If
 
