@@ -1139,14 +1139,21 @@ TheError:
                 objPoint.x = 0
                 objPoint.y = 0
             ElseIf mobjTheGraph.NodeCount = 2 Then
-                ' With two nodes, the first edge decides which node is the source. The source goes
-                ' to the origin and the target one layer away.
+                ' With two nodes, the first edge, if there is one, decides which node is the source.
+                ' The source goes to the origin and the target one layer away.
                 objEdge = mobjTheGraph.Edges.First
-                objSrcNode = objEdge.Source
+                If objEdge Is Nothing Then
+                    objSrcNode = mobjTheGraph.Nodes.First
+                    For Each objTgtNode In mobjTheGraph.Nodes
+                        If Not objTgtNode Is objSrcNode Then Exit For
+                    Next objTgtNode
+                Else
+                    objSrcNode = objEdge.Source
+                    objTgtNode = objEdge.Target
+                End If
                 objPoint = mobjTheLayout(objSrcNode)
                 objPoint.x = 0
                 objPoint.y = 0
-                objTgtNode = objEdge.Target
                 objPoint = mobjTheLayout(objTgtNode)
 
                 ' The vertical gap is the source term, LayerSeparation and the target term; for
