@@ -561,7 +561,7 @@ ErrorHandler:
 		objNonPlanarNext = New GmpEdgeList
 		
 		objEdge = mobjNonPlanarEdges.First
-		While lngBlockCount > 1
+		While lngBlockCount > 1 AndAlso Not (objEdge Is Nothing)
 			' objEdgeNext is the reversal of objEdge, because of the pair order used when the list
 			' was filled.
 			objEdgeNext = mobjNonPlanarEdges.Succ(objEdge)
