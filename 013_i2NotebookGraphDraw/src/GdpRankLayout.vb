@@ -3,7 +3,7 @@ Option Explicit On
 
 ''' <summary>
 ''' Layout module that ranks the graph into layers, orders each layer, then assigns positions.
-''' Graphs of up to two nodes skip all three steps.
+''' Graphs of up to two nodes skip all three steps, except two nodes with no edge between them.
 ''' </summary>
 Public Class GdpRankLayout
         Implements _IGdpLayoutModule
@@ -303,7 +303,7 @@ ErrorHandler:
             GoTo TidyUp
         End If
 
-        '//3 or more nodes; perform general layout procedure
+        '//3 or more nodes, or 2 unlinked nodes; perform general layout procedure
         '//layer assignment
         If DoLayerAssignment(objHierarchy) = False Then
             GoTo TidyUp
@@ -501,6 +501,7 @@ ErrorHandler:
 
                 '//get nodes
                 objFirstEdge = mobjGraph.Edges.First
+                If objFirstEdge Is Nothing Then Return False
                 ' With two nodes the first edge decides placement. Its source goes at the origin
                 ' and its target follows below or to the right.
                 objFirst = objFirstEdge.Source
