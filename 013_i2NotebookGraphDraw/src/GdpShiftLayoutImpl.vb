@@ -112,7 +112,7 @@ CatchAll:
         ' If no canonical order exists for this base edge, the layout is left untouched: bends
         ' stay and no node moves.
         If Not mobjOrder.ComputeOrder(mobjGraph, mobjBaseEdge, 0) Then
-            MsgBox("Bugger - no canonical order")
+            Throw New System.InvalidOperationException("No canonical order exists for the graph and base edge.")
             Exit Sub
         End If
         Call DoShiftLayout()
