@@ -392,6 +392,7 @@ On Error GoTo ErrorHandler
 			Exit For
 		End If
 	Next
+	If objSourceInD Is Nothing Then objSourceInD = CType(mobjFaceInH_To_NodeInD.Item(mobjOuterFaceInH), GmpNode)
 	
 	For	Each objEdgeInH In objTargetInH.AdjEdges
 		objFaceInH = objEdgeInH.AdjFace
@@ -400,6 +401,7 @@ On Error GoTo ErrorHandler
 			Exit For
 		End If
 	Next
+	If objTargetInD Is Nothing Then objTargetInD = CType(mobjFaceInH_To_NodeInD.Item(mobjOuterFaceInH), GmpNode)
 	
 	' Each crossing costs 1. Edges around the source and target cost 0, because moving between
 	' faces that meet at an endpoint crosses nothing.
