@@ -305,7 +305,7 @@ Error_LockedConfig:
 				equalPass = ((lngNodePassNum Mod 8) < 4)
 				
 				'Call the weighted median algorithm
-				DoWeightedMedian(leftToRight, objWeightedMedian)				
+				DoWeightedMedian(BottomToTop, objWeightedMedian)				
 				
 				If mblnTransposeHeuristic = True Then
 					Dim bOther As Boolean
@@ -318,8 +318,8 @@ Error_LockedConfig:
                         If CheckForUserAbort() Then GoTo Cleanup
 
 						'Call the transpose heuristic
-						bOther = DoTransposeHeuristic(leftToRight, _
-										BottomToTop, equalPass)
+						bOther = DoTransposeHeuristic(BottomToTop, _
+										leftToRight, equalPass)
 					    lngLoopCount = lngLoopCount + 1
 					Loop 
 			    End If
