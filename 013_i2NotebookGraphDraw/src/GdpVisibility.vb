@@ -416,9 +416,9 @@ ErrorHandler:
         '   Mimics the loop for the top-most node
         '
         objBelowEdgeList = mobjBelowTable(mobjNodeT)
-        objEdge = objBelowEdgeList.Last
-        ' Mirrors the left walk: it starts from the last entering edge of the bottom node and
-        ' stops at the first edge whose source is mobjNodeS.
+        objEdge = objBelowEdgeList.Last.Reversal
+        ' Mirrors the left walk: it starts from the reversal of the last entering edge of the
+        ' bottom node and stops at the first edge whose source is mobjNodeS.
         Do While Not (objEdge.Source Is mobjNodeS)
             mobjDualNodeOfEdge(objEdge) = mobjDualNodeT
             objVisitedTable(objEdge) = True
