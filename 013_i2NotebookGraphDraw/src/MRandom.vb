@@ -12,7 +12,7 @@ Friend Module MRandom
     ' Borland Pascal Programming.  Indianapolis, IN.  Howard W. Sams & Co.:1991 
     ' pp. 526 - 533.
     
-    Private Const Multiplier As Integer = &HBCA7
+    Private Const Multiplier As Integer = &HBC8F
     ''' <summary>
     ''' M is Integer.MaxValue; the state is kept between 1 and M.
     ''' </summary>
@@ -36,7 +36,7 @@ Friend Module MRandom
 
         ' Zero marks an unseeded generator, so the first call starts from SeedVal.
         If iLast = 0 Then iLast = SeedVal
-        iHi = CInt(iLast / Q)
+        iHi = CInt(iLast \ Q)
         iLow1 = iLast Mod Q
         iHiLo = Multiplier * iLow1 - R * iHi
         If iHiLo > 0 Then iLast = iHiLo Else iLast = iHiLo + M
