@@ -219,14 +219,17 @@ ErrHandler:
         m_CompactPeacockLayoutControl.ConstraintOption = m_constraintOption
         m_CompactPeacockLayoutControl.ConstraintAttribute = m_strConstraintAttribute
 
-' The error handler resumes here too, so this function returns True even after a reported error.
+' Only the normal path reaches this label. The error handler resumes at ErrorExit and returns False.
 ExitHere:
 		Return True
 
 ErrHandler:
 		TheErrorManager.SaveError(Err, ComponentName, "SetControlFromPropertyPage", False)
 		TheErrorManager.DisplaySavedErrAsException()
-		Resume ExitHere
+		Resume ErrorExit
+
+ErrorExit:
+		Return False
     End Function
 
     Private Function ValidateTextBox(ByRef textBox As i2.Windows.Forms.TextBox) As Boolean
