@@ -159,11 +159,11 @@ errHandler:
                     For Each attInstModel As AttributeInstanceModel In vertex.ChartEndModel.AttributeInstances
                         If mSettings.EntityAttributeName = attInstModel.AttributeClass.Name Then
                             ' The type test skips non-Boolean values instead of converting
-                            ' them. A second matching True instance on the same vertex makes
-                            ' Add fail on the duplicate key, which jumps to errHandler.
+                            ' them. A second matching True instance on the same vertex sets
+                            ' the same entry again.
                             If TypeOf attInstModel.Value is Boolean AndAlso CBool(attInstModel.Value) Then
                                 'we only add this constraint if the attribute value is true
-                                result.Add(vertex, True)
+                                result(vertex) = True
                             End If
                         End If
                     Next
