@@ -485,7 +485,14 @@ Exit_Ii2SyncCommand_DoCommand:
 ErrHandler:
         ' The error is shown to the user here rather than raised to the host.
         Call TheErrorManager.SaveError(Err, strCOMPONENT_NAME, "Ii2SyncCommand_DoCommand")
+        If Not mobjHG Is Nothing Then
+            mobjHG.EndHourGlass()
+            mobjHG = Nothing
+        End If
         Call TheErrorManager.DisplaySavedErrAsException()
+        If Not strOriginalAppName Is Nothing Then
+            TheErrorManager.AppName = strOriginalAppName
+        End If
     End Sub
 
     Private Function DoPlanarRankLayout(ByRef objGraph As i2.Notebook.GraphPack.GmpGraph, ByRef objLayout As i2.Notebook.GraphDraw.GdpLayout) As Boolean
