@@ -514,7 +514,12 @@ CleanUp:
 ' Errors are saved under this component name and shown as an exception.
 ErrorHandler:
         TheErrorManager.SaveError(Err, strCOMPONENT_NAME, "Ii2SyncCommand_DoCommand", False)
+        If Not mobjHG Is Nothing Then
+            mobjHG.EndHourGlass()
+            mobjHG = Nothing
+        End If
         TheErrorManager.DisplaySavedErrAsException()
+        If Not strStoredAppName Is Nothing Then TheErrorManager.AppName = strStoredAppName
 
     End Sub
 
