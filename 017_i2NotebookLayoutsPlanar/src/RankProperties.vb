@@ -46,6 +46,7 @@ Partial Public Class RankProperties
 	Private m_layerOrientation As PublicEnums.LayoutOrientation
 	Private m_layerJustification As PublicEnums.LayerJustification
 	Private m_rootEntity As PublicEnums.RootEntity
+	Private m_rotateToolTip As New System.Windows.Forms.ToolTip()
 
     Private Sub SetupPropertyPage()
         On Error GoTo ErrHandler
@@ -256,6 +257,7 @@ ErrHandler:
         End Select
 		
 		cmdRotate.ImageIndex = rotateImageIndex
+		m_rotateToolTip.SetToolTip(cmdRotate, CType(PluginHelper.Translator, Interop.PlginLib._Ci2VBHTranslator7).Translate(tooltip))
         Exit Sub
 
 ErrHandler:
@@ -346,6 +348,7 @@ ErrHandler:
     Private Sub optAlignment_ButtonClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles optLeft.Click, optCentre.Click, optRight.Click, optTop.Click, optMiddle.Click, optBottom.Click
 		' The Tag was set by SetJustification, so this reads what the clicked button means under
 		' the current orientation.
+		m_isDirty = True
 		m_layerJustification = CType(CType(sender, System.Windows.Forms.RadioButton).Tag, PublicEnums.LayerJustification)
 	End Sub
 
