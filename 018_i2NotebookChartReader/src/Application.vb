@@ -15,6 +15,7 @@ Public Class Application : Implements System.IDisposable
 
     Private m_appInternal As ApplicationInternal
     Private m_appFactory As ApplicationFactory
+    Private m_disposed As Boolean
 
 #End Region
 
@@ -80,6 +81,8 @@ Public Class Application : Implements System.IDisposable
         ' method before termination.
         ' Tell the singleton factory class Instance Terminating() so that it
         ' knows when it can quit.
+        If Me.m_disposed Then Return
+        Me.m_disposed = True
         Me.m_appFactory.InstanceTerminating()
         ' This class does not maintain unmanaged resources of its own.
     End Sub
