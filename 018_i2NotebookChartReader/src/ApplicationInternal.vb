@@ -77,7 +77,7 @@ Imports Interop.i2ChartReader
                 Catch
                 End Try
                 ' Help file path
-                Me.HelpFilePath = regMachine.GetValue(VIEWER_MAIN_HELP_PATH_SUBKEY).ToString
+                Me.HelpFilePath = Convert.ToString(regMachine.GetValue(VIEWER_MAIN_HELP_PATH_SUBKEY))
                 ' Copy clipboard settings to user hive
                 Try
                     ' If the user key does not exist, regUser is Nothing. SetValue then throws and
