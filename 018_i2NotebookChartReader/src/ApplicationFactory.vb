@@ -33,7 +33,7 @@ Public Class ApplicationFactory : Implements IClassFactory
     ''' <summary>
     ''' A nonzero lock adds one and zero removes one. Only CanQuit reads the count.
     ''' </summary>
-    Public Sub LockServer(ByVal lock As Short) Implements IClassFactory.LockServer
+    Public Sub LockServer(ByVal lock As Integer) Implements IClassFactory.LockServer
         ' Increment/decrement the lock count.
         ' This must be implemented, but it is not used by cases
         If (lock <> 0) Then

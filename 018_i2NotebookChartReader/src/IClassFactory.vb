@@ -10,5 +10,5 @@ Imports System.Runtime.InteropServices
 <InterfaceTypeAttribute(ComInterfaceType.InterfaceIsIUnknown)> _
 Public Interface IClassFactory
     Sub CreateInstance(<MarshalAs(UnmanagedType.IUnknown)> ByVal pUnkOuter As Object, ByRef riid As Guid, <MarshalAs(UnmanagedType.Interface)> ByRef pvObject As Object)
-    Sub LockServer(<MarshalAs(UnmanagedType.I4)> ByVal lock As Short)
+    Sub LockServer(<MarshalAs(UnmanagedType.I4)> ByVal lock As Integer)
 End Interface
