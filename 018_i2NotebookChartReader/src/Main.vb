@@ -91,7 +91,7 @@ Public Module Main
           firstRun = False
           Continue For
         End If
-        If arg.ToUpper.StartsWith("-X") Or arg.StartsWith("/X") Then
+        If arg.ToUpper.StartsWith("-X") Or arg.ToUpper.StartsWith("/X") Then
           ' The locale is given in hex after the switch, so "-X409" becomes &H409, which is LCID
           ' 1033. A value that isn't hex makes CInt throw, which the outer Catch handles.
           locale = CInt("&H" & arg.Substring(2))
