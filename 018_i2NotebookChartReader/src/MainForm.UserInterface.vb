@@ -102,14 +102,14 @@ Partial Public Class MainForm
         'from the <Help> menu.
         Dim browserFound As Boolean = False
         Try
-            Dim URLRegKey As RegistryKey
-            URLRegKey = Registry.ClassesRoot.OpenSubKey("http\shell\open\command")
+            Using URLRegKey As RegistryKey = Registry.ClassesRoot.OpenSubKey("http\shell\open\command")
             ' OpenSubKey returns Nothing when the key is missing, and GetValue("") returns Nothing
             ' when there is no default value. Either makes this line throw, which the empty Catch
             ' treats as no browser.
             If URLRegKey.GetValue("").ToString <> "" Then
                 browserFound = True
             End If
+            End Using
         Catch
         End Try
 
@@ -622,9 +622,9 @@ Partial Public Class MainForm
             browser.Start()
         Catch ex As Exception
             ' On failure the item is flagged so HelpMenuPopup hides it next time. The exception is
-            ' then rethrown with its original stack trace.
+            ' then passed to the exception handler like other menu errors.
             m_helpHomeFailed = True
-            Throw
+            ExceptionHandler.Handle("Home Page", ex)
             'browser will be closed by garbage collector
         End Try
     End Sub
@@ -638,7 +638,7 @@ Partial Public Class MainForm
             browser.StartInfo.WindowStyle = ProcessWindowStyle.Normal
             browser.Start()
         Catch
-            ' Same flag-and-rethrow handling as the home page item, for the support page.
+            ' On failure the support page item is flagged and the exception is rethrown.
             m_helpSupportFailed = True
             Throw
             'browser will be closed by garbage collector
