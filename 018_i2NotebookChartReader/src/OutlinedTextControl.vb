@@ -68,7 +68,7 @@ Friend Class OutlinedTextControl
 
         ' Empty text draws nothing.
         If Me.OutlinedText.Length > 0 Then
-            Dim g As Graphics = Graphics.FromHwnd(Me.Handle)
+            Using g As Graphics = Graphics.FromHwnd(Me.Handle)
 
 
             ' The outline colour is drawn four times, shifted left, right, up and down by the
@@ -80,6 +80,7 @@ Friend Class OutlinedTextControl
             TextRenderer.DrawText(g, Me.OutlinedText, Me.Font, New Point(OutlineThickness, 2 * OutlineThickness), OutlineColor, Color.Transparent)
             TextRenderer.DrawText(g, Me.OutlinedText, Me.Font, New Point(OutlineThickness, 0), OutlineColor, Color.Transparent)
             TextRenderer.DrawText(g, Me.OutlinedText, Me.Font, New Point(OutlineThickness, OutlineThickness), mTextColor, Color.Transparent)
+            End Using
 
 
         End If
