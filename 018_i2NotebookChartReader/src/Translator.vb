@@ -104,6 +104,7 @@ Friend Class Translator
 
     Friend Property locale() As Integer
         Get
+            If mbooNoIntlServer OrElse mobjTransLib Is Nothing Then Return System.Globalization.CultureInfo.CurrentCulture.LCID
             Return mobjTransLib.GetLanguage
         End Get
         Set(ByVal Value As Integer)
@@ -228,7 +229,7 @@ Friend Class Translator
 
 
         Try
-            If mbooNoIntlServer Then
+            If Not mbooNoIntlServer Then
 
                 ' Translate all strings in the form
                 form.Text = IntlFormat("%s", form.Text)
@@ -263,11 +264,11 @@ Friend Class Translator
             If Not mbooNoIntlServer Then
 
                 ' NB different objects have different properties 
-                objectType = control.GetType.ToString()
+                objectType = control.GetType.Name
 
                 Select Case objectType
 
-                    Case "Label", "CommandButton", "Frame", "OptionButton", "CheckBox", "Menu"
+                    Case "Label", "CommandButton", "Button", "Frame", "OptionButton", "CheckBox", "Menu"
                         ' Captioned Objects
                         ' NB can not just use Caption as strings are overloaded - need
                         ' to check it is a string on a per object basis
@@ -286,7 +287,7 @@ Friend Class Translator
                             control.RightToLeft = Windows.Forms.RightToLeft.Yes
                         End If
 
-                    Case "TabStrip"
+                    Case "TabStrip", "TabControl"
                         ' Tab strip therefore tabs are buttons are tabs
                         Dim tabControl As Windows.Forms.TabControl = CType(control, Windows.Forms.TabControl)
                         Dim tabPage As Windows.Forms.TabPage
