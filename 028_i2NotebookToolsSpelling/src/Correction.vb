@@ -427,7 +427,7 @@ Friend Class Correction
                 view.Scaling = CSng(dScaleX)
             End If
             If dScaleY <> 0 Then
-                If dScaleY < dScaleX Then
+                If dScaleX = 0 OrElse dScaleY < dScaleX Then
                     view.Scaling = CSng(dScaleY)
                 End If
             End If
