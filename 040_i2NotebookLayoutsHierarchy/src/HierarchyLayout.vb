@@ -471,6 +471,7 @@ ErrorHandler:
 #Region "Ii2Command interface"
 
     Private Sub Ii2SyncCommand_DoCommand() Implements Ii2SyncCommand.DoCommand
+        Dim fRedrawSuspended As Boolean
         On Error GoTo ErrorHandler
 
         ' Redraw is suspended for the whole layout so the chart is repainted once at the end
@@ -478,6 +479,7 @@ ErrorHandler:
         If Not m_objChart Is Nothing Then
             PluginHelper.Refresh()
             m_objChart.SuspendRedraw()
+            fRedrawSuspended = True
 
             objHierarchyLayout.layoutHorizontally = m_layoutHorizontal
             ' The separations are held in the units the user enters and are converted to soft
@@ -497,6 +499,7 @@ ErrorHandler:
 
             objHierarchyLayout.DoLayout(m_objChart, PluginHelper())
 
+            fRedrawSuspended = False
             m_objChart.ResumeRedraw()
 
         Else
@@ -507,6 +510,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         RaiseInternalErrorMsg(Err.Number, Err.Description, "Ii2SyncCommand_DoCommand")
+        If fRedrawSuspended Then m_objChart.ResumeRedraw()
 
     End Sub
 
