@@ -151,12 +151,14 @@ Partial Friend Class ImporterForm
       ' joins them with "; ", so each entry is trimmed before use.
       Dim files() As String = filename.Split(";"c)
       Dim valid As Boolean = True
+      Dim found As Boolean = False
 
       Dim msg As String
 
       If files.Length > 0 Then
          For Each file As String In files
             individualFileName = file.Trim
+            If individualFileName.Length > 0 Then found = True
 
             ' Blank entries, such as one left by a trailing semicolon, are skipped rather than
             ' reported as missing.
@@ -171,7 +173,7 @@ Partial Friend Class ImporterForm
             End If
          Next
 
-         Return valid
+         If found Then Return valid
       End If
 
       i2.Notebook.Internal.MessageBoxHelper.Show(New i2.Notebook.Internal.MessageBoxHelper.Win32Window(New IntPtr(CInt(m_helper.Application.HWnd))), m_missingFileMsg, m_caption, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
