@@ -330,8 +330,6 @@ Friend Class XmlChartReader
 
                     Me.LogError(ex.Message)
 
-                    reader.Skip()
-
                 End Try
 
             Loop
@@ -2693,6 +2691,10 @@ Friend Class XmlChartReader
 
         Loop
 
+        If (propertyTypeName Is Nothing AndAlso Not propertyTypeRef Is Nothing) Then
+            propertyTypeName = CStr(Me.m_idRefs(propertyTypeRef))
+        End If
+
         If ((Not (objectProxy) Is Nothing) AndAlso (Not propertyTypeName Is Nothing) AndAlso (Not value Is Nothing)) Then
 
             propertyType = objectProxy.DatabasePropertyTypes.Find(propertyTypeName)
@@ -3864,12 +3866,19 @@ Friend Class XmlChartReader
 
             End If
 
-        Finally
-            If (Not displayName.Equals(String.Empty)) Then
-                database.DisplayName = displayName
+            If Not previouslyConnected Then
+                database = Nothing
+                Throw
             End If
-            database.MultipleKeysEnabled = multipleKeys
-            Me.m_databaseProxies.Add(classId & "_" & instanceName, proxyIndex)
+
+        Finally
+            If (Not database Is Nothing) Then
+                If (Not displayName.Equals(String.Empty)) Then
+                    database.DisplayName = displayName
+                End If
+                database.MultipleKeysEnabled = multipleKeys
+                Me.m_databaseProxies.Add(classId & "_" & instanceName, proxyIndex)
+            End If
         End Try
 
 
@@ -4125,7 +4134,7 @@ Friend Class XmlChartReader
                 Throw New XmlException("IDREF not specified.")
             End If
         Else
-            Me.m_idRefs.Add(id, id)
+            Me.m_idRefs.Add(id, name)
         End If
 
         If (Not name.Equals("") AndAlso Not dataType.Equals("")) Then
@@ -5549,6 +5558,9 @@ Friend Class XmlChartReader
 
             End If
         Next index
+
+        Me.m_databaseKeys.Clear()
+        Me.m_mergeKeysEnabled = False
     End Sub
 
     Private Sub MergeEntities()
