@@ -384,6 +384,7 @@ Failed:
         foGroupByTimeLayoutControl.AmbiguousFromDateAction = feAmbiguousFromDateAction
         foGroupByTimeLayoutControl.AmbiguousToDateAction = feAmbiguousToDateAction
 
+        m_isDirty = False
         Return True
 
 Failed:

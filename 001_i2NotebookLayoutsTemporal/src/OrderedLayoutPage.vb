@@ -320,6 +320,7 @@ PROC_ERR:
         foOrderedLayoutControl.AmbiguousFromDateAction = feAmbiguousFromDateAction
         foOrderedLayoutControl.AmbiguousToDateAction = feAmbiguousToDateAction
 
+        m_isDirty = False
         Return True
 
 PROC_EXIT:

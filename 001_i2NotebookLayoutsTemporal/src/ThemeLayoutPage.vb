@@ -610,6 +610,7 @@ ErrHandler:
 
         ValidateThemeOrderAttribute()
 
+        m_isDirty = False
         ' Returns before the handler label, so a successful apply never falls into the error path.
         Return True
 
