@@ -2021,11 +2021,12 @@ GetChartInfo_Error:
         End If
 
         ' The left end is the first item at the From position, or else the first item to its
-        ' right.
+        ' right, skipping corners.
         leftItem = poChart.FirstItemAtPosition(leftParam)
         If (leftItem Is Nothing) Then
             leftItem = poChart.FirstItemRightOfPosition(leftParam)
         End If
+        leftItem = GetNextNonCorner(leftItem)
         ' The right end is the last non-corner item before the first item right of the To position, so items
         ' exactly at To are included. When nothing lies right of To, the rightmost item from the
         ' cached chart info is used. GetChartInfo must therefore have run before this call.
