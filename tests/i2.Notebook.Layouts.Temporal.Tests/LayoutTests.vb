@@ -37,6 +37,18 @@ Public Class LayoutTests
         Assert.Equal(before(4) - before(3), xs(4) - xs(3))
     End Sub
 
+    ''' <summary>Items of one time share a column, even where a wide one moves the column right; an item of an
+    ''' earlier time keeps its own column.</summary>
+    <Fact> Sub OrderedLayoutMovesAWidenedColumnWithoutTheItemBeforeIt()
+        Dim chart = Timeline(0, 1)
+        Dim wide = chart.CreateBox(chart.CurrentBoxStyle, chart.PositionAtDateTime(Start.AddHours(1)) + 1, 200, "Wide", "", 400, 40)
+        wide.DateTime = Start.AddHours(1) : wide.DateSet = True : wide.TimeSet = True : wide.Ordered = True
+        RunLayout("Temporal.OrderedLayout.7")
+        Dim xs = Items(chart).Select(Function(i) CType(i, LNEnd).X).ToArray()
+        Assert.Equal(xs(1), xs(2))
+        Assert.True(xs(0) < xs(1), String.Join(",", xs))
+    End Sub
+
     <Fact> Sub TooSmallASelectionAsksAndStopsOnNo()
         Dim chart = Timeline(0, 10, 20)
         Items(chart)(1).Selected = True
