@@ -36,6 +36,25 @@ Public Class PageTests
         Assert.Equal(CDbl(value), CDbl(CallByName(restored, setting, CallType.Get)))
     End Sub
 
+    ''' <summary>An edit marks the page changed; once applied, the page has nothing left to apply.</summary>
+    <Theory>
+    <InlineData("Temporal.OrderedLayout.7", "txtSeparateItemsBy", "0.5")>
+    <InlineData("Temporal.ProportionalLayout.7", "txtWidthSpecifyWidth", "3")>
+    <InlineData("Temporal.GroupedByTimeLayout.7", "txtGroupItemsWithin", "3")>
+    <InlineData("Temporal.ThemeLayout.7", "txtDistance", "0.8")>
+    <InlineData("Temporal.PrintLayout.7", "cboAlign", "2")>
+    Sub PageIsCleanOnceApplied(progId As String, control As String, value As String)
+        Timeline(0, 1, 2)
+        Dim plugin = Host.Create(progId)
+        Dim dirty As New List(Of Boolean)
+        Dim page As Func(Of Form, Ii2PropertyPage) = Function(sheet) Controls(sheet).OfType(Of Ii2PropertyPage).Single()
+        InSheet(plugin, Sub(sheet) Enter(sheet, control, value),
+                        Sub(sheet) dirty.Add(page(sheet).IsPageDirty),
+                        Sub(sheet) Click(sheet, "Apply"),
+                        Sub(sheet) dirty.Add(page(sheet).IsPageDirty))
+        Assert.Equal({True, False}, dirty)
+    End Sub
+
     ''' <summary>The Theme page applies with the distance it shows at first: the order option chosen reaches the layout.
     ''' (A distance refused would keep the sheet from closing; one it takes is entered before it closes.)</summary>
     <Fact>
