@@ -153,7 +153,6 @@ Public Module MSortHelper
 
     Private Function CompareNodesByMap(ByVal varNode1 As Object, ByVal varNode2 As Object) As Integer
         CompareNodesByMap = StandardCompareVariants(mobjNodeMap.Item(CType(varNode1, GmpNode)), mobjNodeMap.Item(CType(varNode2, GmpNode)))
-        If mblnReverse Then CompareNodesByMap = -CompareNodesByMap
     End Function
 
     '
@@ -186,7 +185,6 @@ Public Module MSortHelper
 
     Private Function CompareEdgesByMap(ByVal varEdge1 As Object, ByVal varEdge2 As Object) As Integer
         CompareEdgesByMap = StandardCompareVariants(mobjEdgeMap.Item(CType(varEdge1, GmpEdge)), mobjEdgeMap.Item(CType(varEdge2, GmpEdge)))
-        If mblnReverse Then CompareEdgesByMap = -CompareEdgesByMap
     End Function
 
     '
@@ -219,7 +217,6 @@ Public Module MSortHelper
 
     Private Function CompareFacesByMap(ByVal varFace1 As Object, ByVal varFace2 As Object) As Integer
         CompareFacesByMap = StandardCompareVariants(mobjFaceMap.Item(CType(varFace1, GmpFace)), mobjFaceMap.Item(CType(varFace2, GmpFace)))
-        If mblnReverse Then CompareFacesByMap = -CompareFacesByMap
     End Function
 
     '
@@ -252,7 +249,6 @@ Public Module MSortHelper
 
     Private Function CompareBlocksByMap(ByVal varBlock1 As Object, ByVal varBlock2 As Object) As Integer
         CompareBlocksByMap = StandardCompareVariants(mobjBlockMap.Item(CType(varBlock1, GmpBlock)), mobjBlockMap.Item(CType(varBlock2, GmpBlock)))
-        If mblnReverse Then CompareBlocksByMap = -CompareBlocksByMap
     End Function
     '
     ' ArticMap sorting routines.
@@ -284,7 +280,6 @@ Public Module MSortHelper
 
     Private Function CompareArticsByMap(ByVal varArtic1 As Object, ByVal varArtic2 As Object) As Integer
         CompareArticsByMap = StandardCompareVariants(mobjArticMap.Item(CType(varArtic1, GmpArtic)), mobjArticMap.Item(CType(varArtic2, GmpArtic)))
-        If mblnReverse Then CompareArticsByMap = -CompareArticsByMap
     End Function
     '
     ' PointMap sorting routines.
@@ -316,7 +311,6 @@ Public Module MSortHelper
 
     Private Function ComparePointsByMap(ByVal varPoint1 As Object, ByVal varPoint2 As Object) As Integer
         ComparePointsByMap = StandardCompareVariants(mobjPointMap.Item(CType(varPoint1, GmpPoint)), mobjPointMap.Item(CType(varPoint2, GmpPoint)))
-        If mblnReverse Then ComparePointsByMap = -ComparePointsByMap
     End Function
 
     '
