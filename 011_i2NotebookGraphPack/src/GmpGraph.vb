@@ -1384,6 +1384,7 @@ Err_Renamed:
 
 Err_Renamed:
         TheErrorManager.SaveError(Err, strCOMPONENT_NAME, "SplitMapEdge")
+        mblnFaceLock = False
         TheErrorManager.ReRaiseSavedErr()
 
     End Function
