@@ -496,6 +496,11 @@ ErrHandler:
         ' FillStop marks where this list's own nodes begin. After the splice, the walk from the
         ' new first node stops there, so only the nodes taken from the other list are added to the
         ' table. When this list starts empty, the walk runs over every spliced node.
+        For Each ListItem In ArticList.ArticList
+            If Me.Contains(CType(ListItem.Data, GmpArtic)) Then
+                TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_ARTIC_ALREADY_PRESENT_IN_ARTIC_LIST, strCOMPONENT_NAME)
+            End If
+        Next
         FillStop = Me.mobjArticList.First
         Me.mobjArticList.JoinBefore(ArticList.ArticList)
         ' update the hashtable
@@ -529,6 +534,11 @@ ErrHandler:
         End If
         ' FillStop marks the old last node. The walk below goes backwards through Pred from the
         ' new last node, so it visits only the nodes spliced on from the other list.
+        For Each ListItem In ArticList.ArticList
+            If Me.Contains(CType(ListItem.Data, GmpArtic)) Then
+                TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_ARTIC_ALREADY_PRESENT_IN_ARTIC_LIST, strCOMPONENT_NAME)
+            End If
+        Next
         FillStop = Me.mobjArticList.Last
         Me.mobjArticList.JoinAfter(ArticList.ArticList)
         ' update the hashtable

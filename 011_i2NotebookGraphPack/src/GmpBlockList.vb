@@ -587,6 +587,11 @@ ErrCatch:
             MGlobals.TheErrorManager().RaiseError(GmpGraphManager.GmpGraphErrors.ERR_CANNOT_SELF_JOIN_BLOCK_LISTS, strCOMPONENT_NAME)
         End If
 
+        For Each mobjCurrentBlockItem In BlockList.BlockList
+            If (Me.Contains(CType(mobjCurrentBlockItem.Data, GmpBlock))) Then
+                MGlobals.TheErrorManager().RaiseError(GmpGraphManager.GmpGraphErrors.ERR_BLOCK_ALREADY_PRESENT_IN_BLOCK_LIST, strCOMPONENT_NAME)
+            End If
+        Next
         'Store head of List1
         mobjBlockListHead = mobjBlockList.First
         'Perfom the join
@@ -628,6 +633,11 @@ ErrCatch:
             MGlobals.TheErrorManager().RaiseError(GmpGraphManager.GmpGraphErrors.ERR_CANNOT_SELF_JOIN_BLOCK_LISTS, strCOMPONENT_NAME)
         End If
 
+        For Each mobjCurrentBlockItem In BlockList.BlockList
+            If (Me.Contains(CType(mobjCurrentBlockItem.Data, GmpBlock))) Then
+                MGlobals.TheErrorManager().RaiseError(GmpGraphManager.GmpGraphErrors.ERR_BLOCK_ALREADY_PRESENT_IN_BLOCK_LIST, strCOMPONENT_NAME)
+            End If
+        Next
         'Store Tail of List1
         mobjBlockListTail = mobjBlockList.Last
         'Perfom Join

@@ -621,6 +621,11 @@ ErrorHandler:
         Dim objFirst As GmpListItem
         Dim objFace As GmpFace
 
+        For Each objItem In FaceList.FaceList
+            If Contains(CType(objItem.Data, GmpFace)) Then
+                Call TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_FACE_ALREADY_PRESENT_IN_FACE_LIST, strCOMPONENT_NAME)
+            End If
+        Next
         objFirst = mobjFaceList.First
         Call mobjFaceList.JoinBefore(FaceList.FaceList)
         objItem = mobjFaceList.First
@@ -658,6 +663,11 @@ ErrorHandler:
         Dim objLast As GmpListItem
         Dim objFace As GmpFace
 
+        For Each objItem In FaceList.FaceList
+            If Contains(CType(objItem.Data, GmpFace)) Then
+                Call TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_FACE_ALREADY_PRESENT_IN_FACE_LIST, strCOMPONENT_NAME)
+            End If
+        Next
         objLast = mobjFaceList.Last
         Call mobjFaceList.JoinAfter(FaceList.FaceList)
         objItem = mobjFaceList.Last

@@ -934,6 +934,14 @@ ErrLabel:
             MGlobals.TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_CANNOT_SELF_JOIN_GRAPH_LISTS, strCOMPONENT_NAME)
         End If
 
+        'check that none of the Graphs is already in this list before the lists are joined
+        For Each objListItem In GraphList.GraphList
+            objGraph = CType(objListItem.Data, GmpGraph)
+            If Me.Contains(objGraph) Then
+                MGlobals.TheErrorManager.RaiseError(GmpGraphManager.GmpGraphErrors.ERR_GRAPH_ALREADY_PRESENT_IN_GRAPH_LIST, strCOMPONENT_NAME)
+            End If
+        Next
+
         'find the new last item
         NewLast = mobjGraphList.Last
 

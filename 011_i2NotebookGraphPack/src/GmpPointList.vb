@@ -539,6 +539,12 @@ ErrorHandler:
             Call TheErrorManager.RaiseError(GmpGeometryManager.GmpGeometryErrors.ERR_CANNOT_SELF_JOIN_POINT_LISTS, strCOMPONENT_NAME)
         End If
 
+        For Each pobjItem In PointList.PointList()
+            If Contains(CType(pobjItem.Data, GmpPoint)) Then
+                Call TheErrorManager.RaiseError(GmpGeometryManager.GmpGeometryErrors.ERR_POINT_ALREADY_PRESENT_IN_POINT_LIST, strCOMPONENT_NAME)
+            End If
+        Next
+
         pobjFirstItem = mobjPointList.First()
 
         Call mobjPointList.JoinBefore(PointList.PointList())
@@ -583,6 +589,12 @@ ErrorHandler:
 
         ' Same scheme as JoinBefore, mirrored: the old tail is remembered so the backward walk
         ' stops at it.
+        For Each pobjItem In PointList.PointList()
+            If Contains(CType(pobjItem.Data, GmpPoint)) Then
+                Call TheErrorManager.RaiseError(GmpGeometryManager.GmpGeometryErrors.ERR_POINT_ALREADY_PRESENT_IN_POINT_LIST, strCOMPONENT_NAME)
+            End If
+        Next
+
         pobjFirstItem = mobjPointList.Last()
 
         Call mobjPointList.JoinAfter(PointList.PointList())
