@@ -89,4 +89,41 @@ Public Class GraphPackTests
         Assert.Equal(biconnected, gm.IsBiConnected(g))
         Assert.Equal(blocks, gm.BiConnectedComponents(g, New GmpEdgeMap, New GmpNodeList))
     End Sub
+
+    <Fact> Sub EulerTourTakesInTheLoopsBeyondAPassOfTheStartNode()
+        ' The first loop from node 1 comes back through node 1 before the triangle at node 4.
+        Dim g = Build(7, "1-2 2-3 3-1 1-4 4-5 5-1 4-6 6-7 7-4")
+        Assert.Equal(9, GmpSingletons.TheGraphManager().EulerTour(g).Count)
+    End Sub
+
+    <Fact> Sub KuratowskiSubgraphOfK5GivesEveryNodeDegreeFour()
+        Dim nodes As New GmpNodeList, edges As New GmpEdgeList, degree As New GmpNodeMap
+        Assert.True(GmpSingletons.TheGraphManager().Kuratowski(Named("K5"), nodes, edges, degree))
+        Assert.Equal(5, nodes.Count)
+        For Each n As GmpNode In nodes : Assert.Equal(4, CInt(degree(n))) : Next
+    End Sub
+
+    <Fact> Sub DeletingAnEdgeLeavesItsPartnerWithoutReversal()
+        Dim g = Build(2, "1-2", True)
+        Dim e = g.Edges.First, partner = g.Edges.Last
+        g.SetReversal(e, partner)
+        g.DeleteEdge(e)
+        Assert.Null(partner.Reversal)
+    End Sub
+
+    <Fact> Sub OrderInReverseRunsDownTheMap()
+        Dim graphs As New GmpGraphList, rank As New GmpGraphMap
+        For i = 1 To 3
+            Dim g = Build(2, "1-2")
+            graphs.InsertLast(g) : rank(g) = i
+        Next
+        graphs.Order(rank, True)
+        Assert.Equal({3, 2, 1}, graphs.Cast(Of GmpGraph).Select(Function(g) CInt(rank(g))))
+    End Sub
+
+    <Fact> Sub TranslateFillsPlaceholdersFromAnArgumentArray()
+        ' The error manager hands an error's parameters over as one array.
+        Dim t As New i2Translator With {.Enabled = False}
+        Assert.Equal("a and b", t.Translate("%s and %S", New Object() {New String() {"a", "b"}}))
+    End Sub
 End Class
