@@ -1195,9 +1195,11 @@ PROC_ERR:
 		Dim objEdge As GmpEdge
 		Dim objLNChart As Interop.cyriRo.LNChart
 		Dim objLNConnection As Interop.cyriRo.LNConnection
+		Dim blnSuspended As Boolean
 		
 		objLNChart = mobjGraph.GraphProp
 		objLNChart.SuspendRedraw()
+		blnSuspended = True
 		
 		For	Each objEdge In mobjGraph.Edges
 			lngEdgeIndex = objEdge.Index
@@ -1219,12 +1221,14 @@ PROC_ERR:
 		
 		Call SendToConformalChart()
 		
+		blnSuspended = False
 		objLNChart.ResumeRedraw()
 		
 PROC_EXIT:
 		Exit Sub
 PROC_ERR: 
 		Call MGlobals.TheErrorManager.SaveError(Err, Me.strCOMPONENT_NAME, "SendToChart", False)
+		If blnSuspended Then objLNChart.ResumeRedraw()
 		Call MGlobals.TheErrorManager.ReRaiseSavedErr(False)
 	End Sub
 	
@@ -1247,9 +1251,11 @@ PROC_ERR:
 		Dim objNode As GmpNode
 		Dim objBendPoints As GmpPointList
 		Dim objBendPoint As GmpPoint
+		Dim blnSuspended As Boolean
 		
 		objLNChart = mobjGraph.GraphProp
 		objLNChart.SuspendRedraw()
+		blnSuspended = True
 		
 		For	Each objNode In mobjGraph.Nodes
 			Call MoveChartNode(objNode)
@@ -1278,12 +1284,14 @@ PROC_ERR:
 			End If
 		Next 
 		
+		blnSuspended = False
 		Call objLNChart.ResumeRedraw()
 		
 PROC_EXIT:
 		Exit Sub
 PROC_ERR: 
 		Call MGlobals.TheErrorManager.SaveError(Err, Me.strCOMPONENT_NAME, "SendToConformalChart", False)
+		If blnSuspended Then objLNChart.ResumeRedraw()
 		Call MGlobals.TheErrorManager.ReRaiseSavedErr(False)
 	End Sub
 	
