@@ -645,8 +645,11 @@ HandleError:
     Private Sub RemoveDummyBendsFromConfig(ByRef objC2 As GdpLayoutGroup, ByRef objDBC2 As GmpEdgeMap)
         On Error GoTo HandleError
 
+        Dim blnSuspended As Boolean
+
         ' Suspended so the corner deletions are not painted one by one.
         mobjLNChart.SuspendRedraw()
+        blnSuspended = True
 
         Dim objE As GmpEdge
         Dim objLayout As GdpLayout
@@ -657,11 +660,13 @@ HandleError:
             Me.StripBendsFromEdgeEnds(objLayout, objE, objDBC2.Item(objE), True)
         Next
 
+        blnSuspended = False
         mobjLNChart.ResumeRedraw()
 
         Exit Sub
 HandleError:
         MGlobals.TheErrorManager.SaveError(Err, strCOMPONENT_NAME, "RemoveDummyBendsFromConfig")
+        If blnSuspended Then mobjLNChart.ResumeRedraw()
         MGlobals.TheErrorManager.ReRaiseSavedErr()
     End Sub
 
