@@ -47,6 +47,35 @@ Public Class GraphDrawTests
         Assert.Contains(ends("A"), first.Nodes.Cast(Of GmpNode)().Select(Function(n) CType(first.NodeProp(n), LNEnd)))
     End Sub
 
+    <Fact> Sub SendingToTheChartResumesRedrawWhenItFails()
+        Link(Icon("A"), Icon("B"))
+        Dim graphs = GmpSingletons.TheGmpChartManager().MakeChartGraphs(mobjChart, True, False)
+        Dim group As New GdpLayoutGroup
+        group.Initialise(graphs, True)
+        ' A node with no chart item behind it cannot be sent.
+        graphs.Cast(Of GmpGraph)().First().CreateNode()
+        Assert.ThrowsAny(Of Exception)(Sub() group.SendToChart())
+        Assert.Equal(0, mobjChart.RedrawSuspendCount)
+    End Sub
+
+    <Fact> Sub RankLayoutPlacesNodesWithoutLinks()
+        Dim g As New GmpGraph
+        For i = 1 To 3 : g.CreateNode(i) : Next
+        Dim layout As New GdpLayout
+        layout.Initialise(g, False)
+        Assert.True(New GdpRankLayout With {.LayerSeparation = 100, .NodeSeparation = 50}.DoLayout(g, layout))
+        Assert.Equal(3, g.Nodes.Cast(Of GmpNode)().Select(Function(n) (layout.NodeX(n), layout.NodeY(n))).Distinct().Count())
+    End Sub
+
+    <Fact> Sub DominoLayoutPlacesTwoUnlinkedNodesAGridStepApart()
+        Dim g As New GmpGraph
+        g.CreateNode(1) : g.CreateNode(2)
+        Dim layout As New GdpLayout
+        layout.Initialise(g, False)
+        Call New GdpDominoLayout With {.GridSize = 100}.DoLayout(g, layout)
+        Assert.Equal({(0.0, 0.0), (0.0, 100.0)}, g.Nodes.Cast(Of GmpNode)().Select(Function(n) (layout.NodeX(n), layout.NodeY(n))))
+    End Sub
+
     <Fact> Sub RankLayoutWritesPositionsAndCornersToTheChart()
         Dim ends = Diamond()
         Dim graphs = GmpSingletons.TheGmpChartManager().MakeChartGraphs(mobjChart, True, False)
