@@ -401,7 +401,12 @@ ErrorHandler:
 
 ErrorHandler:
     TheErrorManager.SaveError(Err, strCOMPONENT_NAME, "Ii2SyncCommand_DoCommand")
+    If Not mobjHG Is Nothing Then
+      mobjHG.EndHourGlass()
+      mobjHG = Nothing
+    End If
     TheErrorManager.DisplaySavedErrAsException()
+    If Not strSaveAppName Is Nothing Then TheErrorManager.AppName = strSaveAppName
   End Sub
 
   Private Function DoCompactPeacockLayout() As Boolean
