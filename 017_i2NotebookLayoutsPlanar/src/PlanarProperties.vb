@@ -96,7 +96,10 @@ ErrExit:
 ErrHandler:
         TheErrorManager.SaveError(Err, ComponentName, "SetControlFromPropertyPage", False)
         TheErrorManager.DisplaySavedErrAsException()
-        Resume ErrExit
+        Resume ErrorExit
+
+ErrorExit:
+        Return False
     End Function
 
     Private Sub SetPropertyPageFromControl()
