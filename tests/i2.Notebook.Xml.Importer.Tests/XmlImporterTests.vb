@@ -169,6 +169,13 @@ Public Class XmlImporterTests
         Assert.Equal(3, Items().OfType(Of LNLink)().Count())
     End Sub
 
+    <Fact>
+    Public Sub AutomationImportMergesItemsWithOneDatabaseKeyAndNoOthers()
+        Dim importer = CType(NewImporter(), LNXmlImporter)
+        importer.Import(Sample("keyed.xml"))
+        Assert.Equal({"Anna Berg", "Ben Cole"}, Items().Select(Function(i) i.Label).OrderBy(Function(l) l))
+    End Sub
+
     <Theory>
     <InlineData("stream", "The file does not conform to standard XML schema.")>
     <InlineData("bytes", "Not well formed XML.")>
