@@ -637,10 +637,10 @@ Partial Public Class MainForm
             browser.StartInfo.UseShellExecute = True
             browser.StartInfo.WindowStyle = ProcessWindowStyle.Normal
             browser.Start()
-        Catch
-            ' On failure the support page item is flagged and the exception is rethrown.
+        Catch ex As Exception
+            ' Same flag-and-report handling as the home page item, for the support page.
             m_helpSupportFailed = True
-            Throw
+            ExceptionHandler.Handle("Support Page", ex)
             'browser will be closed by garbage collector
         End Try
     End Sub
