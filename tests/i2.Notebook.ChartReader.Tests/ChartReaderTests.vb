@@ -219,12 +219,14 @@ Public Class ChartReaderTests
                   End Sub)
     End Sub
 
-    <Fact>
-    Public Sub CommandLine_OpensTheChartAfterALocaleSwitch()
+    <Theory>
+    <InlineData("-X40C")>
+    <InlineData("/x40c")>
+    Public Sub CommandLine_OpensTheChartAfterALocaleSwitch(localeSwitch As String)
         ' A path with a space, unquoted, arrives as two arguments that are joined again.
         Dim file = Chart("my charts/case.anb")
         Dim values = Path.Combine(folder, ".mono/registry/CurrentUser/software/i2/chart reader 7/values.xml")
-        Using reader = StartExe(New Dictionary(Of String, String) From {{"HOME", folder}}, "-X40C", file)
+        Using reader = StartExe(New Dictionary(Of String, String) From {{"HOME", folder}}, localeSwitch, file)
             WaitThenKill(reader, Function() IO.File.Exists(values) AndAlso IO.File.ReadAllText(values).Contains(file))
         End Using
         Assert.Contains(">" & file & "<", IO.File.ReadAllText(values))
