@@ -103,6 +103,12 @@ Public Class XmlImporterTests
         Assert.Empty(Items())
     End Sub
 
+    <Fact>
+    Public Sub DialogAsksForAStyleSheetWhenNoneIsGiven()
+        Assert.Equal("Please enter a valid filename.", RunDialog(NewImporter(), Sample("chart.xml"), xsl:=""))
+        Assert.Empty(Items())
+    End Sub
+
     <Theory>
     <InlineData("invalid.xml", False, "The file does not conform to the XML schema.", "(Standard Schema)")>
     <InlineData("dangling.xml", True, "The file does not conform to the XML schema.", "(Enhanced Schema)")>
