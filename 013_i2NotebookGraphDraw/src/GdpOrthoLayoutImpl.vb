@@ -218,7 +218,7 @@ HandleError:
         ' On failure the chart keeps its old layout, because nodes and bends are written only
         ' after this point.
         If Not mobjOrder.ComputeOrder(mobjGraph, mobjBaseEdge, mdblBaseRatio) Then
-            MsgBox("No canonical order")
+            Throw New System.InvalidOperationException("No canonical order exists for the graph and base edge.")
             Exit Sub
         End If
 
