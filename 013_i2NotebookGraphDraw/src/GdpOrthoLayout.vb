@@ -397,6 +397,16 @@ ErrorHandler:
 					Else
 						objEdge = mobjBaseEdge
 					End If
+					If objEdge Is Nothing Then
+						' No edge joins the two nodes: they go one grid step apart in node order.
+						objPoint = mobjLayout(mobjGraph.Nodes.First)
+						objPoint.x = 0
+						objPoint.y = 0
+						objPoint = mobjLayout(mobjGraph.Nodes.Last)
+						objPoint.x = mlngGridSize
+						objPoint.y = 0
+						GoTo TidyUpAndExit
+					End If
 					
 					' Here BaseFlip reverses the edge. SelectBaseEdge uses the opposite sense and
 					' reverses the edge when BaseFlip is False.

@@ -430,6 +430,18 @@ ErrHandler:
                 Else
                     objEdge = mobjBaseEdge
                 End If
+                If objEdge Is Nothing Then
+                    ' No edge joins the two nodes: they go one grid step apart in node order.
+                    With mobjLayout(mobjGraph.Nodes.First)
+                        .x = 0
+                        .y = 0
+                    End With
+                    With mobjLayout(mobjGraph.Nodes.Last)
+                        .x = mlngGridSize
+                        .y = 0
+                    End With
+                    Exit Function
+                End If
                 ' Flipping swaps the two nodes, so the target of the chosen edge sits at (0, 0)
                 ' instead.
                 If mblnBaseFlip Then
