@@ -207,4 +207,28 @@ Public Class GraphDrawTests
         GdpSingletons.TheGdpChartManager().ArrangeLinkLabels(mobjChart)
         Assert.Equal({0, 50, 1, 50}, {straight.LabelSegment, straight.LabelPos, bent.LabelSegment, bent.LabelPos})
     End Sub
+
+    ' Two nodes with no link between them: every layout places both, on different points.
+    <Theory>
+    <InlineData("Rank")>
+    <InlineData("PlanarRank")>
+    <InlineData("Shift")>
+    Sub LayoutsPlaceTwoUnlinkedNodesApart(ByVal name As String)
+        Dim g As New GmpGraph
+        g.CreateNode(1) : g.CreateNode(2)
+        Dim layout As New GdpLayout
+        layout.Initialise(g, False)
+        Select Case name
+            Case "Rank" : Assert.True(New GdpRankLayout With {.LayerSeparation = 100, .NodeSeparation = 50}.DoLayout(g, layout))
+            Case "PlanarRank" : Assert.True(New GdpPlanarRankLayout With {.LayerSeparation = 100, .NodeSeparation = 50}.DoLayout(g, layout))
+            Case "Shift" : Call New GdpShiftLayout().DoLayout(g, layout)
+        End Select
+        Assert.Equal(2, g.Nodes.Cast(Of GmpNode)().Select(Function(n) (layout.NodeX(n), layout.NodeY(n))).Distinct().Count())
+    End Sub
+
+    <Fact> Sub RandomNumbersFollowTheParkMillerSequence()
+        Dim random As New TppRandomManager
+        random.Seed(1)
+        Assert.Equal({48271, 182605794, 1291394886, 1914720637, 2078669041}, Enumerable.Range(0, 5).Select(Function(i) random.Random(0, Integer.MaxValue)))
+    End Sub
 End Class
