@@ -269,14 +269,14 @@ SetSpecifyWidthCaption_Error:
 		On Error GoTo PropertyPage_Activate_Error
 
 		' Declared Object so GetFirstAndLastDatesFromChart can fill them. They are read as dates
-		' only when lbPeriodSelected comes back True.
+		' only when lbDatesFound comes back True.
 		Dim ldLeftmostDate As Object
 		Dim ldRightmostDate As Object
 		Dim lbValidated As Boolean
 		Dim ldPeriodLeftDate As Date
 		Dim ldPeriodRightDate As Date
 		Dim lbAllItemsAreUndated As Boolean
-		Dim lbPeriodSelected As Boolean
+		Dim lbDatesFound As Boolean
 		Dim leApplyToOptions As i2.Notebook.Layouts.Temporal.i2TemporalLayoutsEnums.i2tlApplyToOptionsEnum
 		Dim leSpecifiedTimescale As i2.Notebook.Layouts.Temporal.i2TemporalLayoutsEnums.i2tlTimescaleOptionsEnum
 		Dim liChartWidth As Integer
@@ -333,8 +333,8 @@ SetSpecifyWidthCaption_Error:
             Else
                 'Get date from chart.  Can result in ambiguous dates.
                 If loChartInfo.Items.All.Count > 0 Then
-                    Call GetFirstAndLastDatesFromChart(foChart, ldLeftmostDate, ldRightmostDate, lbPeriodSelected)
-                    If lbPeriodSelected Then
+                    Call GetFirstAndLastDatesFromChart(foChart, ldLeftmostDate, ldRightmostDate, lbDatesFound)
+                    If lbDatesFound Then
                         lbAllItemsAreUndated = False
                         ldPeriodLeftDate = ldLeftmostDate
                         ldPeriodRightDate = ldRightmostDate
