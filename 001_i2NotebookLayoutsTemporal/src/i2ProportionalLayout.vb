@@ -757,7 +757,7 @@ GenericErrHandler:
 
         Dim liIdx As Integer
         Dim lfRate As Double
-        Dim lfNewX As Integer
+        Dim liOffset As Integer
         Dim liOldWidth As Integer
         Dim liNewWidth As Integer
         Dim loLeftItem As i2TemporalLayoutsGlobals.i2GLItemType
@@ -792,8 +792,8 @@ GenericErrHandler:
         For liIdx = plLeftItemIndex + 1 To plRightItemIndex - 1
 
             loThisItem = coGraph.Item(liIdx)
-            lfNewX = CInt(loThisItem.OX - loLeftItem.OX)
-            loThisItem.X = loLeftItem.X + lfNewX * lfRate
+            liOffset = CInt(loThisItem.OX - loLeftItem.OX)
+            loThisItem.X = loLeftItem.X + liOffset * lfRate
             coGraph.Item(liIdx) = loThisItem
         Next liIdx
         Exit Sub
