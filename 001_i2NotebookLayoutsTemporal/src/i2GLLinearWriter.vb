@@ -98,12 +98,12 @@ ErrorHandler:
         Dim llCurrentIncrement As Integer
         Dim llNeededIncrements As Integer
         Dim lbContinue As Boolean
-        Dim llNeededPasses As Integer
+        Dim llProgressRange As Integer
         Dim llProgressPct As Integer
         Dim llTotalItemPasses As Integer
         Dim llItemCount As Integer
         Dim LItem As i2GLItemType
-        Dim llTotalPasses As Integer
+        Dim llFurthestDistance As Integer
         Dim LNItem As i2GLItemType
         Dim llX As Integer
         Dim llY As Integer
@@ -129,13 +129,13 @@ ErrorHandler:
             llX = CInt(LNItem.X - LItem.X)
             llY = CInt(LNItem.Y - LItem.Y)
             'Is this the furthest item?
-            If Math.Abs(llX) > llTotalPasses Then
-                llTotalPasses = Math.Abs(llX)
+            If Math.Abs(llX) > llFurthestDistance Then
+                llFurthestDistance = Math.Abs(llX)
                 lsngCurrentProgress = LItem.X
                 lsngLastProgressAvailable = LNItem.X
             End If
-            If Math.Abs(llY) > llTotalPasses Then
-                llTotalPasses = Math.Abs(llY)
+            If Math.Abs(llY) > llFurthestDistance Then
+                llFurthestDistance = Math.Abs(llY)
                 lsngCurrentProgress = LItem.Y
                 lsngLastProgressAvailable = LNItem.Y
             End If
@@ -168,7 +168,7 @@ ErrorHandler:
         ' Total write steps expected, e.g. 4 items over 10 passes give 40.
         llNeededIncrements = llItemCount * llTotalItemPasses
 
-        llNeededPasses = plMaxProgressPct - plMinProgressPct
+        llProgressRange = plMaxProgressPct - plMinProgressPct
 
 
         llLastProgressPct = 0
@@ -201,7 +201,7 @@ ErrorHandler:
                     ' E.g. 4 items, 40 steps, pass 2, index 1: (8 + 1) / 40 = 0.225. With a range
                     ' of 10 to 90 that gives 10 + CInt(80 * 0.225) = 28.
                     llPctProgress = (llItemCount * llCurrentIncrement + llIndex) / llNeededIncrements
-                    llProgressPct = CInt(llNeededPasses * llPctProgress)
+                    llProgressPct = CInt(llProgressRange * llPctProgress)
                     llProgressPct = llProgressPct + plMinProgressPct
                     ' SetProgress is called only when the whole percentage changes. Since
                     ' llLastProgressPct starts at 0, a first value of 0 is not sent.
