@@ -89,7 +89,7 @@ ErrHandler:
     Public Sub Insert(ByVal plMinValue As Integer, ByVal plMaxValue As Integer, ByVal plHeight As Integer, ByRef plNewTop As Integer)
         On Error GoTo ErrHandler
 
-        Dim llHightestHeight As Integer
+        Dim llHighestHeight As Integer
         Dim loRangeItem As i2SkylineItem
         Dim loRangeItemRight As i2SkylineItem
         Dim llNewHeight As Integer
@@ -97,7 +97,7 @@ ErrHandler:
         Dim llFirstGreaterIndex As Integer
         Dim llLastGreaterIndex As Integer
         Dim llIndex As Integer
-        llHightestHeight = MIN_LONG
+        llHighestHeight = MIN_LONG
         ' determines interval
         ' first
         Dim loFirst As SearchResult
@@ -179,8 +179,8 @@ ErrHandler:
                     loRangeItem = Item(llIndex)
 
                     With loRangeItem
-                        If .Height > llHightestHeight Then
-                            llHightestHeight = .Height
+                        If .Height > llHighestHeight Then
+                            llHighestHeight = .Height
                         End If
                     End With
                 Next
@@ -191,7 +191,7 @@ ErrHandler:
                 ' range
 
                 ' obtaining the highest height value
-                llNewHeight = llHightestHeight + plHeight
+                llNewHeight = llHighestHeight + plHeight
 
                 loRangeItem = Item(loFirst.ItemIndex)
                 'force the items min & max to be in esic
