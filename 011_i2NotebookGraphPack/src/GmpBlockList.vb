@@ -109,15 +109,15 @@ ErrCatch:
     Default Public ReadOnly Property Block(ByVal Position As Integer) As GmpBlock
         Get
             On Error GoTo ErrCatch
-            Dim mObjBlockListItem As GmpListItem
+            Dim objBlockListItem As GmpListItem
 
             ' Positions are resolved by GmpList.Item. If it finds no node, this returns Nothing
             ' rather than raising.
-            mObjBlockListItem = mobjBlockList.Item(Position)
-            If (mObjBlockListItem Is Nothing) Then
+            objBlockListItem = mobjBlockList.Item(Position)
+            If (objBlockListItem Is Nothing) Then
                 Block = Nothing
             Else
-                Block = mObjBlockListItem.Data
+                Block = objBlockListItem.Data
             End If
             Exit Property
 
@@ -130,17 +130,17 @@ ErrCatch:
     Public ReadOnly Property Succ(ByVal Block As GmpBlock) As GmpBlock
         Get
             On Error GoTo ErrCatch
-            Dim mObjBlockListItem As GmpListItem
+            Dim objBlockListItem As GmpListItem
 
             ' Succ and Pred return Nothing at the ends of the list. A block that is not in the
             ' list raises 5028.
             If (Me.Contains(Block)) Then
-                mObjBlockListItem = mobjBlockItems.Item(Block.Key)
-                mObjBlockListItem = mObjBlockListItem.Succ
-                If (mObjBlockListItem Is Nothing) Then
+                objBlockListItem = mobjBlockItems.Item(Block.Key)
+                objBlockListItem = objBlockListItem.Succ
+                If (objBlockListItem Is Nothing) Then
                     Succ = Nothing
                 Else
-                    Succ = mObjBlockListItem.Data
+                    Succ = objBlockListItem.Data
                 End If
             Else
                 Succ = Nothing
@@ -158,15 +158,15 @@ ErrCatch:
     Public ReadOnly Property Pred(ByVal Block As GmpBlock) As GmpBlock
         Get
             On Error GoTo ErrCatch
-            Dim mObjBlockListItem As GmpListItem
+            Dim objBlockListItem As GmpListItem
 
             If (Me.Contains(Block)) Then
-                mObjBlockListItem = mobjBlockItems.Item(Block.Key)
-                mObjBlockListItem = mObjBlockListItem.Pred
-                If (mObjBlockListItem Is Nothing) Then
+                objBlockListItem = mobjBlockItems.Item(Block.Key)
+                objBlockListItem = objBlockListItem.Pred
+                If (objBlockListItem Is Nothing) Then
                     Pred = Nothing
                 Else
-                    Pred = mObjBlockListItem.Data
+                    Pred = objBlockListItem.Data
                 End If
             Else
                 Pred = Nothing
@@ -184,16 +184,16 @@ ErrCatch:
     Public ReadOnly Property CyclicSucc(ByVal Block As GmpBlock) As GmpBlock
         Get
             On Error GoTo ErrCatch
-            Dim mObjBlockListItem As GmpListItem
+            Dim objBlockListItem As GmpListItem
 
             If (Me.Contains(Block)) Then
-                mObjBlockListItem = mobjBlockItems.Item(Block.Key)
+                objBlockListItem = mobjBlockItems.Item(Block.Key)
                 ' Returns Nothing when GmpList.CyclicSucc gives back no item.
-                mObjBlockListItem = mobjBlockList.CyclicSucc(mObjBlockListItem)
-                If (mObjBlockListItem Is Nothing) Then
+                objBlockListItem = mobjBlockList.CyclicSucc(objBlockListItem)
+                If (objBlockListItem Is Nothing) Then
                     CyclicSucc = Nothing
                 Else
-                    CyclicSucc = mObjBlockListItem.Data
+                    CyclicSucc = objBlockListItem.Data
                 End If
             Else
                 CyclicSucc = Nothing
@@ -211,16 +211,16 @@ ErrCatch:
     Public ReadOnly Property CyclicPred(ByVal Block As GmpBlock) As GmpBlock
         Get
             On Error GoTo ErrCatch
-            Dim mObjBlockListItem As GmpListItem
+            Dim objBlockListItem As GmpListItem
 
             If (Me.Contains(Block)) Then
-                mObjBlockListItem = mobjBlockItems.Item(Block.Key)
+                objBlockListItem = mobjBlockItems.Item(Block.Key)
                 ' Returns Nothing when GmpList.CyclicPred gives back no item.
-                mObjBlockListItem = mobjBlockList.CyclicPred(mObjBlockListItem)
-                If (mObjBlockListItem Is Nothing) Then
+                objBlockListItem = mobjBlockList.CyclicPred(objBlockListItem)
+                If (objBlockListItem Is Nothing) Then
                     CyclicPred = Nothing
                 Else
-                    CyclicPred = mObjBlockListItem.Data
+                    CyclicPred = objBlockListItem.Data
                 End If
             Else
                 CyclicPred = Nothing
@@ -298,12 +298,12 @@ ErrCatch:
     ''' </summary>
     Public Sub InitTree(ByRef Tree As GmpBlockArticTree)
         On Error GoTo ErrCatch
-        Dim mObjBlock As GmpBlock
+        Dim objBlock As GmpBlock
 
         Clear()
 
-        For Each mObjBlock In Tree.Blocks
-            Me.InsertLast(mObjBlock)
+        For Each objBlock In Tree.Blocks
+            Me.InsertLast(objBlock)
         Next
         Exit Sub
 
@@ -344,7 +344,7 @@ ErrCatch:
 
     Public Sub InsertFirst(ByRef Block As GmpBlock)
         On Error GoTo ErrCatch
-        Dim mobjListItem As GmpListItem
+        Dim objListItem As GmpListItem
 
         ' Inserting a block already present raises 5027, and neither structure is changed.
         If (Me.Contains(Block)) Then
@@ -352,9 +352,9 @@ ErrCatch:
             Exit Sub
         End If
 
-        mobjListItem = mobjBlockList.InsertFirst(Block)
+        objListItem = mobjBlockList.InsertFirst(Block)
         ' The key is mapped only after the list insert has given back its node.
-        mobjBlockItems.Add(Block.Key, mobjListItem)
+        mobjBlockItems.Add(Block.Key, objListItem)
 
         Exit Sub
 ErrCatch:
@@ -365,15 +365,15 @@ ErrCatch:
 
     Public Sub InsertLast(ByRef Block As GmpBlock)
         On Error GoTo ErrCatch
-        Dim mobjListItem As GmpListItem
+        Dim objListItem As GmpListItem
 
         If (Me.Contains(Block)) Then
             MGlobals.TheErrorManager().RaiseError(GmpGraphManager.GmpGraphErrors.ERR_BLOCK_ALREADY_PRESENT_IN_BLOCK_LIST, strCOMPONENT_NAME)
             Exit Sub
         End If
 
-        mobjListItem = mobjBlockList.InsertLast(Block)
-        mobjBlockItems.Add(Block.Key, mobjListItem)
+        objListItem = mobjBlockList.InsertLast(Block)
+        mobjBlockItems.Add(Block.Key, objListItem)
 
         Exit Sub
 ErrCatch:
@@ -384,8 +384,8 @@ ErrCatch:
 
     Public Sub InsertBefore(ByRef Block As GmpBlock, ByRef Before As GmpBlock)
         On Error GoTo ErrCatch
-        Dim mObjBeforeItem As GmpListItem
-        Dim mobjListItem As GmpListItem
+        Dim objBeforeItem As GmpListItem
+        Dim objListItem As GmpListItem
 
         If (Me.Contains(Block)) Then
             MGlobals.TheErrorManager().RaiseError(GmpGraphManager.GmpGraphErrors.ERR_BLOCK_ALREADY_PRESENT_IN_BLOCK_LIST, strCOMPONENT_NAME)
@@ -398,9 +398,9 @@ ErrCatch:
             Exit Sub
         End If
 
-        mObjBeforeItem = mobjBlockItems.Item(Before.Key)
-        mobjListItem = mobjBlockList.InsertBefore(Block, mObjBeforeItem)
-        mobjBlockItems.Add(Block.Key, mobjListItem)
+        objBeforeItem = mobjBlockItems.Item(Before.Key)
+        objListItem = mobjBlockList.InsertBefore(Block, objBeforeItem)
+        mobjBlockItems.Add(Block.Key, objListItem)
 
         Exit Sub
 ErrCatch:
@@ -411,8 +411,8 @@ ErrCatch:
 
     Public Sub InsertAfter(ByRef Block As GmpBlock, ByRef After As GmpBlock)
         On Error GoTo ErrCatch
-        Dim mObjAfterItem As GmpListItem
-        Dim mobjListItem As GmpListItem
+        Dim objAfterItem As GmpListItem
+        Dim objListItem As GmpListItem
 
         If (Me.Contains(Block)) Then
             MGlobals.TheErrorManager().RaiseError(GmpGraphManager.GmpGraphErrors.ERR_BLOCK_ALREADY_PRESENT_IN_BLOCK_LIST, strCOMPONENT_NAME)
@@ -423,9 +423,9 @@ ErrCatch:
             Exit Sub
         End If
 
-        mObjAfterItem = mobjBlockItems.Item(After.Key)
-        mobjListItem = mobjBlockList.InsertAfter(Block, mObjAfterItem)
-        mobjBlockItems.Add(Block.Key, mobjListItem)
+        objAfterItem = mobjBlockItems.Item(After.Key)
+        objListItem = mobjBlockList.InsertAfter(Block, objAfterItem)
+        mobjBlockItems.Add(Block.Key, objListItem)
 
         Exit Sub
 ErrCatch:
@@ -436,7 +436,7 @@ ErrCatch:
 
     Public Sub MoveFirst(ByRef Block As GmpBlock)
         On Error GoTo ErrCatch
-        Dim mobjListItem As GmpListItem
+        Dim objListItem As GmpListItem
 
         ' Moves only relink the existing node, so the map entry for the block stays valid and is
         ' not touched.
@@ -445,8 +445,8 @@ ErrCatch:
             Exit Sub
         End If
 
-        mobjListItem = mobjBlockItems.Item(Block.Key)
-        mobjBlockList.MoveFirst(mobjListItem)
+        objListItem = mobjBlockItems.Item(Block.Key)
+        mobjBlockList.MoveFirst(objListItem)
 
         Exit Sub
 ErrCatch:
@@ -456,15 +456,15 @@ ErrCatch:
 
     Public Sub MoveLast(ByRef Block As GmpBlock)
         On Error GoTo ErrCatch
-        Dim mobjListItem As GmpListItem
+        Dim objListItem As GmpListItem
 
         If (Not Me.Contains(Block)) Then
             MGlobals.TheErrorManager().RaiseError(GmpGraphManager.GmpGraphErrors.ERR_BLOCK_NOT_PRESENT_IN_BLOCK_LIST, strCOMPONENT_NAME)
             Exit Sub
         End If
 
-        mobjListItem = mobjBlockItems.Item(Block.Key)
-        mobjBlockList.MoveLast(mobjListItem)
+        objListItem = mobjBlockItems.Item(Block.Key)
+        mobjBlockList.MoveLast(objListItem)
 
         Exit Sub
 ErrCatch:
@@ -474,8 +474,8 @@ ErrCatch:
 
     Public Sub MoveBefore(ByRef Block As GmpBlock, ByRef Before As GmpBlock)
         On Error GoTo ErrCatch
-        Dim mObjBefore As GmpListItem
-        Dim mobjListItem As GmpListItem
+        Dim objBefore As GmpListItem
+        Dim objListItem As GmpListItem
 
         ' The block and its anchor must both be in the list. If either is missing, 5028 is raised.
         If (Not Me.Contains(Block)) Then
@@ -487,10 +487,10 @@ ErrCatch:
             Exit Sub
         End If
 
-        mobjListItem = mobjBlockItems.Item(Block.Key)
-        mObjBefore = mobjBlockItems.Item(Before.Key)
+        objListItem = mobjBlockItems.Item(Block.Key)
+        objBefore = mobjBlockItems.Item(Before.Key)
 
-        mobjBlockList.MoveBefore(mobjListItem, mObjBefore)
+        mobjBlockList.MoveBefore(objListItem, objBefore)
 
         Exit Sub
 ErrCatch:
@@ -500,8 +500,8 @@ ErrCatch:
 
     Public Sub MoveAfter(ByRef Block As GmpBlock, ByRef After As GmpBlock)
         On Error GoTo ErrCatch
-        Dim mObjAfter As GmpListItem
-        Dim mobjListItem As GmpListItem
+        Dim objAfter As GmpListItem
+        Dim objListItem As GmpListItem
 
         If (Not Me.Contains(Block)) Then
             MGlobals.TheErrorManager().RaiseError(GmpGraphManager.GmpGraphErrors.ERR_BLOCK_NOT_PRESENT_IN_BLOCK_LIST, strCOMPONENT_NAME)
@@ -512,9 +512,9 @@ ErrCatch:
             Exit Sub
         End If
 
-        mobjListItem = mobjBlockItems.Item(Block.Key)
-        mObjAfter = mobjBlockItems.Item(After.Key)
-        mobjBlockList.MoveAfter(mobjListItem, mObjAfter)
+        objListItem = mobjBlockItems.Item(Block.Key)
+        objAfter = mobjBlockItems.Item(After.Key)
+        mobjBlockList.MoveAfter(objListItem, objAfter)
 
         Exit Sub
 ErrCatch:
@@ -556,14 +556,14 @@ ErrCatch:
 
     Public Sub Remove(ByRef Block As GmpBlock)
         On Error GoTo ErrCatch
-        Dim mObjBlockListItem As GmpListItem
+        Dim objBlockListItem As GmpListItem
 
         ' Removing a block that is not in the list raises 5028.
         If (Me.Contains(Block)) Then
             ' The node is looked up before the key is removed, because the map is the only way to
             ' reach it.
-            mObjBlockListItem = mobjBlockItems.Item(Block.Key)
-            mobjBlockList.Remove(mObjBlockListItem)
+            objBlockListItem = mobjBlockItems.Item(Block.Key)
+            mobjBlockList.Remove(objBlockListItem)
             mobjBlockItems.Remove(Block.Key)
         Else
             MGlobals.TheErrorManager().RaiseError(GmpGraphManager.GmpGraphErrors.ERR_BLOCK_NOT_PRESENT_IN_BLOCK_LIST, strCOMPONENT_NAME)
@@ -578,38 +578,38 @@ ErrCatch:
 
     Public Sub JoinBefore(ByRef BlockList As GmpBlockList)
         On Error GoTo ErrCatch
-        Dim mobjBlock As GmpBlock
-        Dim mobjCurrentBlockItem As GmpListItem
-        Dim mobjBlockListHead As GmpListItem
+        Dim objBlock As GmpBlock
+        Dim objCurrentBlockItem As GmpListItem
+        Dim objBlockListHead As GmpListItem
 
         ' Joining a list with itself raises 5029, because the list would be spliced onto itself.
         If (BlockList Is Me) Then
             MGlobals.TheErrorManager().RaiseError(GmpGraphManager.GmpGraphErrors.ERR_CANNOT_SELF_JOIN_BLOCK_LISTS, strCOMPONENT_NAME)
         End If
 
-        For Each mobjCurrentBlockItem In BlockList.BlockList
-            If (Me.Contains(CType(mobjCurrentBlockItem.Data, GmpBlock))) Then
+        For Each objCurrentBlockItem In BlockList.BlockList
+            If (Me.Contains(CType(objCurrentBlockItem.Data, GmpBlock))) Then
                 MGlobals.TheErrorManager().RaiseError(GmpGraphManager.GmpGraphErrors.ERR_BLOCK_ALREADY_PRESENT_IN_BLOCK_LIST, strCOMPONENT_NAME)
             End If
         Next
         'Store head of List1
-        mobjBlockListHead = mobjBlockList.First
+        objBlockListHead = mobjBlockList.First
         'Perfom the join
         mobjBlockList.JoinBefore(BlockList.BlockList)
         'Polulate Block-ListItem Collection
-        mobjCurrentBlockItem = mobjBlockList.First
+        objCurrentBlockItem = mobjBlockList.First
         ' New nodes run from the new first item up to the stored old head, and only those get map
         ' entries. The other list's nodes are now part of this list, so after the loop that list
         ' is emptied with Reset_Renamed rather than Clear.
-        Do While mobjCurrentBlockItem IsNot mobjBlockListHead
-            mobjBlock = mobjCurrentBlockItem.Data
+        Do While objCurrentBlockItem IsNot objBlockListHead
+            objBlock = objCurrentBlockItem.Data
             ' A key already in this list raises 5027. Hashtable.Add would also throw on a
             ' duplicate key, so the maps can never hold two entries for one key.
-            If (Me.Contains(mobjBlock)) Then
+            If (Me.Contains(objBlock)) Then
                 MGlobals.TheErrorManager().RaiseError(GmpGraphManager.GmpGraphErrors.ERR_BLOCK_ALREADY_PRESENT_IN_BLOCK_LIST, strCOMPONENT_NAME)
             End If
-            mobjBlockItems.Add(mobjBlock.Key, mobjCurrentBlockItem)
-            mobjCurrentBlockItem = mobjCurrentBlockItem.Succ
+            mobjBlockItems.Add(objBlock.Key, objCurrentBlockItem)
+            objCurrentBlockItem = objCurrentBlockItem.Succ
         Loop
 
         'Clear List2
@@ -624,35 +624,35 @@ ErrCatch:
 
     Public Sub JoinAfter(ByRef BlockList As GmpBlockList)
         On Error GoTo ErrCatch
-        Dim mobjBlock As GmpBlock
-        Dim mobjCurrentBlockItem As GmpListItem
-        Dim mobjBlockListTail As GmpListItem
+        Dim objBlock As GmpBlock
+        Dim objCurrentBlockItem As GmpListItem
+        Dim objBlockListTail As GmpListItem
 
         ' Joining a list with itself raises 5029, as in JoinBefore.
         If (BlockList Is Me) Then
             MGlobals.TheErrorManager().RaiseError(GmpGraphManager.GmpGraphErrors.ERR_CANNOT_SELF_JOIN_BLOCK_LISTS, strCOMPONENT_NAME)
         End If
 
-        For Each mobjCurrentBlockItem In BlockList.BlockList
-            If (Me.Contains(CType(mobjCurrentBlockItem.Data, GmpBlock))) Then
+        For Each objCurrentBlockItem In BlockList.BlockList
+            If (Me.Contains(CType(objCurrentBlockItem.Data, GmpBlock))) Then
                 MGlobals.TheErrorManager().RaiseError(GmpGraphManager.GmpGraphErrors.ERR_BLOCK_ALREADY_PRESENT_IN_BLOCK_LIST, strCOMPONENT_NAME)
             End If
         Next
         'Store Tail of List1
-        mobjBlockListTail = mobjBlockList.Last
+        objBlockListTail = mobjBlockList.Last
         'Perfom Join
         mobjBlockList.JoinAfter(BlockList.BlockList)
         'Populate Block-ListItem Collection
-        mobjCurrentBlockItem = mobjBlockList.Last
+        objCurrentBlockItem = mobjBlockList.Last
         ' Mirror of JoinBefore: this walks backwards from the new last item to the stored old
         ' tail, so the appended nodes get map entries in reverse order.
-        Do While mobjCurrentBlockItem IsNot mobjBlockListTail
-            mobjBlock = mobjCurrentBlockItem.Data
-            If (Me.Contains(mobjBlock)) Then
+        Do While objCurrentBlockItem IsNot objBlockListTail
+            objBlock = objCurrentBlockItem.Data
+            If (Me.Contains(objBlock)) Then
                 MGlobals.TheErrorManager().RaiseError(GmpGraphManager.GmpGraphErrors.ERR_BLOCK_ALREADY_PRESENT_IN_BLOCK_LIST, strCOMPONENT_NAME)
             End If
-            mobjBlockItems.Add(mobjBlock.Key, mobjCurrentBlockItem)
-            mobjCurrentBlockItem = mobjCurrentBlockItem.Pred
+            mobjBlockItems.Add(objBlock.Key, objCurrentBlockItem)
+            objCurrentBlockItem = objCurrentBlockItem.Pred
         Loop
         'Clear List2
         BlockList.Reset_Renamed()
@@ -689,8 +689,8 @@ ErrCatch:
 
     Public Sub ReverseBetween(ByRef Block1 As GmpBlock, ByRef Block2 As GmpBlock)
         On Error GoTo ErrCatch
-        Dim mobjBlockListStart As GmpListItem
-        Dim mobjBlockListEnd As GmpListItem
+        Dim objBlockListStart As GmpListItem
+        Dim objBlockListEnd As GmpListItem
 
         ' Both blocks must be in the list. Or evaluates both Contains calls, and either failure
         ' raises 5028.
@@ -699,10 +699,10 @@ ErrCatch:
             Exit Sub
         End If
 
-        mobjBlockListStart = mobjBlockItems.Item(Block1.Key)
-        mobjBlockListEnd = mobjBlockItems.Item(Block2.Key)
+        objBlockListStart = mobjBlockItems.Item(Block1.Key)
+        objBlockListEnd = mobjBlockItems.Item(Block2.Key)
 
-        mobjBlockList.ReverseBetween(mobjBlockListStart, mobjBlockListEnd)
+        mobjBlockList.ReverseBetween(objBlockListStart, objBlockListEnd)
 
         Exit Sub
 ErrCatch:
@@ -737,20 +737,20 @@ ErrCatch:
     ''' </summary>
     Public Function Copy() As GmpBlockList
         On Error GoTo ErrCatch
-        Dim mobjClone As GmpBlockList
-        Dim mobjCurrentBlockItem As GmpListItem
-        Dim mobjBlock As GmpBlock
+        Dim objClone As GmpBlockList
+        Dim objCurrentBlockItem As GmpListItem
+        Dim objBlock As GmpBlock
 
-        mobjClone = New GmpBlockList
+        objClone = New GmpBlockList
 
         ' Enumerating the GmpList directly yields GmpListItem nodes, not blocks, so Data is read
         ' from each one.
-        For Each mobjCurrentBlockItem In mobjBlockList
-            mobjBlock = mobjCurrentBlockItem.Data
-            mobjClone.InsertLast(mobjBlock)
+        For Each objCurrentBlockItem In mobjBlockList
+            objBlock = objCurrentBlockItem.Data
+            objClone.InsertLast(objBlock)
         Next
 
-        Copy = mobjClone
+        Copy = objClone
         Exit Function
 
 ErrCatch:
