@@ -785,7 +785,7 @@ HandleError:
         Dim objBoundaryPoint As GmpPoint
         Dim objSelectedSite As GmpPoint
         Dim dblDistance As Double
-        Dim objEEQ As GmpEdge
+        Dim objVoronoiEdge As GmpEdge
         Dim objPoint As GmpPoint
         Dim dblMinDistance As Double
         Dim objFaceStart As GmpEdge
@@ -801,10 +801,10 @@ HandleError:
 
         objRegion = New GmpEdgeList
         ' Edges that still carry a site after clipping seed the face walks.
-        For Each objEEQ In mobjVoronoiDiagram.Edges
-            objPoint = mobjVoronoiDiagram.EdgeProp(objEEQ)
-            If Not objPoint Is Nothing Then objRegion.InsertLast(objEEQ)
-        Next objEEQ
+        For Each objVoronoiEdge In mobjVoronoiDiagram.Edges
+            objPoint = mobjVoronoiDiagram.EdgeProp(objVoronoiEdge)
+            If Not objPoint Is Nothing Then objRegion.InsertLast(objVoronoiEdge)
+        Next objVoronoiEdge
 
         ' No edge carries a site when the boundary falls entirely inside one cell. The whole
         ' bounded area then goes to the site nearest the first boundary point. For a boundary
@@ -839,18 +839,18 @@ HandleError:
             Do While objRegion.Count > 0
                 objFaceEdge = objRegion.PopFirst
                 objPoint = mobjVoronoiDiagram.EdgeProp(objFaceEdge)
-                objEEQ = objFaceEdge
+                objVoronoiEdge = objFaceEdge
                 Do
                     ' Spreads the face's site to every edge in that face, including the boundary
                     ' edges made during clipping, which had no site.
-                    mobjVoronoiDiagram.EdgeProp(objEEQ) = objPoint
-                    mobjSiteToVoronoiEdge.Item(objPoint) = objEEQ
+                    mobjVoronoiDiagram.EdgeProp(objVoronoiEdge) = objPoint
+                    mobjSiteToVoronoiEdge.Item(objPoint) = objVoronoiEdge
 
                     ' Visited edges leave the seed list, so each face is walked only once.
-                    If objRegion.Contains(objEEQ) Then objRegion.Remove(objEEQ)
+                    If objRegion.Contains(objVoronoiEdge) Then objRegion.Remove(objVoronoiEdge)
 
-                    objEEQ = objEEQ.FaceCycleSucc
-                Loop Until objEEQ Is objFaceEdge
+                    objVoronoiEdge = objVoronoiEdge.FaceCycleSucc
+                Loop Until objVoronoiEdge Is objFaceEdge
             Loop
         End If
 
