@@ -210,7 +210,7 @@ FAILURE:
 
         Dim objW As GmpNode
         Dim objE As GmpEdge
-        Dim objDumb As GmpEdge
+        Dim objPoppedEdge As GmpEdge
 
         lngDfsCount += 1
         objDfsNum.Item(objV) = lngDfsCount
@@ -227,9 +227,9 @@ FAILURE:
                 If CInt(objLowPoint.Item(objW)) >= CInt(objDfsNum.Item(objV)) Then
                     lngCompCount = lngCompCount + 1
                     Do
-                        objDumb = objEdgeStack.PopLast
-                        objCompNum.Item(objDumb) = lngCompCount
-                    Loop While objDumb IsNot objE
+                        objPoppedEdge = objEdgeStack.PopLast
+                        objCompNum.Item(objPoppedEdge) = lngCompCount
+                    Loop While objPoppedEdge IsNot objE
                 Else
                     ' This is only needed when no component closed. Otherwise low(w) >= dfs(v) >=
                     ' low(v), and the minimum would not change.
