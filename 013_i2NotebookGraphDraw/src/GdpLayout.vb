@@ -1054,7 +1054,7 @@ PROC_ERR:
 		Dim lngEdgeIndex As Integer
 		Dim objLNConnection As Interop.cyriRo.LNConnection
 		Dim objCorner As Interop.cyriRo.LNCorner
-		Dim objLNEnd_Renamed As Interop.cyriRo.LNEnd
+		Dim objLNEnd As Interop.cyriRo.LNEnd
 		Dim objNode As GmpNode
 		Dim objEdge As GmpEdge
 		Dim objBendPoints As GmpPointList
@@ -1080,8 +1080,8 @@ PROC_ERR:
 					objBendPoint.y = objCorner.Y
 					objBendPoints.InsertLast(objBendPoint)
 				Next lngIndex
-				objLNEnd_Renamed = mobjGraph.NodeProp(objEdge.Source)
-				If Not (objLNEnd_Renamed Is objLNConnection.End1) Then
+				objLNEnd = mobjGraph.NodeProp(objEdge.Source)
+				If Not (objLNEnd Is objLNConnection.End1) Then
 					objBendPoints.Reverse()
 				End If
 			End If
@@ -1107,18 +1107,18 @@ PROC_ERR:
 		Dim lngY As Integer
 		Dim lngX1, lngY1 As Integer
 		Dim lngX2, lngY2 As Integer
-		Dim objLNEnd_Renamed As Interop.cyriRo.LNEnd
+		Dim objLNEnd As Interop.cyriRo.LNEnd
 		Dim objPoint As GmpPoint
 		
-		objLNEnd_Renamed = mobjGraph.NodeProp(objNode)
+		objLNEnd = mobjGraph.NodeProp(objNode)
 		lngIndex = objNode.Index
 		objPoint = mobjNodePoint(lngIndex)
 		
-		lngX = objLNEnd_Renamed.X
-		lngY = objLNEnd_Renamed.Y
-		Call objLNEnd_Renamed.GetExtent(lngX1, lngY1, lngX2, lngY2)
+		lngX = objLNEnd.X
+		lngY = objLNEnd.Y
+		Call objLNEnd.GetExtent(lngX1, lngY1, lngX2, lngY2)
 		
-		If (objLNEnd_Renamed.ItemType And Interop.cyriRo.ChartItemTypeMask.ChartItemIcon) = Interop.cyriRo.ChartItemTypeMask.ChartItemIcon Then
+		If (objLNEnd.ItemType And Interop.cyriRo.ChartItemTypeMask.ChartItemIcon) = Interop.cyriRo.ChartItemTypeMask.ChartItemIcon Then
 			objPoint.x = lngX
 			objPoint.y = lngY
 			' Here (X, Y) is the centre. With X = 100, X1 = 80 and X2 = 50, the halves are 20 and
@@ -1127,7 +1127,7 @@ PROC_ERR:
 			mdblNodeWidth(lngIndex, 2) = lngX2 - mdblNodeWidth(lngIndex, 1)
 			mdblNodeHeight(lngIndex, 1) = lngY - lngY1
 			mdblNodeHeight(lngIndex, 2) = lngY2 - mdblNodeHeight(lngIndex, 1)
-		ElseIf (objLNEnd_Renamed.ItemType And Interop.cyriRo.ChartItemTypeMask.ChartItemBox) = Interop.cyriRo.ChartItemTypeMask.ChartItemBox Then 
+		ElseIf (objLNEnd.ItemType And Interop.cyriRo.ChartItemTypeMask.ChartItemBox) = Interop.cyriRo.ChartItemTypeMask.ChartItemBox Then 
 			
 			' Here (X, Y) is the top-left corner, and the centre sits half the size in from it.
 			' CInt rounds halves to even, so a width of 25 splits into 12 and 13.
@@ -1139,7 +1139,7 @@ PROC_ERR:
 			mdblNodeHeight(lngIndex, 2) = lngY2 - mdblNodeHeight(lngIndex, 1)
 			objPoint.y = lngY + mdblNodeHeight(lngIndex, 1)
 			
-		ElseIf (objLNEnd_Renamed.ItemType And Interop.cyriRo.ChartItemTypeMask.ChartItemEvent) = Interop.cyriRo.ChartItemTypeMask.ChartItemEvent Then 
+		ElseIf (objLNEnd.ItemType And Interop.cyriRo.ChartItemTypeMask.ChartItemEvent) = Interop.cyriRo.ChartItemTypeMask.ChartItemEvent Then 
 			
 			' Here X is the centre and Y is the top edge.
 			objPoint.x = lngX
@@ -1151,7 +1151,7 @@ PROC_ERR:
 			mdblNodeHeight(lngIndex, 2) = lngY2 - mdblNodeHeight(lngIndex, 1)
 			objPoint.y = lngY + mdblNodeHeight(lngIndex, 1)
 			
-		ElseIf (objLNEnd_Renamed.ItemType And Interop.cyriRo.ChartItemTypeMask.ChartItemOLE) = Interop.cyriRo.ChartItemTypeMask.ChartItemOLE Then 
+		ElseIf (objLNEnd.ItemType And Interop.cyriRo.ChartItemTypeMask.ChartItemOLE) = Interop.cyriRo.ChartItemTypeMask.ChartItemOLE Then 
 			
 			objPoint.x = lngX
 			
@@ -1247,7 +1247,7 @@ PROC_ERR:
 		Dim objLNChart As Interop.cyriRo.LNChart
 		Dim objLNConnection As Interop.cyriRo.LNConnection
 		Dim objCorner As Interop.cyriRo.LNCorner
-		Dim objLNEnd_Renamed As Interop.cyriRo.LNEnd
+		Dim objLNEnd As Interop.cyriRo.LNEnd
 		Dim objNode As GmpNode
 		Dim objBendPoints As GmpPointList
 		Dim objBendPoint As GmpPoint
@@ -1268,8 +1268,8 @@ PROC_ERR:
 				objBendPoints = mobjEdgeBends(lngEdgeIndex)
 				lngCount = objBendPoints.Count
 				
-				objLNEnd_Renamed = mobjGraph.NodeProp(objEdge.Source)
-				blnForwardEnd = (objLNEnd_Renamed Is objLNConnection.End1)
+				objLNEnd = mobjGraph.NodeProp(objEdge.Source)
+				blnForwardEnd = (objLNEnd Is objLNConnection.End1)
 				lngIndex = 0
 				
 				For	Each objBendPoint In objBendPoints
@@ -1299,25 +1299,25 @@ PROC_ERR:
 		On Error GoTo PROC_ERR
 		
 		Dim lngIndex As Integer
-		Dim objLNEnd_Renamed As Interop.cyriRo.LNEnd
+		Dim objLNEnd As Interop.cyriRo.LNEnd
 		Dim objPoint As GmpPoint
 		
-		objLNEnd_Renamed = mobjGraph.NodeProp(objNode)
+		objLNEnd = mobjGraph.NodeProp(objNode)
 		lngIndex = objNode.Index
 		objPoint = mobjNodePoint(lngIndex)
 		
 		' Each branch reverses the matching branch of LoadChartNode, turning the stored centre
 		' back into the reference point that was read there.
-		If (objLNEnd_Renamed.ItemType And Interop.cyriRo.ChartItemTypeMask.ChartItemIcon) = Interop.cyriRo.ChartItemTypeMask.ChartItemIcon Then
-			Call objLNEnd_Renamed.Move(CInt(objPoint.x), CInt(objPoint.y))
-		ElseIf (objLNEnd_Renamed.ItemType And Interop.cyriRo.ChartItemTypeMask.ChartItemBox) = Interop.cyriRo.ChartItemTypeMask.ChartItemBox Then 
-			Call objLNEnd_Renamed.Move(CInt(objPoint.x - mdblNodeWidth(lngIndex, 1)), CInt(objPoint.y - mdblNodeHeight(lngIndex, 1)))
-		ElseIf (objLNEnd_Renamed.ItemType And Interop.cyriRo.ChartItemTypeMask.ChartItemEvent) = Interop.cyriRo.ChartItemTypeMask.ChartItemEvent Then 
-			Call objLNEnd_Renamed.Move(CInt(objPoint.x), CInt(objPoint.y - mdblNodeHeight(lngIndex, 1)))
-		ElseIf (objLNEnd_Renamed.ItemType And Interop.cyriRo.ChartItemTypeMask.ChartItemOLE) = Interop.cyriRo.ChartItemTypeMask.ChartItemOLE Then 
-			Call objLNEnd_Renamed.Move(CInt(objPoint.x), CInt(objPoint.y + mdblNodeHeight(lngIndex, 2)))
+		If (objLNEnd.ItemType And Interop.cyriRo.ChartItemTypeMask.ChartItemIcon) = Interop.cyriRo.ChartItemTypeMask.ChartItemIcon Then
+			Call objLNEnd.Move(CInt(objPoint.x), CInt(objPoint.y))
+		ElseIf (objLNEnd.ItemType And Interop.cyriRo.ChartItemTypeMask.ChartItemBox) = Interop.cyriRo.ChartItemTypeMask.ChartItemBox Then 
+			Call objLNEnd.Move(CInt(objPoint.x - mdblNodeWidth(lngIndex, 1)), CInt(objPoint.y - mdblNodeHeight(lngIndex, 1)))
+		ElseIf (objLNEnd.ItemType And Interop.cyriRo.ChartItemTypeMask.ChartItemEvent) = Interop.cyriRo.ChartItemTypeMask.ChartItemEvent Then 
+			Call objLNEnd.Move(CInt(objPoint.x), CInt(objPoint.y - mdblNodeHeight(lngIndex, 1)))
+		ElseIf (objLNEnd.ItemType And Interop.cyriRo.ChartItemTypeMask.ChartItemOLE) = Interop.cyriRo.ChartItemTypeMask.ChartItemOLE Then 
+			Call objLNEnd.Move(CInt(objPoint.x), CInt(objPoint.y + mdblNodeHeight(lngIndex, 2)))
 		Else 
-			Call objLNEnd_Renamed.Move(CInt(objPoint.x), CInt(objPoint.y))
+			Call objLNEnd.Move(CInt(objPoint.x), CInt(objPoint.y))
 		End If
 		
 PROC_EXIT:
