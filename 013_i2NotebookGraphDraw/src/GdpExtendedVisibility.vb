@@ -579,8 +579,8 @@ ErrorHandler:
     End Sub
 
     ''' <summary>
-    ''' Kahn's longest path over the dual. objOutDegs holds in-degree counts, and faces with no
-    ''' incoming dual edge start at 0. A dual cycle would leave its faces at 0.
+    ''' Kahn's longest path over the dual. Faces with no incoming dual edge start at 0. A dual
+    ''' cycle would leave its faces at 0.
     ''' </summary>
     Private Function LongestDualPathLengths() As GmpNodeMap
         On Error GoTo ErrorHandler
@@ -590,18 +590,18 @@ ErrorHandler:
         Dim dblB As Double
         Dim lngI As Integer
         Dim objNPLs As GmpNodeMap
-        Dim objOutDegs As GmpNodeMap
+        Dim objInDegs As GmpNodeMap
         Dim objDualEdge As GmpEdge
         Dim objQueue As GmpNodeQueue
         Dim objDualNode1 As GmpNode
         Dim objDualNode2 As GmpNode
 
         objNPLs = New GmpNodeMap
-        objOutDegs = New GmpNodeMap
+        objInDegs = New GmpNodeMap
         objQueue = New GmpNodeQueue
         For Each objDualNode1 In mobjDualGraph.Nodes
             lngI = objDualNode1.InDegree
-            objOutDegs.Item(objDualNode1) = lngI
+            objInDegs.Item(objDualNode1) = lngI
             objNPLs.Item(objDualNode1) = 0.0#
             If lngI = 0 Then objQueue.Push(objDualNode1)
         Next objDualNode1
@@ -613,8 +613,8 @@ ErrorHandler:
                 objDualNode2 = objDualEdge.Target
                 dblB = objNPLs.Item(objDualNode2)
                 If dblA2 > dblB Then objNPLs.Item(objDualNode2) = dblA2
-                objOutDegs.Item(objDualNode2) = objOutDegs.Item(objDualNode2) - 1
-                If objOutDegs.Item(objDualNode2) = 0 Then objQueue.Push(objDualNode2)
+                objInDegs.Item(objDualNode2) = objInDegs.Item(objDualNode2) - 1
+                If objInDegs.Item(objDualNode2) = 0 Then objQueue.Push(objDualNode2)
             Next objDualEdge
         End While
         LongestDualPathLengths = objNPLs
