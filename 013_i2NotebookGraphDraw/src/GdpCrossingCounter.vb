@@ -205,7 +205,7 @@ ErrorHandler:
         On Error GoTo ErrorHandler
         
         Dim lngEdgePos As Integer
-        Dim lngSouthPos As Integer
+        Dim lngDegree As Integer
         Dim lngEdgeCount As Integer
         Dim i As Integer
         
@@ -226,10 +226,10 @@ ErrorHandler:
             objNorthNode = objNorthLayer.Node(i)
             objEdges = objNorthLayer.AdjEdges(objNorthNode, lngSouthDir)
             
-            lngSouthPos = objEdges.Count
+            lngDegree = objEdges.Count
             
-            mlngBucketPointer(i + 1) = mlngBucketPointer(i) + lngSouthPos
-            lngEdgeCount = lngEdgeCount + lngSouthPos
+            mlngBucketPointer(i + 1) = mlngBucketPointer(i) + lngDegree
+            lngEdgeCount = lngEdgeCount + lngDegree
             
         Next i
         
