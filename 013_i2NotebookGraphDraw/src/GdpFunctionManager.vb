@@ -19,13 +19,10 @@ Public Class GdpFunctionManager
     Public Function FaceCycleLength(ByRef Edge As GmpEdge) As Integer
         On Error GoTo Error_Handler
 
-        Dim i As Integer = _
-            MUtilityFunctions.FaceCycleLength(Edge)
-
         ' Returning here keeps the success path out of Error_Handler. Each Return, Exit Function
         ' and Exit Sub below does the same job, and without it a successful call would fall into
         ' the handler.
-        Return i
+        Return MUtilityFunctions.FaceCycleLength(Edge)
 
 Error_Handler:
 
@@ -39,10 +36,7 @@ Error_Handler:
     Public Function MaxFaceOnNode(ByRef Node As GmpNode) As GmpEdge
         On Error GoTo Error_Handler
 
-        Dim i As GmpEdge = _
-            MUtilityFunctions.MaxFaceOnNode(Node)
-
-        Return i
+        Return MUtilityFunctions.MaxFaceOnNode(Node)
 
 Error_Handler:
 
@@ -114,10 +108,7 @@ Error_Handler:
     Public Function DoOptimalUpwardLabel(ByRef Graph As GmpGraph, ByRef OuterEdge As GmpEdge, Optional ByRef LabelSpecs As GmpEdgeMap = Nothing) As GmpEdgeMap
         On Error GoTo Error_Handler
 
-        Dim i As GmpEdgeMap = _
-            MDidimoFunctions.DoOptimalUpwardLabel(Graph, OuterEdge, LabelSpecs)
-
-        Return i
+        Return MDidimoFunctions.DoOptimalUpwardLabel(Graph, OuterEdge, LabelSpecs)
 
 Error_Handler:
 
@@ -148,10 +139,7 @@ Error_Handler:
 
         On Error GoTo Error_Handler
 
-        Dim i As GmpEdgeList = _
-            MDidimoFunctions.Do_Upward_ST_Digraph(Graph, AngleLabels, AboveTable, BelowTable)
-
-        Return i
+        Return MDidimoFunctions.Do_Upward_ST_Digraph(Graph, AngleLabels, AboveTable, BelowTable)
 
 Error_Handler:
 
