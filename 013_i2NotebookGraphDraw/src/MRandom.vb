@@ -36,7 +36,7 @@ Friend Module MRandom
 
         ' Zero marks an unseeded generator, so the first call starts from SeedVal.
         If iLast = 0 Then iLast = SeedVal
-        iHi = CInt(iLast \ Q)
+        iHi = iLast \ Q
         iLow1 = iLast Mod Q
         iHiLo = Multiplier * iLow1 - R * iHi
         If iHiLo > 0 Then iLast = iHiLo Else iLast = iHiLo + M
