@@ -173,8 +173,8 @@ Errlabel:
     Private Sub DoReadBiConnect()
         On Error GoTo Errlabel
 
-        Dim alngDfsNum As Integer
-        Dim alngBlockNum As Integer
+        Dim lngLastBlockNum As Integer
+        Dim lngBlockNum As Integer
         Dim objNode As GmpNode
         Dim objBlockNum As New GmpEdgeMap
         Dim objArtics As New GmpNodeList
@@ -219,18 +219,18 @@ Errlabel:
 
         ' 0 means no block seen yet, so this relies on block numbers starting at 1, as
         ' CheckEmbedding's array also does.
-        alngDfsNum = 0
+        lngLastBlockNum = 0
         ' The map is sorted by block number, so edges of one block come in a single run. For
         ' example, numbers 1,1,2,2,2 give partition blocks {e1,e2} and {e3,e4,e5}.
         For Each objEdgeIter2 In objBlockNum
             Call objEdgePartition.MakeBlock(objEdgeIter2)
-            alngBlockNum = CType(objBlockNum(objEdgeIter2), Integer)
+            lngBlockNum = CType(objBlockNum(objEdgeIter2), Integer)
 
-            If alngDfsNum = alngBlockNum Then
+            If lngLastBlockNum = lngBlockNum Then
                 objEdgePartition.UnionBlocks(objEdgeIter1, objEdgeIter2)
             Else
                 objEdgeIter1 = objEdgeIter2
-                alngDfsNum = alngBlockNum
+                lngLastBlockNum = lngBlockNum
             End If
         Next
 
