@@ -34,31 +34,31 @@ Imports i2.Notebook.GraphDraw
   ''' class implements. If the CLSID key does not exist, nothing is written.
   ''' </summary>
   <ComRegisterFunction()> Private Shared Sub RegisterFunction(ByVal t As Type)
-    Dim oKEY As RegistryKey
-    Dim x As RegistryKey
+    Dim categoriesKey As RegistryKey
+    Dim categoryKey As RegistryKey
     Dim Key As RegistryKey = Registry.ClassesRoot.OpenSubKey("CLSID\" + t.GUID.ToString("B"), True)
-    oKEY = Nothing
+    categoriesKey = Nothing
     If (Not Key Is Nothing) Then
       Key.SetValue("", My.Resources.PlanarResources.UntranslatedCompactPeacockName)
       Try
-        oKEY = Key.OpenSubKey("Implemented Categories", True)
-        x = oKEY.CreateSubKey("{29C44DB4-28D6-4C95-8DEF-A666763F5B70}")  'CATID_VBHChartComponent
-        x.Close()
-        x = oKEY.CreateSubKey("{29C44DBB-28D6-4C95-8DEF-A666763F5B70}")  'CATID_VBHCommandComponent
-        x.Close()
-        x = oKEY.CreateSubKey("{29C44DBC-28D6-4C95-8DEF-A666763F5B70}")  'CATID_VBHDoCommandComponent
-        x.Close()
-        x = oKEY.CreateSubKey("{29C44DBD-28D6-4C95-8DEF-A666763F5B70}")  'CATID_VBHAuthorDescriptionComponent
-        x.Close()
-        x = oKEY.CreateSubKey("{29C44DBE-28D6-4C95-8DEF-A666763F5B70}")  'CATID_VBHOptionComponent
-        x.Close()
-        x = oKEY.CreateSubKey("{29C44FB1-28D6-4C95-8DEF-A666763F5B70}")  'CATID_VBHSyncCommandComponent
-        x.Close()
-        x = oKEY.CreateSubKey("{29C44FB0-28D6-4C95-8DEF-A666763F5B70}")  'CATID_VBHSpecifyPropertyPagesComponent
-        x.Close()
+        categoriesKey = Key.OpenSubKey("Implemented Categories", True)
+        categoryKey = categoriesKey.CreateSubKey("{29C44DB4-28D6-4C95-8DEF-A666763F5B70}")  'CATID_VBHChartComponent
+        categoryKey.Close()
+        categoryKey = categoriesKey.CreateSubKey("{29C44DBB-28D6-4C95-8DEF-A666763F5B70}")  'CATID_VBHCommandComponent
+        categoryKey.Close()
+        categoryKey = categoriesKey.CreateSubKey("{29C44DBC-28D6-4C95-8DEF-A666763F5B70}")  'CATID_VBHDoCommandComponent
+        categoryKey.Close()
+        categoryKey = categoriesKey.CreateSubKey("{29C44DBD-28D6-4C95-8DEF-A666763F5B70}")  'CATID_VBHAuthorDescriptionComponent
+        categoryKey.Close()
+        categoryKey = categoriesKey.CreateSubKey("{29C44DBE-28D6-4C95-8DEF-A666763F5B70}")  'CATID_VBHOptionComponent
+        categoryKey.Close()
+        categoryKey = categoriesKey.CreateSubKey("{29C44FB1-28D6-4C95-8DEF-A666763F5B70}")  'CATID_VBHSyncCommandComponent
+        categoryKey.Close()
+        categoryKey = categoriesKey.CreateSubKey("{29C44FB0-28D6-4C95-8DEF-A666763F5B70}")  'CATID_VBHSpecifyPropertyPagesComponent
+        categoryKey.Close()
       Finally
-        If (Not oKEY Is Nothing) Then
-          oKEY.Close()
+        If (Not categoriesKey Is Nothing) Then
+          categoriesKey.Close()
         End If
         Key.Close()
       End Try

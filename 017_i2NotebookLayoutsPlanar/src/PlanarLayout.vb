@@ -54,56 +54,56 @@ Public Class PlanarLayout
 
     <System.Runtime.InteropServices.ComRegisterFunctionAttribute()> Private Shared Sub RegisterFunction(ByVal t As System.Type)
 
-        Dim key1 As Microsoft.Win32.RegistryKey
-        Dim key2 As Microsoft.Win32.RegistryKey
+        Dim classKey As Microsoft.Win32.RegistryKey
+        Dim categoriesKey As Microsoft.Win32.RegistryKey
 
         ' The CLSID key comes from the Guid attribute on this class. If it does not exist,
         ' nothing is written.
-        key1 = Microsoft.Win32.Registry.ClassesRoot.OpenSubKey("CLSID\" & t.GUID.ToString("B"), True)
-        key2 = Nothing
+        classKey = Microsoft.Win32.Registry.ClassesRoot.OpenSubKey("CLSID\" & t.GUID.ToString("B"), True)
+        categoriesKey = Nothing
 
-        If Not key1 Is Nothing Then
+        If Not classKey Is Nothing Then
 
             ' The default value of the CLSID key is set to the untranslated component name,
             ' the same string returned by Ii2Component.Name.
-            key1.SetValue(String.Empty, My.Resources.PlanarResources.UntranslatedPlanarComponentName)
+            classKey.SetValue(String.Empty, My.Resources.PlanarResources.UntranslatedPlanarComponentName)
 
             Try
-                key2 = key1.OpenSubKey("Implemented Categories", True)
+                categoriesKey = classKey.OpenSubKey("Implemented Categories", True)
                 Dim categoryKey As Microsoft.Win32.RegistryKey
 
                 ' Each category subkey is closed straight away, and only the category keys
                 ' themselves are created, with no values.
-                categoryKey = key2.CreateSubKey("{29C44DB4-28D6-4C95-8DEF-A666763F5B70}")
+                categoryKey = categoriesKey.CreateSubKey("{29C44DB4-28D6-4C95-8DEF-A666763F5B70}")
                 categoryKey.Close()
 
-                categoryKey = key2.CreateSubKey("{29C44DBD-28D6-4C95-8DEF-A666763F5B70}")
+                categoryKey = categoriesKey.CreateSubKey("{29C44DBD-28D6-4C95-8DEF-A666763F5B70}")
                 categoryKey.Close()
 
-                categoryKey = key2.CreateSubKey("{29C44DBE-28D6-4C95-8DEF-A666763F5B70}")
+                categoryKey = categoriesKey.CreateSubKey("{29C44DBE-28D6-4C95-8DEF-A666763F5B70}")
                 categoryKey.Close()
 
-                categoryKey = key2.CreateSubKey("{29C44DBB-28D6-4C95-8DEF-A666763F5B70}")
+                categoryKey = categoriesKey.CreateSubKey("{29C44DBB-28D6-4C95-8DEF-A666763F5B70}")
                 categoryKey.Close()
 
-                categoryKey = key2.CreateSubKey("{29C44DBC-28D6-4C95-8DEF-A666763F5B70}")
+                categoryKey = categoriesKey.CreateSubKey("{29C44DBC-28D6-4C95-8DEF-A666763F5B70}")
                 categoryKey.Close()
 
-                categoryKey = key2.CreateSubKey("{29C44FB1-28D6-4C95-8DEF-A666763F5B70}")
+                categoryKey = categoriesKey.CreateSubKey("{29C44FB1-28D6-4C95-8DEF-A666763F5B70}")
                 categoryKey.Close()
 
-                categoryKey = key2.CreateSubKey("{29C44FB0-28D6-4C95-8DEF-A666763F5B70}")
+                categoryKey = categoriesKey.CreateSubKey("{29C44FB0-28D6-4C95-8DEF-A666763F5B70}")
                 categoryKey.Close()
 
             Finally
 
-                If Not key2 Is Nothing Then
-                    key2.Close()
+                If Not categoriesKey Is Nothing Then
+                    categoriesKey.Close()
                 End If
 
-                ' key1 is closed even if creating a category fails, because it is closed
+                ' classKey is closed even if creating a category fails, because it is closed
                 ' inside Finally.
-                key1.Close()
+                classKey.Close()
 
             End Try
         End If
