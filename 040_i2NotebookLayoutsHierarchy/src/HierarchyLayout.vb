@@ -645,25 +645,25 @@ ErrorHandler:
         If Not key Is Nothing Then
             ' The default value of the CLSID key carries the untranslated component name.
             key.SetValue("", My.Resources.HierarchyResources.UntranslatedComponentName)
-            Dim k As RegistryKey = Nothing
+            Dim categoriesKey As RegistryKey = Nothing
             Try
                 ' Each subkey under Implemented Categories marks a host category the component
                 ' belongs to.
-                k = key.OpenSubKey("Implemented Categories", True)
-                Dim j As RegistryKey
-                j = k.CreateSubKey("{29C44DB4-28D6-4C95-8DEF-A666763F5B70}")
-                j.Close()
-                j = k.CreateSubKey("{29C44DBD-28D6-4C95-8DEF-A666763F5B70}")
-                j.Close()
-                j = k.CreateSubKey("{29C44DBE-28D6-4C95-8DEF-A666763F5B70}")
-                j.Close()
-                j = k.CreateSubKey("{29C44DBB-28D6-4C95-8DEF-A666763F5B70}")
-                j.Close()
-                j = k.CreateSubKey("{29C44DBC-28D6-4C95-8DEF-A666763F5B70}")
-                j.Close()
+                categoriesKey = key.OpenSubKey("Implemented Categories", True)
+                Dim categoryKey As RegistryKey
+                categoryKey = categoriesKey.CreateSubKey("{29C44DB4-28D6-4C95-8DEF-A666763F5B70}")
+                categoryKey.Close()
+                categoryKey = categoriesKey.CreateSubKey("{29C44DBD-28D6-4C95-8DEF-A666763F5B70}")
+                categoryKey.Close()
+                categoryKey = categoriesKey.CreateSubKey("{29C44DBE-28D6-4C95-8DEF-A666763F5B70}")
+                categoryKey.Close()
+                categoryKey = categoriesKey.CreateSubKey("{29C44DBB-28D6-4C95-8DEF-A666763F5B70}")
+                categoryKey.Close()
+                categoryKey = categoriesKey.CreateSubKey("{29C44DBC-28D6-4C95-8DEF-A666763F5B70}")
+                categoryKey.Close()
             Finally
                 ' Both keys are closed even if creating a category key throws.
-                If Not k Is Nothing Then k.Close()
+                If Not categoriesKey Is Nothing Then categoriesKey.Close()
                 key.Close()
             End Try
         End If
