@@ -194,13 +194,13 @@ ErrorHandler:
         Dim intPostY As Integer
         Dim left As Integer
         Dim top As Integer
-        Dim maxX As Integer
-        Dim maxY As Integer
+        Dim width As Integer
+        Dim height As Integer
 
         intPreX = chartEnd.X
         intPreY = chartEnd.Y
 
-        Call chartEnd.GetExtent(left, top, maxX, maxY)
+        Call chartEnd.GetExtent(left, top, width, height)
 
         intPostX = xPosFinal + (left - intPreX)
         intPostY = yPosFinal + (top - intPreY)
@@ -208,13 +208,13 @@ ErrorHandler:
         If IsNothing(varParams(P_ExtsMinX)) Then
             varParams(P_ExtsMinX) = intPostX
             varParams(P_ExtsMinY) = intPostY
-            varParams(P_ExtsMaxX) = intPostX + maxX
-            varParams(P_ExtsMaxY) = intPostY + maxY
+            varParams(P_ExtsMaxX) = intPostX + width
+            varParams(P_ExtsMaxY) = intPostY + height
         Else
             If intPostX < CInt(varParams(P_ExtsMinX)) Then varParams(P_ExtsMinX) = intPostX
             If intPostY < CInt(varParams(P_ExtsMinY)) Then varParams(P_ExtsMinY) = intPostY
-            If intPostX + maxX > CInt(varParams(P_ExtsMaxX)) Then varParams(P_ExtsMaxX) = intPostX + maxX
-            If intPostY + maxY > CInt(varParams(P_ExtsMaxY)) Then varParams(P_ExtsMaxY) = intPostY + maxY
+            If intPostX + width > CInt(varParams(P_ExtsMaxX)) Then varParams(P_ExtsMaxX) = intPostX + width
+            If intPostY + height > CInt(varParams(P_ExtsMaxY)) Then varParams(P_ExtsMaxY) = intPostY + height
         End If
 
     End Sub
