@@ -217,25 +217,25 @@ ErrorLabel:
         ' With five components and 1 and 3 fixed, the map is 0->0, 1->1, 2->2, 3->1, 4->3.
         ' Later fixed components fold into the first, and the indexes after them close up.
         Dim firstFixedIdx As Integer = -1
-        Dim newIdx As Integer = 0
+        Dim foldedCount As Integer = 0
         For i As Integer = 0 To compCount - 1
             If fixedComp(i) Then
                 If (firstFixedIdx = -1) Then
                     firstFixedIdx = i
                 Else
-                    newIdx += 1
+                    foldedCount += 1
                 End If
                 oldToNew(i) = firstFixedIdx
             Else
-                oldToNew(i) = i - newIdx
+                oldToNew(i) = i - foldedCount
             End If
         Next
 
         ' Mod the vertex-to-index map
         For Each v As ChartVertex In mChartGraph.Vertices
             Dim oldIdx As Integer = vertexComponent.Item(v)
-            Dim newIdx2 As Integer = oldToNew.Item(oldIdx)
-            vertexComponent.Item(v) = newIdx2
+            Dim newIdx As Integer = oldToNew.Item(oldIdx)
+            vertexComponent.Item(v) = newIdx
         Next
 
         ' That gives 5 - 2 + 1 = 4 for the example above.
@@ -459,12 +459,12 @@ ErrorLabel:
     Private Function IsFixedVertex(ByVal v As ChartVertex) As Boolean
         On Error GoTo ErrorLabel
 
-        Dim x As Boolean = False
+        Dim isFixed As Boolean = False
         ' A vertex missing from the dictionary counts as not fixed, as does one mapped to
         ' False.
-        If Not mFixedVertices.TryGetValue(v, x) Then x = False
+        If Not mFixedVertices.TryGetValue(v, isFixed) Then isFixed = False
 
-        IsFixedVertex = x
+        IsFixedVertex = isFixed
 
 ExitLabel:
         Exit Function
