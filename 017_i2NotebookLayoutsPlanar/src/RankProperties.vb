@@ -52,8 +52,8 @@ Partial Public Class RankProperties
         On Error GoTo ErrHandler
 
         ' Display Windows style 'balloon' help 
-        hlpWTH.HelpFile = CType(PluginHelper.Options, Interop.PlginLib._Ci2VBHOptions7).BaseFolder & helpFileWTH
-        Mirrored = CType(PluginHelper.Translator, Interop.PlginLib._Ci2VBHTranslator7).RightToLeft
+        hlpWTH.HelpFile = PluginHelper.Options.BaseFolder & helpFileWTH
+        Mirrored = PluginHelper.Translator.RightToLeft
 
         CType(txtSeparation.Validator, i2.Windows.Forms.TextCtrlValidator).ValidationColor = System.Drawing.ColorTranslator.FromOle(glngApplicErrorColor)
 
@@ -70,13 +70,13 @@ ErrHandler:
     Private Sub TranslatePropertyPage()
         On Error GoTo ErrHandler
 
-        Text = CType(PluginHelper.Translator, Interop.PlginLib._Ci2VBHTranslator7).Translate(PropertyPageCaption)
+        Text = PluginHelper.Translator.Translate(PropertyPageCaption)
 
         i2.Notebook.Internal.TranslationHelper.TranslateControls(PluginHelper.Translator, Controls)
 
         ' This is set after TranslateControls so that the measurement word replaces the designer's
         ' placeholder text.
-        lblUnits.Text = CType(PluginHelper.Translator, Interop.PlginLib._Ci2VBHTranslator7).MeasureWord
+        lblUnits.Text = PluginHelper.Translator.MeasureWord
         Exit Sub
 
 ErrHandler:
@@ -97,12 +97,12 @@ ErrHandler:
             Return False
         End If
 
-        CType(PluginHelper.Translator, Interop.PlginLib._Ci2VBHTranslator7).FromMeasurementString(txtSeparation.Text, separationImperial)
+        PluginHelper.Translator.FromMeasurementString(txtSeparation.Text, separationImperial)
 
 
         ' The parsed value goes through UserToImperial before it is stored. Loading uses
         ' ImperialToUser on the stored value.
-        m_RankLayoutControl.Separation = CType(PluginHelper.Translator, Interop.PlginLib._Ci2VBHTranslator7).UserToImperial(separationImperial)
+        m_RankLayoutControl.Separation = PluginHelper.Translator.UserToImperial(separationImperial)
         m_RankLayoutControl.Animate = chkAnimatedLayout.Checked
         m_RankLayoutControl.orientation = m_layerOrientation
         m_RankLayoutControl.justification = m_layerJustification
@@ -130,7 +130,7 @@ ErrorExit:
         SetRoot((m_RankLayoutControl.root))
         chkAnimatedLayout.Checked = (m_RankLayoutControl.Animate)
         'set scale
-        txtSeparation.Text = CType(PluginHelper.Translator, Interop.PlginLib._Ci2VBHTranslator7).Measurement(CType(PluginHelper.Translator, Interop.PlginLib._Ci2VBHTranslator7).ImperialToUser(m_RankLayoutControl.Separation))
+        txtSeparation.Text = PluginHelper.Translator.Measurement(PluginHelper.Translator.ImperialToUser(m_RankLayoutControl.Separation))
 ErrExit:
         Exit Sub
 
@@ -260,7 +260,7 @@ ErrHandler:
         End Select
 		
 		cmdRotate.ImageIndex = rotateImageIndex
-		m_rotateToolTip.SetToolTip(cmdRotate, CType(PluginHelper.Translator, Interop.PlginLib._Ci2VBHTranslator7).Translate(tooltip))
+		m_rotateToolTip.SetToolTip(cmdRotate, PluginHelper.Translator.Translate(tooltip))
         Exit Sub
 
 ErrHandler:
@@ -286,12 +286,12 @@ ErrHandler:
 		
         ' And does not short-circuit, so this parse also runs on empty or non-numeric text. An
         ' exception there lands in ErrHandler and still gives False.
-        If (ValidateNumText) And (CType(PluginHelper.Translator, Interop.PlginLib._Ci2VBHTranslator7).FromMeasurementString(textBox.Text, imperialValue) = False) Then
+        If (ValidateNumText) And (PluginHelper.Translator.FromMeasurementString(textBox.Text, imperialValue) = False) Then
             'Invalid measurement string
             ValidateNumText = False
         End If
 		'range check on parameters
-		If (ValidateNumText) And ((imperialValue <= 0) Or (CDbl(CType(PluginHelper.Translator, Interop.PlginLib._Ci2VBHTranslator7).UserToImperial(imperialValue)) >= 100)) Then ValidateNumText = False
+		If (ValidateNumText) And ((imperialValue <= 0) Or (PluginHelper.Translator.UserToImperial(imperialValue) >= 100)) Then ValidateNumText = False
 		
 ErrExit:
 		Exit Function
@@ -459,7 +459,7 @@ ErrHandler:
 	End Property
 	Public ReadOnly Property Title() As String Implements Interop.cyriRo.Ii2PropertyPage.Title
 		Get
-			Title = CType(PluginHelper.Translator, Interop.PlginLib._Ci2VBHTranslator7).Translate(PropertyPageCaption)
+			Title = PluginHelper.Translator.Translate(PropertyPageCaption)
 		End Get
 	End Property
 
