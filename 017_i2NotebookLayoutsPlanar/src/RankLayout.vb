@@ -488,7 +488,7 @@ ErrorHandler:
                 objView = CType(mobjLNChart.Viewports.CurrentView, LNGraphicViewport)
                 ' Without an animator the group positions are written straight to the chart.
                 Group.SendToChart()
-                objView.Commands.CallCommand(10004)
+                objView.Commands.CallCommand(cyriRo.Commands.cwlViewportCmdZoomToChart)
             End If
 
             ' Link labels are arranged after the nodes have moved, on both the animated and direct
