@@ -966,7 +966,7 @@ Partial Public Class MainForm
         ' The buffer holds 260 characters, so the result never exceeds 259 characters whatever
         ' WantedLength asks for. The Boolean result is not checked.
         Dim buffer As System.Text.StringBuilder = New System.Text.StringBuilder(260)
-        Dim pbool As Boolean = PathCompactPathEx(buffer, LongPathName, WantedLength, 0)
+        PathCompactPathEx(buffer, LongPathName, WantedLength, 0)
         Return buffer.ToString
     End Function
 
