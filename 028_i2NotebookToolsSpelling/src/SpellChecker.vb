@@ -57,7 +57,7 @@ Partial Public Class SpellChecker
 
 	Private mUseEntityMatching As Boolean
 	Private mblnRunning As Boolean
-	Private mbln_Changed As Boolean
+	Private mblnTextReplaced As Boolean
 	Private mblnRevealAll As Boolean
 	Private mUserRegKey As String
 
@@ -446,7 +446,7 @@ End Sub
 
 		doMatch = False
 		mblnRunning = True
-		mbln_Changed = False
+		mblnTextReplaced = False
 		lngTotalHiddenText = 0
 		lngTotalSelText = 0
 		mobjCurrItem = Nothing
@@ -569,7 +569,7 @@ errhand:
 			i2.Notebook.Internal.MessageBoxHelper.Show(frmHelper3, gobjHelper.Translator.Translate("Duplicate entities may exist in the chart. These can be found by using Find Matching Entities with the 'Use All Identifiers' option on."), gobjHelper.Application.Caption, MessageBoxButtons.OK)
 		End If
 
-		If mbln_Changed Then
+		If mblnTextReplaced Then
 			gobjChart.ClearUndoStack()
 		End If
 
@@ -800,8 +800,8 @@ errhand:
 			' characters restored.
 			strText = strResult
 
-			If Not mbln_Changed Then
-				mbln_Changed = blnReplace
+			If Not mblnTextReplaced Then
+				mblnTextReplaced = blnReplace
 			End If
 
 			CheckText = blnReplace
