@@ -193,12 +193,12 @@ Friend Class Correction
         Dim i, Length, Start, hilite, ip, blockLength As Integer
         Dim percent, fuStartword, fuLen, fuOffset As Integer
 
-        Dim rval As Integer
+        Dim firstVisibleLine As Integer
         Dim result As Integer
         Dim inResult As Integer
-        Dim l_Change As Integer
+        Dim lineGap As Integer
 
-        l_Change = 0
+        lineGap = 0
         blockLength = 0
 
         m_persistedData = persisted
@@ -277,12 +277,12 @@ Friend Class Correction
         txtContext.SelectionLength = fuLen
         ' Sent only after the text and selection are set, because both replies depend on the box's
         ' current contents. Abs makes the gap independent of which reply is larger.
-        rval = MForm.SendMessage(txtContext.Handle.ToInt32, MForm.EM_GETFIRSTVISIBLELINE, 0, 0)
+        firstVisibleLine = MForm.SendMessage(txtContext.Handle.ToInt32, MForm.EM_GETFIRSTVISIBLELINE, 0, 0)
 
         result = MForm.SendMessage(txtContext.Handle.ToInt32, MForm.EM_LINEFROMCHAR, hilite, 0)
-        l_Change = Math.Abs(rval - result)
-        If l_Change > 4 Then
-            MForm.SendMessage(txtContext.Handle.ToInt32, MForm.EM_LINESCROLL, 0, l_Change - 2)
+        lineGap = Math.Abs(firstVisibleLine - result)
+        If lineGap > 4 Then
+            MForm.SendMessage(txtContext.Handle.ToInt32, MForm.EM_LINESCROLL, 0, lineGap - 2)
         End If
 
         stSource.Text = description
