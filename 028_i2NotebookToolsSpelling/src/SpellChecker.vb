@@ -564,9 +564,9 @@ errhand:
 		' Set when a label that is an entity's identity was rewritten. A changed identity may now
 		' match another entity's identity.
 		If mUseEntityMatching = True Then
-			Dim frmHelper3 As IWin32Window
-			frmHelper3 = New MessageBoxHelper.Win32Window(New IntPtr(CInt(gobjHelper.Application.HWnd)))
-			i2.Notebook.Internal.MessageBoxHelper.Show(frmHelper3, gobjHelper.Translator.Translate("Duplicate entities may exist in the chart. These can be found by using Find Matching Entities with the 'Use All Identifiers' option on."), gobjHelper.Application.Caption, MessageBoxButtons.OK)
+			Dim frmHelperDuplicates As IWin32Window
+			frmHelperDuplicates = New MessageBoxHelper.Win32Window(New IntPtr(CInt(gobjHelper.Application.HWnd)))
+			i2.Notebook.Internal.MessageBoxHelper.Show(frmHelperDuplicates, gobjHelper.Translator.Translate("Duplicate entities may exist in the chart. These can be found by using Find Matching Entities with the 'Use All Identifiers' option on."), gobjHelper.Application.Caption, MessageBoxButtons.OK)
 		End If
 
 		If mblnTextReplaced Then
