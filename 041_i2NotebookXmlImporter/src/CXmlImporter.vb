@@ -703,7 +703,7 @@ Partial Public NotInheritable Class CXmlImporter
 
     ' Test for XML validity.
     Private Function CheckXMLReaderValidEnhanced(ByVal inputReader As XmlTextReader, ByVal schemaPath As String, ByVal transformPath As String) As Boolean
-        Dim wasVadid As Boolean
+        Dim wasValid As Boolean
         Dim xmlWriterTemp As XmlTextWriter = Nothing
         Dim inputFileTemp As String
         Dim xslt As XslCompiledTransform
@@ -711,7 +711,7 @@ Partial Public NotInheritable Class CXmlImporter
         inputFileTemp = Path.GetTempFileName()
         xslt = New XslCompiledTransform()
         xmlResolver = New XmlUrlResolver()
-        wasVadid = False
+        wasValid = False
         Try
             ' Do not resolve external entities.
             inputReader.XmlResolver = Nothing
@@ -724,7 +724,7 @@ Partial Public NotInheritable Class CXmlImporter
             inputReader.Close()
             xmlWriterTemp.Close()
             xmlWriterTemp = Nothing
-            wasVadid = CheckXMLValid(inputFileTemp, schemaPath)
+            wasValid = CheckXMLValid(inputFileTemp, schemaPath)
         Catch ex As Exception
             If xmlWriterTemp IsNot Nothing Then
                 xmlWriterTemp.Close()
@@ -734,12 +734,12 @@ Partial Public NotInheritable Class CXmlImporter
             End If
         Finally
             If (File.Exists(inputFileTemp)) Then
-                If wasVadid Then
+                If wasValid Then
                     File.Delete(inputFileTemp)
                 End If
             End If
         End Try
-        Return wasVadid
+        Return wasValid
     End Function
 
 #End Region ' Validation Methods
