@@ -118,7 +118,7 @@ PROC_ERR:
         Dim bStartEndChanged As Boolean
         Dim dStartDate As DateTime
         Dim dEndDate As DateTime
-        Dim bContainsTimeConsideredAsDate As Boolean
+        Dim bDatesFound As Boolean
         Dim dPageWidthUserUnits As Double
         Dim oChartInfo As i2ChartInfo
 
@@ -164,10 +164,10 @@ PROC_ERR:
         Else
             With oChartInfo.Items
                 If .All.Count > 0 Then
-                    Call GetFirstAndLastDatesFromChart(foChart, vStartDateChart, vEndDateChart, bContainsTimeConsideredAsDate)
-                    ' Chart dates replace the defaults only when the helper reports this flag;
+                    Call GetFirstAndLastDatesFromChart(foChart, vStartDateChart, vEndDateChart, bDatesFound)
+                    ' Chart dates replace the defaults only when the helper finds dated items;
                     ' otherwise the pickers show Now.
-                    If bContainsTimeConsideredAsDate Then
+                    If bDatesFound Then
                         bStartEndChanged = False
                         dStartDate = vStartDateChart
                         dEndDate = vEndDateChart
