@@ -89,8 +89,8 @@ Friend Module MChartNodeHandler
         Dim objRangeLst As RangeList
         Dim lngLeft As Integer
         Dim lngTop As Integer
-        Dim lngRight As Integer
-        Dim lngBttm As Integer
+        Dim lngWidth As Integer
+        Dim lngHeight As Integer
         Dim objEnd As LNEnd
 
         ' Needs varParams to reach index P_VertShift, with P_ExtsMinY and P_ExtsMaxY filled in
@@ -105,10 +105,10 @@ Friend Module MChartNodeHandler
             If HowToHandleNode(objEnd) = HandleNodeEnum.AvoidNode Then
                 'exclude parts of chart which we would like to avoid from segments
                 'which are available to fit nodes
-                objEnd.GetExtent(lngLeft, lngTop, lngRight, lngBttm)
-                ' The range runs from lngTop to lngTop plus the fourth GetExtent value, e.g.
+                objEnd.GetExtent(lngLeft, lngTop, lngWidth, lngHeight)
+                ' The range runs from lngTop to lngTop plus the height from GetExtent, e.g.
                 ' top 40 and 25 blocks 40 to 65.
-                objRangeLst.AddRange(lngTop, lngTop + lngBttm)
+                objRangeLst.AddRange(lngTop, lngTop + lngHeight)
             End If
         Next objEnd
 
