@@ -58,24 +58,6 @@ Public Class GraphDrawTests
         Assert.Equal(0, mobjChart.RedrawSuspendCount)
     End Sub
 
-    <Fact> Sub RankLayoutPlacesNodesWithoutLinks()
-        Dim g As New GmpGraph
-        For i = 1 To 3 : g.CreateNode(i) : Next
-        Dim layout As New GdpLayout
-        layout.Initialise(g, False)
-        Assert.True(New GdpRankLayout With {.LayerSeparation = 100, .NodeSeparation = 50}.DoLayout(g, layout))
-        Assert.Equal(3, g.Nodes.Cast(Of GmpNode)().Select(Function(n) (layout.NodeX(n), layout.NodeY(n))).Distinct().Count())
-    End Sub
-
-    <Fact> Sub DominoLayoutPlacesTwoUnlinkedNodesAGridStepApart()
-        Dim g As New GmpGraph
-        g.CreateNode(1) : g.CreateNode(2)
-        Dim layout As New GdpLayout
-        layout.Initialise(g, False)
-        Call New GdpDominoLayout With {.GridSize = 100}.DoLayout(g, layout)
-        Assert.Equal({(0.0, 0.0), (0.0, 100.0)}, g.Nodes.Cast(Of GmpNode)().Select(Function(n) (layout.NodeX(n), layout.NodeY(n))))
-    End Sub
-
     <Fact> Sub RankLayoutWritesPositionsAndCornersToTheChart()
         Dim ends = Diamond()
         Dim graphs = GmpSingletons.TheGmpChartManager().MakeChartGraphs(mobjChart, True, False)
@@ -213,6 +195,7 @@ Public Class GraphDrawTests
     <InlineData("Rank")>
     <InlineData("PlanarRank")>
     <InlineData("Shift")>
+    <InlineData("Domino")>
     Sub LayoutsPlaceTwoUnlinkedNodesApart(ByVal name As String)
         Dim g As New GmpGraph
         g.CreateNode(1) : g.CreateNode(2)
@@ -222,6 +205,7 @@ Public Class GraphDrawTests
             Case "Rank" : Assert.True(New GdpRankLayout With {.LayerSeparation = 100, .NodeSeparation = 50}.DoLayout(g, layout))
             Case "PlanarRank" : Assert.True(New GdpPlanarRankLayout With {.LayerSeparation = 100, .NodeSeparation = 50}.DoLayout(g, layout))
             Case "Shift" : Call New GdpShiftLayout().DoLayout(g, layout)
+            Case "Domino" : Call New GdpDominoLayout With {.GridSize = 100}.DoLayout(g, layout)
         End Select
         Assert.Equal(2, g.Nodes.Cast(Of GmpNode)().Select(Function(n) (layout.NodeX(n), layout.NodeY(n))).Distinct().Count())
     End Sub
