@@ -162,7 +162,6 @@ ErrLabel:
         Dim varItem As Object
         Dim strType As String
         Dim iDirective As Integer
-        Dim j As Integer
         Dim iArg As Integer
         Dim blnParameterArray As Boolean
         Dim iSepLen As Integer
@@ -178,12 +177,12 @@ ErrLabel:
             blnParameterArray = ((VarType(varArgs(0)) And vbArray) = vbArray)
 
             If blnParameterArray Then
-                For j = LBound(CType(varArgs(0), Array)) To UBound(CType(varArgs(0), Array))
+                For Each varItem In CType(varArgs(0), Array)
                     ' Keys are "1", "2" and so on, in argument order. The substitution pass looks
                     ' arguments up by these keys.
-                    colArgs.Add(CStr(CType(varArgs(0), Array).GetValue(j)), CStr(iArg))
+                    colArgs.Add(CStr(varItem), CStr(iArg))
                     iArg = iArg + 1
-                Next j
+                Next varItem
             Else
                 For Each varItem In varArgs
                     colArgs.Add(CStr(varItem), CStr(iArg))
