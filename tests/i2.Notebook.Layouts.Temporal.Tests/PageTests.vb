@@ -19,6 +19,8 @@ Public Class PageTests
     <InlineData("Temporal.GroupedByTimeLayout.7", "txtGroupItemsWithin", "1", "3", "GroupItemsWithin")>
     <InlineData("Temporal.ThemeLayout.7", "txtDistance", "0.59", "0.8", "Separation")>
     <InlineData("Temporal.PrintLayout.7", "cboAlign", "None", "2", "PrintAlign")>
+    <InlineData("Temporal.PrintLayout.7", "cboBoundaries", "Both", "0", "PrintBoundaries")>
+    <InlineData("Temporal.PrintLayout.7", "cboOverlapping", "None", "2", "PrintOverlapping")>
     Sub PageShowsAppliesAndPersistsASetting(progId As String, control As String, shown As String, value As String, setting As String)
         Timeline(0, 1, 2)
         Dim plugin = Host.Create(progId)
