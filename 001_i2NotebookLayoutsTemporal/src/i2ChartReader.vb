@@ -243,9 +243,11 @@ ErrLabel:
             lnCrntItem = i2TemporalLayoutsGlobals.GetNextNonCorner(lnFirstPosItem)
             Dim lnFirstImported As LNPositionedItem = Nothing
             Dim lnLastImported As LNPositionedItem = Nothing
-            Do Until (Not lnFirstImported Is Nothing) Or (lnCrntItem Is Nothing) Or (lnFirstPosItem Is lnLastPosItem)
+            Do Until (Not lnFirstImported Is Nothing) Or (lnCrntItem Is Nothing)
                 If lnCrntItem.Id >= llFirstImportedItemId Then
                     lnFirstImported = lnFirstPosItem
+                ElseIf lnFirstPosItem Is lnLastPosItem Then
+                    Exit Do
                 Else
                     lnFirstPosItem = i2TemporalLayoutsGlobals.GetNextNonCorner(lnFirstPosItem.Next)
                     lnCrntItem = lnFirstPosItem

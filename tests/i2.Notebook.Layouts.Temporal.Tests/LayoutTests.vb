@@ -73,6 +73,25 @@ Public Class LayoutTests
         Assert.False(CType(plugin, Ii2IncrementalLayout).LayoutIncrementally)
     End Sub
 
+    ''' <summary>The chart reader, laying out incrementally with LayOutSingleItem, reads the one imported item
+    ''' when it is the last of the range or the range's only item.</summary>
+    <Theory>
+    <InlineData(3)>
+    <InlineData(1)>
+    Sub IncrementalReadFindsAnImportedItemAtTheEndOfTheRange(count As Integer)
+        Dim chart = Timeline(Enumerable.Range(0, count).Select(Function(i) i * 10.0).ToArray())
+        Dim options As New Interop.i2PropertyBags.CPropertyBagClass
+        options.WriteProperty("LayoutIncrementally", True)
+        options.WriteProperty("FirstImportedItemId", Items(chart).Last().Id - 1)
+        options.WriteProperty("LayOutSingleItem", True)
+        Dim layouts = GetType(Global.i2.Notebook.Layouts.Temporal.GroupedByTimeLayout).Assembly
+        Dim reader As Object = Activator.CreateInstance(layouts.GetType("i2.Notebook.Layouts.Temporal.i2ChartReader"))
+        Dim graph As Object = Activator.CreateInstance(layouts.GetType("i2.Notebook.Layouts.Temporal.i2GLGraph"))
+        reader.Chart = chart : reader.Graph = graph : reader.Options = options
+        reader.ReadChart()
+        Assert.Equal(1, CInt(graph.Count))
+    End Sub
+
     ''' <summary>Animation is turned on only by saved settings; the animated writer ends where the plain one does.</summary>
     <Fact> Sub AnimatedLayoutEndsWhereThePlainOneDoes()
         Dim plain = Timeline(0, 1, 30, 31)
