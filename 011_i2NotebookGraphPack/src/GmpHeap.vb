@@ -223,10 +223,8 @@ ErrorHandler:
 		
 		If IsReference(mobjMinItem.Data) Then FindMin = mobjMinItem.Data Else FindMin = mobjMinItem.Data
 		
-		' The priority is written back only when the caller passes a value that is not Nothing.
-		If Not IsNothing(Priority) Then
-			If IsReference(mobjMinItem.Priority) Then Priority = mobjMinItem.Priority Else Priority = mobjMinItem.Priority
-		End If
+		' The priority is always written back; when the caller omits it, only a temporary is set.
+		If IsReference(mobjMinItem.Priority) Then Priority = mobjMinItem.Priority Else Priority = mobjMinItem.Priority
 		
 		Exit Function
 		

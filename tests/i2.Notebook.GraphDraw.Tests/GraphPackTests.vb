@@ -121,6 +121,15 @@ Public Class GraphPackTests
         Assert.Equal({3, 2, 1}, graphs.Cast(Of GmpGraph).Select(Function(g) CInt(rank(g))))
     End Sub
 
+    <Theory>
+    <InlineData(False)>
+    Sub TheMinimumHandsItsPriorityToAnUnassignedVariable(ByVal Remove As Boolean)
+        Dim heap As New GmpHeap, priority As Object = Nothing
+        heap.Insert("b", 2.0) : heap.Insert("a", 1.0)
+        Assert.Equal("a", If(Remove, heap.RemoveMin(priority), heap.FindMin(priority)))
+        Assert.Equal(1.0, priority)
+    End Sub
+
     <Fact> Sub TranslateFillsPlaceholdersFromAnArgumentArray()
         ' The error manager hands an error's parameters over as one array.
         Dim t As New i2Translator With {.Enabled = False}
