@@ -265,9 +265,7 @@ ErrorHandler:
 		
 		If IsReference(mobjMinItem.Data) Then RemoveMin = mobjMinItem.Data Else RemoveMin = mobjMinItem.Data
 		
-		If Not IsNothing(Priority) Then
-			If IsReference(mobjMinItem.Priority) Then Priority = mobjMinItem.Priority Else Priority = mobjMinItem.Priority
-		End If
+		If IsReference(mobjMinItem.Priority) Then Priority = mobjMinItem.Priority Else Priority = mobjMinItem.Priority
 		
 		mlngCount = mlngCount - 1
 		

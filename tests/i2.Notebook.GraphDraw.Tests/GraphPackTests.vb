@@ -123,6 +123,7 @@ Public Class GraphPackTests
 
     <Theory>
     <InlineData(False)>
+    <InlineData(True)>
     Sub TheMinimumHandsItsPriorityToAnUnassignedVariable(ByVal Remove As Boolean)
         Dim heap As New GmpHeap, priority As Object = Nothing
         heap.Insert("b", 2.0) : heap.Insert("a", 1.0)
