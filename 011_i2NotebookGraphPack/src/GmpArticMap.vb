@@ -114,9 +114,8 @@ ErrorHandler:
 	'METHODS ------------------------------------------------------------------------
 	
 	'Puts all the Articulations in <Artics> in the map, assigning them <DefaultValue>,
-	'which may be an Object, or a basic type. If the map already contains Articulations
-	'their values will be overwritten and set to <DefaultValue>. Existing Articulations
-	'not in <Artics> will not be removed.
+	'which may be an Object, or a basic type. The map is cleared first, so Articulations
+	'it already contains that are not in <Artics> are removed, as in the other Gmp maps.
 	Public Sub InitList(ByRef Artics As GmpArticList, ByRef DefaultValue As Object)
 		
 		On Error GoTo ErrorHandler
