@@ -139,9 +139,8 @@ ErrorHandler:
 	End Sub
 	
 	'Puts all the Articulations in <Tree> in the map, assigning them <DefaultValue>,
-	'which may be an Object, or a basic type. If the map already contains Articulations
-	'their values will be overwritten and set to <DefaultValue>. Existing Articulations
-	'not in <Tree> will not be removed.
+	'which may be an Object, or a basic type. The map is cleared first, so Articulations
+	'it already contains that are not in <Tree> are removed, as in the other Gmp maps.
 	Public Sub InitTree(ByRef Tree As GmpBlockArticTree, ByRef DefaultValue As Object)
 		
 		On Error GoTo ErrorHandler
