@@ -625,7 +625,7 @@ HandleError:
 
             right = right - 1
             lastEdge = e
-            e = NextOutEdge(v, e)
+            e = PrevOutEdge(v, e)
         Next
 
         ' No out-edges gives 0. If none are used, the result is OutR+1, one column right of the

@@ -210,6 +210,18 @@ Public Class GraphDrawTests
         Assert.Equal(2, g.Nodes.Cast(Of GmpNode)().Select(Function(n) (layout.NodeX(n), layout.NodeY(n))).Distinct().Count())
     End Sub
 
+    ' The orthogonal layout (a Friend class, so reached by reflection) on a wheel: the hub is the
+    ' left contact of each rim node after the first, and each goes above its own exit from the
+    ' hub, one column further left, rather than all in the first one's column.
+    <Fact> Sub OrthoLayoutPutsEachNodeOfAFanAboveItsExitFromTheHub()
+        Dim g = GraphPackTests.Build(8, "1-2 1-3 1-4 1-5 1-6 1-7 1-8 2-3 3-4 4-5 5-6 6-7 7-8 8-2", True)
+        Dim layout As New GdpLayout
+        layout.Initialise(g, False)
+        Dim t = GetType(GdpLayout).Assembly.GetType("i2.Notebook.GraphDraw.GdpOrthoLayout")
+        t.GetMethod("DoLayout").Invoke(Activator.CreateInstance(t), New Object() {g, layout})
+        Assert.Equal({500.0, 400, 300, 200}, g.Nodes.Cast(Of GmpNode)().Skip(3).Take(4).Select(Function(n) layout.NodeX(n)))
+    End Sub
+
     <Fact> Sub RandomNumbersFollowTheParkMillerSequence()
         Dim random As New TppRandomManager
         random.Seed(1)
