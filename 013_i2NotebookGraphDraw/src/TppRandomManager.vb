@@ -28,12 +28,11 @@ ErrorLabel:
     '  This procedure generates a pseudo-random real number in the range [0..1].
     '=======================================================================================
 
-    Public Function RandomReal() As Integer
+    Public Function RandomReal() As Single
 
         On Error GoTo ErrorLabel
 
-        ' CInt rounds the Single to the nearest whole number, so only 0 or 1 come back.
-        RandomReal = CInt(MRandom.RandomReal)
+        RandomReal = MRandom.RandomReal
         Exit Function
 ErrorLabel:
         TheErrorManager.SaveError(Err, strCOMPONENT_NAME, "RandomReal", False)

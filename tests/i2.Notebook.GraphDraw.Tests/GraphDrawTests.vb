@@ -226,5 +226,9 @@ Public Class GraphDrawTests
         Dim random As New TppRandomManager
         random.Seed(1)
         Assert.Equal({48271, 182605794, 1291394886, 1914720637, 2078669041}, Enumerable.Range(0, 5).Select(Function(i) random.Random(0, Integer.MaxValue)))
+        ' RandomReal scales the same sequence into the unit interval.
+        random.Seed(1)
+        Dim reals As Single() = {random.RandomReal(), random.RandomReal()}
+        Assert.Equal({48271 * 4.656613E-10F, 182605794 * 4.656613E-10F}, reals)
     End Sub
 End Class
