@@ -33,6 +33,15 @@ namespace i2.Notebook.Support.Tests
 		}
 
 		[Fact]
+		public void OrderedSetsKeepInsertionOrderAfterARemoval()
+		{
+			OrderedSet<string> set = new OrderedSet<string>(new[] { "a", "b", "c" });
+			set.Remove("b");
+			set.Add("d");
+			Assert.Equal(new[] { "a", "c", "d" }, set);
+		}
+
+		[Fact]
 		public void NonGenericSetsUniteIntersectAndSubtract()
 		{
 			NonGeneric.ISet a = new NonGeneric.HashedSet(new[] { "x", "y" });
