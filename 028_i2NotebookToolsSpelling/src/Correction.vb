@@ -291,7 +291,7 @@ Friend Class Correction
         If lstSuggest.Items.Count > 0 Then
             lstSuggest.SelectedIndex = 0
             txtChangeTo.Text = lstSuggest.Items.Item(0).Text
-            mblnChanged = True
+            mblnChanged = False
         Else
             txtChangeTo.Text = strWord
             ' Must follow the Text assignment above, because TextChanged sets mblnChanged to True.
