@@ -747,6 +747,7 @@ errhand:
 							' When option 512 reads 0, the dialog is skipped for this word in one
 							' case: the suggestion equals the flagged word, or equals it after
 							' lower-casing.
+							blnOK = True
 							If SSCEVB.SSCEVB_GetOption(SSCEVB.SSCEVB_GetSid, 512) = 0 Then
 
 								blnIgnore = True

@@ -80,6 +80,20 @@ Public Class SpellCheckerTests
         Assert.Equal({"John", "John Smith"}, {first.Label, second.Label})
     End Sub
 
+    ' With option 512 off, a word whose replacement differs only in case is passed over; the next word is still asked.
+    <Fact>
+    Public Sub AWordPassedOverForCaseDoesNotPassOverTheNext()
+        Directory.CreateDirectory(lexFolder)
+        File.WriteAllLines(Path.Combine(lexFolder, "user.lex"), {"paris" & vbTab & "A" & vbTab & "Paris", "teh" & vbTab & "A" & vbTab & "the"})
+        Entity("paris teh")
+        SSCEVB.SSCEVB_SetOption(SSCEVB.SSCEVB_GetSid(), 512, 0)
+        Try
+            Assert.Equal({"teh: Entity Label", Finished}, Run())
+        Finally
+            SSCEVB.SSCEVB_SetOption(SSCEVB.SSCEVB_GetSid(), 512, 1)
+        End Try
+    End Sub
+
     <Fact>
     Public Sub IgnoreAsksAgainAndIgnoreAllDoesNot()
         Dim first = Entity("Jonh"), second = Entity("Jonh Smith"), third = Entity("Jonh Brown")
