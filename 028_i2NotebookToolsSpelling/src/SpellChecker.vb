@@ -690,6 +690,7 @@ errhand:
 	Private Function CheckText(ByRef strText As String, ByRef opts As MForm.TextOptions) As Boolean
 		Dim lngBlkID As Short
 		Dim strMasked As String
+		Dim strOriginal As String
 		Dim strNew As String
 		Dim strBuffer As String = ""
 		Dim strResult As String = ""
@@ -709,6 +710,7 @@ errhand:
 		' text is written back with LF only.
 		ConvertEditBoxString(strText, False)
 		strMasked = strText
+		strOriginal = strText
 		txtType = MaskNonLatinText(strMasked)
 
 		If txtType = TextType.Mixed Then
@@ -794,7 +796,7 @@ errhand:
 			' Only Mixed text was masked before checking, so only Mixed text needs its non-Latin-1
 			' characters restored.
 			If txtType = TextType.Mixed Then
-				ReplaceOriginalNonLatinText(strText, strMasked, strResult)
+				ReplaceOriginalNonLatinText(strOriginal, strMasked, strResult)
 			End If
 
 			' From here on, strText holds the checker's output with the original non-Latin-1

@@ -73,11 +73,14 @@ Public Class SpellCheckerTests
         Return parent.Controls.OfType(Of Button)().Concat(parent.Controls.Cast(Of Control)().SelectMany(AddressOf AllButtons))
     End Function
 
-    <Fact>
-    Public Sub ChangeAllChangesTheOtherPlacesWithoutAsking()
-        Dim first = Entity("Jonh"), second = Entity("Jonh Smith")
+    ' Text with non-Latin characters is checked masked; the change puts back the original characters.
+    <Theory>
+    <InlineData("Jonh Smith", "John Smith")>
+    <InlineData("Jonh Москва", "John Москва")>
+    Public Sub ChangeAllChangesTheOtherPlacesWithoutAsking(other As String, changed As String)
+        Dim first = Entity("Jonh"), second = Entity(other)
         Assert.Equal({"Jonh: Entity Label", Finished}, Run("Change All", "OK"))
-        Assert.Equal({"John", "John Smith"}, {first.Label, second.Label})
+        Assert.Equal({"John", changed}, {first.Label, second.Label})
     End Sub
 
     ' With option 512 off, a word whose replacement differs only in case is passed over; the next word is still asked.
