@@ -336,7 +336,7 @@ End Sub
 
 	Private ReadOnly Property Ii2CommandUI_Picture() As stdole.IPicture Implements Interop.cyriRo.Ii2CommandUI.Picture
 		Get
-			Return CType(CObj(mfrmCorrection.Icon), stdole.IPicture)
+			Return i2.Notebook.Internal.AxHostHelper.GetIPicture(mfrmCorrection.Icon.ToBitmap())
 		End Get
 	End Property
 

@@ -171,6 +171,11 @@ Public Class SpellCheckerTests
                      {text, smith.Label, smith.Description, card.Summary, card.Text, CStr(brown.AttributeValue(brown.Attributes(0))), links.Current.Label})
     End Sub
 
+    <Fact>
+    Public Sub TheCommandHasAPicture()
+        Assert.NotNull(CType(Host.Create("SpellCheck.SpellChecker.7"), Ii2CommandUI).Picture)
+    End Sub
+
     ' The dialog's window (Mono's record of it) is not on screen once the plug-in is made: only while a word is corrected.
     <Fact>
     Public Sub TheDialogIsNotOnScreenBeforeAWordIsCorrected()
